@@ -1,0 +1,14 @@
+Public Class BVScaleInvBase
+    Inherits ScaleBasic
+
+    Protected Overrides Sub CalcInternalValues()
+        If Me.Max = Me.Min Then
+            POriginOrdinate = Me.Max
+            PEscale = -1
+        Else
+            PEscale = -(intScreenMax - intScreenMin) / (Me.Max - Me.Min)
+            POriginOrdinate = (Me.Max * intScreenMax - Me.Min * intScreenMin) / (Me.Max - Me.Min)
+        End If
+        blnIsCalculated = True
+    End Sub
+End Class

@@ -1,0 +1,22 @@
+using System.Drawing.Drawing2D;
+
+namespace IMidRange
+{
+    /// <summary>
+    /// Which bound of a scale changed; None when neither did.
+    /// </summary>
+    public enum ScaleEnum
+    {
+        None,
+        Max,
+        Min
+    }
+    public enum SubGraphType
+    {
+        Unknown,
+        TModule,
+        TAngle,
+        TReal,
+        TImag
+    }
+}

@@ -1,0 +1,4 @@
+Partial Class FormBodeViewer
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,8 @@
+''' <summary>
+''' Plus is zero, so an unset ConstantSign reads as Plus.
+''' </summary>
+<CLSCompliant(True)> _
+Public Enum ConstantSign
+    Plus
+    Minus
+End Enum

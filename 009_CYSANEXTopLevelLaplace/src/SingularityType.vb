@@ -1,0 +1,10 @@
+''' <summary>
+''' KPlus is zero, so an unset SingularityType reads as KPlus.
+''' </summary>
+<CLSCompliant(True)> _
+Public Enum SingularityType
+    KPlus
+    KMinus
+    [Shared]
+    Both
+End Enum

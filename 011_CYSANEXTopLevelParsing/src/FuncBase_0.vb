@@ -1,0 +1,3 @@
+Option Strict On
+Imports garviTor
+Imports CYSANEX.Math
