@@ -1184,14 +1184,14 @@ Public NotInheritable Class BVMathFunctions
 	End Function
 
 
-	Public Shared Function Degree2Rad(ByVal DegreeAngle As Double, ByVal BlnBetween360 As Boolean) As Double
+	Public Shared Function Degree2Rad(ByVal DegreeAngle As Double, Optional ByVal BlnBetween360 As Boolean = False) As Double
 		If BlnBetween360 Then
 			DegreeAngle = ShrinkAngleDegree(DegreeAngle, BlnBetween360)
 		End If
 		Return (DegreeAngle * System.Math.PI / 180)
 	End Function
 
-	Public Shared Function Rad2Degree(ByVal RadAngle As Double, ByVal BlnBetween360 As Boolean) As Double
+	Public Shared Function Rad2Degree(ByVal RadAngle As Double, Optional ByVal BlnBetween360 As Boolean = False) As Double
 		If BlnBetween360 Then
 			RadAngle = BVMathFunctions.ShrinkAngle(RadAngle, BlnBetween360)
 		End If

@@ -8,7 +8,7 @@ Public MustInherit Class ParameterBase
     Protected intSpaceDec As SpaceableDescribible
     Protected Shared intCounter As Counter
     Protected Shared intVarsNames As List(Of String)
-    Private Event DataChange(ByVal sender As Object, ByVal e As EventArgs) Implements garviTor.IDataChangeEvent.DataChanged
+    Public Event DataChange(ByVal sender As Object, ByVal e As EventArgs) Implements garviTor.IDataChangeEvent.DataChanged
     ''' <summary>
     ''' Both this and Initialize create the shared counter and name list only when they are missing.
     ''' Either path leaves them set before a constructor uses them.
@@ -499,7 +499,7 @@ Public Structure RangeF
         If s >= intMin AndAlso s <= intMax Then Return True Else Return False
     End Function
 
-    Overloads Function ToString(ByVal EncodeMultiplos As Boolean, ByVal returnParentesis As Boolean) As String
+    Overloads Function ToString(ByVal EncodeMultiplos As Boolean, Optional ByVal returnParentesis As Boolean = True) As String
 
         Dim str As String
         If EncodeMultiplos Then

@@ -60,6 +60,14 @@ Partial Public Class Singularity
         End If
     End Sub
 
+    Public Sub New(ByVal Real As Single, ByVal Imaginary As Single)
+        Me.New(New ComplexUndefinied(Real, Imaginary))
+    End Sub
+
+    Public Sub New(ByVal Real As Single, ByVal Imaginary As Single, ByVal order As Integer, ByVal IsPole As Boolean)
+        Me.New(New ComplexUndefinied(Real, Imaginary), order, IsPole)
+    End Sub
+
 #End Region
 
 #Region "Propiedades"

@@ -105,7 +105,7 @@ Public NotInheritable Class BVStrMath
     ''' The sign is stripped here and added back at the end, so every band only handles positive
     ''' values. Value is Single, so a Double input keeps only about seven digits.
     ''' </summary>
-    Public Shared Function Multiplos(ByVal Valor As Double, ByVal CifrasSign As Integer, ByVal TypeOfCifres As TypeOfDecimales) As String
+    Public Shared Function Multiplos(ByVal Valor As Double, ByVal CifrasSign As Integer, Optional ByVal TypeOfCifres As TypeOfDecimales = TypeOfDecimales.TDecimales) As String
         Dim Cifras, CifrasDecTemp As Single
         Dim Str1 As String
         Dim Str2 As String
@@ -205,7 +205,7 @@ Public NotInheritable Class BVStrMath
     ''' The result is never below NDefault. When min and max differ in sign, neither branch sets a
     ''' value, so NDefault is used.
     ''' </summary>
-    Public Shared Function CifrasSign(ByVal max As Single, ByVal min As Single, ByVal NDefault As Integer) As Integer
+    Public Shared Function CifrasSign(ByVal max As Single, ByVal min As Single, Optional ByVal NDefault As Integer = 2) As Integer
         If min <> max Then
             If min > 0 Then
                 CifrasSign = CInt(BVMathFunctions.Order(max / (max - min)))

@@ -81,6 +81,7 @@ Public Enum TypeOfError As Integer
     ENoImplemented
     EDividedForZero
     ECantBeNegative
+    Relative
 End Enum
 Public Enum TypeOfSystem As Integer
     ENone
@@ -107,6 +108,8 @@ Public Enum SingType As Integer
     Zero
     AnaliticalPoint = 10
     BranchPoint = 11
+    Pole = Polo
+    Cero = Zero
 End Enum
 #End Region
 
@@ -134,6 +137,10 @@ Public Enum ComplexTarget As Integer
     Imaginary
     [Module]
     Phase
+    ComplexReal = Real
+    ComplexImaginary = Imaginary
+    ComplexModule = [Module]
+    Modul = [Module]
 End Enum
 
 #End Region
@@ -143,9 +150,18 @@ Public Enum VariableMain As Integer
     Real
     Imaginary
     UnKnown
+    Frequency = Real
+    RealConstant = Real
+    x = Real
+    ImaginaryConstant = Imaginary
+    No = UnKnown
+    Null = UnKnown
 End Enum
 Public Enum EAngleType As Integer
     Radians
     Degree
+    Null
+    RadianAngle = Radians
+    DegreeAngle = Degree
 End Enum
 #End Region

@@ -12,5 +12,16 @@ namespace IMidRange
         FullX,
         FullY,
         Previous,
+        ZBack = Previous,
+        Back = Previous,
+        PreviousZoom = Previous,
+        ZFullXY = Full,
+        ToFit = Full,
+        ZoomByXAndY = Full,
+        ToFitHorizontal = FullX,
+        ZoomByX = FullX,
+        ZFullY = FullY,
+        ToFitVertical = FullY,
+        ZoomByY = FullY,
     }
 }

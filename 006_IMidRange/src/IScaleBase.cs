@@ -5,7 +5,7 @@ namespace IMidRange
     /// <summary>
     /// The value range a scale maps from.
     /// </summary>
-    public interface IScaleBase
+    public interface IScaleBasic
     {
         float Max { get; set; }
         float Min { get; set; }

@@ -9,7 +9,11 @@ namespace IMidRange
     {
         None,
         Max,
-        Min
+        Min,
+        eInternalData,
+        All,
+        EMax = Max,
+        EMin = Min
     }
     public enum SubGraphType
     {
@@ -17,6 +21,9 @@ namespace IMidRange
         TModule,
         TAngle,
         TReal,
-        TImag
+        TImag,
+        ComplexExactValue,
+        Module = TModule,
+        YX = TReal
     }
 }

@@ -11,6 +11,24 @@ Public Class MessageEventArgs
         Warning
         [Error]
         Excepcion
+        Information = Info
+        etInformation = Info
+        etWarning = Warning
+        MsgWarning = Warning
+        WarningMessage = Warning
+        emtWarning = Warning
+        EWarning = Warning
+        Inacurate = Warning
+        etError = [Error]
+        EError = [Error]
+        msgError = [Error]
+        tError = [Error]
+        tCritical = [Error]
+        Critical = [Error]
+        Fatal = [Error]
+        Alert_Error = [Error]
+        ErrorMessage = [Error]
+        Err = [Error]
     End Enum
 #End Region
 #Region "Semi Private"

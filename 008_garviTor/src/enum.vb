@@ -21,16 +21,37 @@ Public Enum EDirection
     UpperLeft
     DownRight
     DownLeft
+    Unknown = None
+    Right = Rigth
+    E = Rigth
+    W = Left
+    N = Up
+    S = Down
+    NE = UpperRight
+    UpRight = UpperRight
+    NW = UpperLeft
+    UpLeft = UpperLeft
+    SE = DownRight
+    SW = DownLeft
 End Enum
 
 Public Enum EHAlignment
     Rigth
     Left
     Center
+    Right = Rigth
+    alRight = Rigth
+    alLeft = Left
+    alCenter = Center
 End Enum
 
 Public Enum EVAlignment
     Top
     Botton
     Center
+    Bottom = Botton
+    alBottom = Botton
+    TopCenter = Top
+    alTop = Top
+    alCenter = Center
 End Enum

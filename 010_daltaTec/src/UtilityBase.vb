@@ -5,6 +5,50 @@ Imports Microsoft.VisualBasic
 
 
 ''' <summary>
+''' Base for helpers; all instances share one log file kept next to this assembly.
+''' </summary>
+Public Class UtilityBase
+
+    Protected Shared LogUtil As LogUtility
+    Shared Sub New()
+
+
+        If LogUtil Is Nothing Then
+            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+            Dim lc As String = ass.CodeBase.Substring("file:///".Length)
+            lc = IO.Path.GetDirectoryName(lc)
+            LogUtil = New LogUtility(System.IO.Path.Combine(lc, "UtilitiesLog.txt"))
+        End If
+
+    End Sub
+
+
+    ''' <summary>
+    ''' Instance overloads pass this object, or its ToString text, as the sender.
+    ''' </summary>
+    Public Overridable Sub Log(ByVal Message As String, ByVal ex As Exception)
+        LogUtil.Log(Me.ToString(), Message, ex)
+    End Sub
+
+    Protected Overridable Sub Log(ByVal Messages() As String, ByVal Level As LogUtility.PriorityLevel)
+        LogUtil.Log(Me, Messages, Level)
+    End Sub
+    Protected Overridable Sub Log(ByVal Message As String, ByVal Level As LogUtility.PriorityLevel)
+        LogUtil.Log(Me, Message, Level)
+    End Sub
+    Public Shared Sub Log(ByVal Sender As Object, ByVal Message As String, ByVal ex As Exception)
+        LogUtil.Log(Sender.ToString(), Message, ex)
+    End Sub
+    Public Shared Sub Log(ByVal Sender As Object, ByVal Message As String, ByVal Level As LogUtility.PriorityLevel)
+        LogUtil.Log(Sender.ToString(), Message, Level)
+    End Sub
+    Public Shared Sub Log(ByVal Sender As String, ByVal Message As String, ByVal Level As LogUtility.PriorityLevel)
+        LogUtil.Log(Sender, Message, Level)
+    End Sub
+End Class
+
+
+''' <summary>
 ''' An option page shown in the property grid. The Browsable(False) properties hold the tree
 ''' node text, image keys and delegate, and are kept out of the grid.
 ''' </summary>
@@ -151,6 +195,43 @@ Public Class PrintersNamesToComboUIEditor
             cont += 1
         Next
     End Sub
+End Class
+''' <summary>
+''' Drops down the strings of arr in the property grid and returns the one picked.
+''' </summary>
+Public Class ArrayStringToComboUIEditor
+    Inherits System.Drawing.Design.UITypeEditor
+
+    Protected arr() As String
+    Private WithEvents lst As ListBox
+    Private edSvc As System.Windows.Forms.Design.IWindowsFormsEditorService
+
+    Public Overrides Function GetEditStyle(ByVal context As System.ComponentModel.ITypeDescriptorContext) As System.Drawing.Design.UITypeEditorEditStyle
+        Return System.Drawing.Design.UITypeEditorEditStyle.DropDown
+    End Function
+
+    Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As System.IServiceProvider, ByVal value As Object) As Object
+        edSvc = CType(provider.GetService(GetType(System.Windows.Forms.Design.IWindowsFormsEditorService)), System.Windows.Forms.Design.IWindowsFormsEditorService)
+        If edSvc Is Nothing Then Return value
+        lst = New ListBox
+        lst.Items.AddRange(arr)
+        lst.SelectedItem = value
+        edSvc.DropDownControl(lst)
+        If lst.SelectedItem Is Nothing Then Return value
+        Return lst.SelectedItem
+    End Function
+
+    Private Sub lst_Click(ByVal sender As Object, ByVal e As EventArgs) Handles lst.Click
+        edSvc.CloseDropDown()
+    End Sub
+End Class
+
+''' <summary>
+''' The messages of a report, written by LogUtility as one entry.
+''' </summary>
+<CLSCompliant(True)> _
+Public Class InfoParamReport
+    Inherits List(Of String)
 End Class
 #Region " Clase Log "
 
