@@ -252,6 +252,7 @@ Public Class AdvancedSingleScanner
     Public Enum TypeOfIncrement
         Linear
         Exponential
+        Logarthmic = Exponential
     End Enum
 
 #End Region

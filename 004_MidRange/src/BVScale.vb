@@ -59,7 +59,7 @@ Public Class BVScale
     ''' The imaginary part is compared against a bound only when the real part did not already
     ''' move that bound. Returns True if either bound changed.
     ''' </summary>
-    Public Function StorageMax(ByVal Value As ComplexUndefinied) As Boolean
+    Public Function StorageMax(ByVal Value As ComplexUndefinied) As Boolean Implements IScaleStorage.StorageMax
 
         StorageMax = False
 

@@ -30,7 +30,7 @@ Public MustInherit Class BasicSystemCalc
         End Get
     End Property
 
-    Public Overridable Property [Function]() As ICalcU Implements ICalcSC.Function
+    Public Overridable Property [Function]() As ICalcU
         Get
             Return intFunction
         End Get
@@ -61,7 +61,7 @@ Public MustInherit Class BasicSystemCalc
     Public Overridable Function Calc(ByVal s As CYSANEX.Math.ComplexUndefinied) As CYSANEX.Math.ComplexUndefinied Implements CYSANEX.Math.ICalcU.Calc
         Return intFunction.Calc(s)
     End Function
-    Public Overridable Function Calc(ByVal s As Double) As CYSANEX.Math.ComplexUndefinied Implements CYSANEX.Math.ICalcU.Calc
+    Public Overridable Function Calc(ByVal s As Double) As CYSANEX.Math.ComplexUndefinied Implements CYSANEX.Math.ICalcSC.Calc
         ' A real argument is evaluated as s + 0i.
         Return intFunction.Calc(New CYSANEX.Math.ComplexUndefinied(s, 0.0))
     End Function

@@ -30,6 +30,10 @@ Partial Public Class FFTSystemCalc
 
 #Region "Initialization"
 
+    Sub New(ByVal fn As ICalcU)
+        MyBase.New(fn)
+    End Sub
+
     Protected Overrides Sub Initialize()
         ' Icon(Type, String) looks up FFT.ico as a resource under the namespace of the runtime
         ' type. A derived class in another namespace therefore needs its own embedded copy, or
@@ -47,6 +51,9 @@ Partial Public Class FFTSystemCalc
         Cosine
         Exponential
         NoReOrder
+        Sines = Sine
+        Cosines = Cosine
+        Widall = NoReOrder
     End Enum
 
     Protected intFFTOutputFormat As EFFTOutputFormat
@@ -315,6 +322,33 @@ Partial Public Class FFTSystemCalc
             RaiseDataChanged(Me, New EventArgs)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Fills PC from the transform Ro + j*Io of N = Ro.Length samples in the given format; the
+    ''' abscissa is the harmonic index. One-sided formats double every term but the first.
+    ''' </summary>
+    Public Sub OrderToCustom(ByVal PC() As PointC, ByVal Ro() As Single, ByVal Io() As Single, ByVal Format As EFFTOutputFormat)
+        Dim N As Integer = Ro.Length
+        Dim k, i As Integer
+        Dim m As Double
+
+        For i = 0 To PC.GetUpperBound(0)
+            k = i
+            m = If(i = 0, 1.0, 2.0)
+            If Format = EFFTOutputFormat.Module Then
+                PC(i) = New PointC(m * Math.Sqrt(CDbl(Ro(k)) * Ro(k) + CDbl(Io(k)) * Io(k)) / N, 0, k)
+            ElseIf Format = EFFTOutputFormat.Sine Then
+                PC(i) = New PointC(0, m * Io(k) / N, k)
+            ElseIf Format = EFFTOutputFormat.Cosine Then
+                PC(i) = New PointC(m * Ro(k) / N, 0, k)
+            ElseIf Format = EFFTOutputFormat.Exponential Then
+                k = i - (N \ 2 - 1)
+                PC(i) = New PointC(Ro((k + N) Mod N) / N, Io((k + N) Mod N) / N, k)
+            Else
+                PC(i) = New PointC(Ro(k), Io(k), k)
+            End If
+        Next i
     End Sub
 
     'see Numerical Recipes in C, Second Edition, Danielson-Lanczos section pg. 504

@@ -3,7 +3,7 @@
 ''' and Assign store values directly.
 ''' </summary>
 Public MustInherit Class ScaleBase
-    Implements IMidRange.IScaleBasic
+    Implements IMidRange.IScaleBasic, IMidRange.IScaleEvent
 
 
 #Region "Module VARIABLES"

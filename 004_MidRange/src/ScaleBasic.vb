@@ -33,6 +33,15 @@ Public Class ScaleBasic
         ERangeReady = 2
         EReady = 3
         EError = 4
+        IsDynamic = EInitializing
+        DynamicNotCalculated = EScreenReady
+        IsStatic = ERangeReady
+        StaticToCalculate = EReady
+        DisplayReady = EReady
+        Auto = ERangeReady
+        Show = ERangeReady
+        ManualPlus = EReady
+        ShowYZero = EReady
     End Enum
 #End Region
 
@@ -65,7 +74,7 @@ Public Class ScaleBasic
 
 #Region "Module  properties"
 
-    Public Property AllowScreenInversion() As Boolean Implements IMidRange.IScale.AllowScreenInversion
+    Public Property AllowScreenInversion() As Boolean
         Get
             Return intAllowScreenInversion
         End Get
@@ -78,7 +87,7 @@ Public Class ScaleBasic
     ''' Setting this changes only the screen limits. Unlike ResetScreen, it neither advances the
     ''' state nor clears blnIsCalculated.
     ''' </summary>
-    Public Overridable Property OutputRange() As CYSANEX.Math.RangeF Implements IMidRange.IScale.OutputRange
+    Public Overridable Property OutputRange() As CYSANEX.Math.RangeF
         Get
             Return New CYSANEX.Math.RangeF(intScreenMax, intScreenMin)
         End Get
@@ -100,13 +109,13 @@ Public Class ScaleBasic
         End Get
     End Property
 
-    Public ReadOnly Property ScreenDY() As Single
+    Public ReadOnly Property ScreenDY() As Single Implements IMidRange.IScale.ScreenDY
         Get
             Return intScreenMax - intScreenMin
         End Get
     End Property
 
-    Public ReadOnly Property ScreenOffset() As Single
+    Public ReadOnly Property ScreenOffset() As Single Implements IMidRange.IScale.ScreenOffset
         Get
             Return 0.5F * (intScreenMax + intScreenMin)
         End Get
@@ -158,7 +167,7 @@ Public Class ScaleBasic
         End Set
     End Property
 
-    Public Overridable ReadOnly Property OriginOrdinate() As Single
+    Public Overridable ReadOnly Property OriginOrdinate() As Single Implements IMidRange.IScale.OriginOrdinate
         Get
             ' Slope and origin are computed lazily on the first read after any change clears
             ' blnIsCalculated.
@@ -191,7 +200,7 @@ Public Class ScaleBasic
         End Get
     End Property
 
-    Public Overridable ReadOnly Property ScaledOffset() As Single Implements IMidRange.IScale.ScaledOffset
+    Public Overridable ReadOnly Property ScaledOffset() As Single
         Get
             ' Midpoint times slope, without the origin term.
             POffset = 0.5 * (Max + Min) * Scale
@@ -240,7 +249,7 @@ Public Class ScaleBasic
     ''' <summary>
     ''' Sets the screen first, then the range. The state ends as EReady whatever it was.
     ''' </summary>
-    Public Overridable Overloads Sub Reset(ByVal A As Single, ByVal B As Single, ByVal ScrMax As Single, ByVal ScrMin As Single)
+    Public Overridable Overloads Sub Reset(ByVal A As Single, ByVal B As Single, ByVal ScrMax As Single, ByVal ScrMin As Single) Implements IMidRange.IScale.Reset
         ResetScreen(ScrMax, ScrMin)
         Assign(A, B)
         intSecondMaxValue = Max
@@ -249,7 +258,7 @@ Public Class ScaleBasic
         intEngineState = LocalEngineState.EReady
     End Sub
 
-    Public Overridable Overloads Sub ResetScreen(ByVal ScrMax As Integer, ByVal ScrMin As Integer)
+    Public Overridable Overloads Sub ResetScreen(ByVal ScrMax As Integer, ByVal ScrMin As Integer) Implements IMidRange.IScale.ResetScreen
         ' ScrMin above ScrMax is accepted only when AllowScreenInversion is set. The Single
         ' overload below applies the same rules.
         If Not intAllowScreenInversion AndAlso ScrMin > ScrMax Then
@@ -303,7 +312,7 @@ Public Class ScaleBasic
         blnIsCalculated = True
     End Sub
 
-    Public Overridable Function Calc(ByVal Value As Single) As Single
+    Public Overridable Function Calc(ByVal Value As Single) As Single Implements IMidRange.IScale.Calc
         If Not blnIsCalculated Then
             CalcInternalValues()
         End If
@@ -328,7 +337,7 @@ Public Class ScaleBasic
         End Try
     End Function
 
-    Public Overridable Function CalcInv(ByVal Value As Single) As Single
+    Public Overridable Function CalcInv(ByVal Value As Single) As Single Implements IMidRange.IScale.CalcInv
         If Not blnIsCalculated Then
             CalcInternalValues()
         End If

@@ -11,6 +11,10 @@ Public Class ScanResponseModifier
     Protected intScale As ScaleTranslator
     Protected intEnable As Boolean
 
+    Public Enum Alinearities
+        Logarithmic = 2
+    End Enum
+
     Sub New(ByVal T As Parameter)
         intParam = T
         intScale = New ScaleTranslator()

@@ -130,6 +130,10 @@ Partial Public Class ParallelSystemCalc
         intdata = c
     End Sub
 
+    Protected Overridable Overloads Sub InputParallel(ByVal s() As Single)
+        intdata = s
+    End Sub
+
     Protected Overridable Overloads Sub InputParallel(ByVal p() As System.Drawing.PointF)
         intdata = p
     End Sub

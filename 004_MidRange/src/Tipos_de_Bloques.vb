@@ -5,6 +5,9 @@ Public Enum GraphColorMode
     CScreen
     CPrinter
     CUser
+    PastelColor = CScreen
+    MonochromeClear = CPrinter
+    MonochromeDark = CUser
 End Enum
 
 Public Enum BV2DColors
@@ -28,6 +31,29 @@ Public Enum BV2DColors
     CSubAxisValue = 17
     CFrame = 18
     CFrameBorder = 19
+    Color1 = CFunc0
+    Color2 = CFunc1
+    Color3 = CFunc2
+    Color4 = CFunc3
+    Color5 = CFunc4
+    Color6 = CFunc5
+    Color7 = CFunc6
+    Color8 = CFunc7
+    Color9 = CFunc8
+    Color10 = CFunc9
+    Color11 = CStats
+    Color12 = CFunctionName
+    Red = CFunc0
+    Blue = CFunc2
+    BackColor = CImageBack
+    IntegralColor = CFrame
+    gridColor = CFrameBorder
+    Text = CAxis
+    AxisColor = CAxis
+    splitTextColor = CSubAxis
+    SubAxisColor = CSubAxis
+    NormalColor = CMainAxisLabels
+    LabelColor = CMainAxisLabels
 End Enum
 
 ''' <summary>
@@ -53,12 +79,21 @@ Public Enum EEngineState
     EExternalSetedToIdle = 4
     EBusy = 5
     EDisposing = 6
+    Running = EReady
+    Idle = EReady
+    RedrawingValues = EBusy
+    Drawing = EBusy
+    [Error] = EError
+    Engine_Visor_Coordinates = EInicializing
+    NoAttributes = EWaitingForData
+    Refreshing = EExternalSetedToIdle
 End Enum
 
 Public Enum BVSisColorType
     S2D
     S3D
     SSistem
+    _2DColors = S2D
 End Enum
 
 Public Enum BVSisColors
@@ -124,4 +159,5 @@ Public Enum ScannerState
     ''' BPaused is held only while OnTick is taking a step.
     ''' </summary>
     BPaused
+    Scanning = BRunning
 End Enum
