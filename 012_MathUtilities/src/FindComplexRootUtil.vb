@@ -25,10 +25,10 @@ Public Class FindComplexRootUtil
     Private Const Ntry As Integer = 50
 
     Private ErrorType As TypeOfError
-    Private NroIterations As Integer
+    Private NroIterations As Integer = Ntry
     Private intIterations As Integer
 
-    Private intAccuracy As Single
+    Private intAccuracy As Single = 0.005
     Private intDefaultArea As Areaf
     Private intRootValue As ComplexUndefinied
     Private intRootFound As Boolean
@@ -69,7 +69,7 @@ Public Class FindComplexRootUtil
 
         ' The corners (XMin, YMin) and (XMax, YMax) are the endpoints. Angles on the same side
         ' of zero mean no sign change between them.
-        piv = ((fl.Angle > 0.0) AndAlso (fh.Angle > 0.0)) Or ((fl.Angle < 0.0) AndAlso (fh.Angle < 0.0))
+        piv = ((SignedAngle(fl) > 0.0) AndAlso (SignedAngle(fh) > 0.0)) Or ((SignedAngle(fl) < 0.0) AndAlso (SignedAngle(fh) < 0.0))
 
         If piv Then
             MessageManager.Send(Me, New MessageEventArgs("Jumped out of brackets in rtnewt", MessageEventArgs.EMessageType.Warning))
@@ -81,7 +81,7 @@ Public Class FindComplexRootUtil
 
         ' xl always holds the endpoint with negative angle, so the bracket updates below keep
         ' the sign change inside it.
-        If (fl.Angle < 0.0) Then
+        If (SignedAngle(fl) < 0.0) Then
             xl = frl
             xh = fnh
         Else
@@ -103,7 +103,7 @@ Public Class FindComplexRootUtil
             'DO ROOT FINDING
             'Keep the root bracketed by bisection if the bisection step
             'evalutes function so its faster
-            piv = (((Me.intRootValue - xh) * dfrtn - f) * ((Me.intRootValue - xl) * dfrtn - f)).Angle > 0.0
+            piv = SignedAngle(((Me.intRootValue - xh) * dfrtn - f) * ((Me.intRootValue - xl) * dfrtn - f)) > 0.0
             ' Also bisect when the Newton step would exceed half the previous step, since |2f|
             ' > |dxold * df| means |f / df| > |dxold| / 2.
             piv = piv Or ((2.0 * f).Module > (dxold * dfrtn).Module)
@@ -157,7 +157,7 @@ Public Class FindComplexRootUtil
             f = Calc(intRootValue)
 
             ' Maintain the bracket
-            If (f.Angle < 0.0) Then xl = Me.intRootValue Else xh = Me.intRootValue
+            If (SignedAngle(f) < 0.0) Then xl = Me.intRootValue Else xh = Me.intRootValue
 
         Next intIterations
 
@@ -189,9 +189,9 @@ Public Class FindComplexRootUtil
 
         For j = 1 To Ntry
             Vct = V1 * V2
-            If Vct.Angle < 0.0 Then
-                ARanges.Add(New Areaf(CType(X1.Real, Single), CType(X1.Imaginary, Single), _
-                            CType(X2.Real, Single), CType(X2.Imaginary, Single)))
+            If SignedAngle(Vct) < 0.0 Then
+                ARanges.Add(New Areaf(New RangeF(CType(X1.Real, Single), CType(X2.Real, Single)), _
+                            New RangeF(CType(X1.Imaginary, Single), CType(X2.Imaginary, Single))))
                 Return True
             End If
 
@@ -206,6 +206,13 @@ Public Class FindComplexRootUtil
             End If
         Next
         Return False
+    End Function
+
+    ''' <summary>
+    ''' Angle on -π…π (the Angle property gives 0…2π), so the sign tests can read below zero.
+    ''' </summary>
+    Private Shared Function SignedAngle(ByVal Z As ComplexUndefinied) As Double
+        Return BVMathFunctions.Angle(Z.Real, Z.Imaginary, False)
     End Function
 #End Region
 End Class

@@ -1319,8 +1319,7 @@ Partial Public Class FindRootUtil
             ' the one starting there.
             If f1 * F2 <= 0 Then
                 ReDim Preserve ARanges(Nb)
-                ARanges(Nb).Min = Xi - Dx
-                ARanges(Nb).Max = Xi
+                ARanges(Nb) = New RangeF(Xi - Dx, Xi)
                 Nb = Nb + 1
                 ' MaxIterations caps the number of intervals recorded, not the number of
                 ' samples; once Nb reaches it the scan stops early.
@@ -1342,6 +1341,36 @@ Partial Public Class FindRootUtil
 
     Public Function BrackedOut(ByVal R As RangeF, ByVal Calc As OperSingleDelegate) As Boolean
         Return BrackedOut(R.Min, R.Max, Calc)
+    End Function
+
+    ''' <summary>
+    ''' Widens X1..X2 up to Ntry times until the values change sign; the bracket found becomes
+    ''' Range.
+    ''' </summary>
+    Public Function BrackedOut(ByVal X1 As Single, ByVal X2 As Single, ByVal Calc As OperSingleDelegate) As Boolean
+        Dim f1, F2 As Single
+        Dim j As Integer
+        If X1 = X2 Then
+            MessageManager.Send(Me, New MessageEventArgs("Bad Initial Range, Correct and try Again", MessageEventArgs.EMessageType.etError))
+            Return False
+        End If
+        f1 = Calc.Invoke(X1)
+        F2 = Calc.Invoke(X2)
+        For j = 1 To Ntry
+            If f1 * F2 < 0 Then
+                Range = New RangeF(X1, X2)
+                Return True
+            End If
+            ' Only the end with the smaller value moves, by Factor times the span.
+            If Abs(f1) < Abs(F2) Then
+                X1 += Factor * (X1 - X2)
+                f1 = Calc.Invoke(X1)
+            Else
+                X2 += Factor * (X2 - X1)
+                F2 = Calc.Invoke(X2)
+            End If
+        Next
+        Return False
     End Function
 
 

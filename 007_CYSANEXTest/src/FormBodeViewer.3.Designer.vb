@@ -1,4 +1,0 @@
-Partial Class FormBodeViewer
-    Inherits System.Windows.Forms.Form
-
-End Class
