@@ -19,6 +19,11 @@ Imports System.ComponentModel
     Public Event ButtonDropDown(ByVal sender As Object, ByVal e As BVToolBarButtonClickEventArgs)
 
 
+    Private Sub BVToolBar_Load(ByVal sender As Object, ByVal e As EventArgs)
+        OnResize(e)
+        UpdateBands()
+    End Sub
+
     ''' <summary>
     ''' This runs from the constructor after InitializeComponent, so overrides run before the
     ''' derived constructor body.

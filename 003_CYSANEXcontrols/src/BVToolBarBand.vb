@@ -31,6 +31,7 @@ Partial Public Class BVToolBarBand
 	Protected DropDownForm As PopUpForm
 	Private tltipTxt As ToolTipText
 	Private WithEvents tmr As Timer
+	Protected AList As BVToolBarButtonCollection
 
 	Public Event Change(ByVal sender As Object, ByVal e As EventArgs)
 	Public Event ButtonClick(ByVal sender As Object, ByVal e As BVToolBarButtonClickEventArgs)
@@ -45,6 +46,19 @@ Partial Public Class BVToolBarBand
 		MyBase.New()
 		Me.Name = Name
 		Initialize()
+	End Sub
+
+	Private Sub Initialize()
+		AList = New BVToolBarButtonCollection(intParent)
+		AddHandler AList.Change, AddressOf OnCollectionChange
+		tltipTxt = New ToolTipText()
+		tmr = New Timer
+		tmr.Interval = 500
+		MouseOver = -1
+		intTrackLenght = 10
+		intSeparatorDefaultLenght = 8
+		intDropDownDefaultLenght = 10
+		UpdateButtons()
 	End Sub
 
 	Public Property ImageList() As ImageList

@@ -123,6 +123,11 @@ End Class
         Me.Initialize()
     End Sub
 
+    Private Sub Initialize()
+        intEnabled = True
+        intVisible = True
+    End Sub
+
 #Region " Public Properties "
 
     ''

@@ -31,6 +31,14 @@ Partial Public Class BVToolBarButton
 		Initialize()
 	End Sub
 
+	Private Sub Initialize()
+		intId = New Identificable(Me.GetType().ToString())
+		intIdint = Identificable.Count(Me.GetType().ToString())
+		intImageIndex = -1
+		intPushedImageIndex = -1
+		intStyle = ToolBarButtonStyle.PushButton
+	End Sub
+
 	Public Property DropDownMenu() As Menu
 		Get
 			Return intDropDownMenu

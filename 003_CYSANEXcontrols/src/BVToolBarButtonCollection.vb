@@ -1,6 +1,7 @@
 <CLSCompliant(True)> Partial Public Class BVToolBarButtonCollection
     Inherits BVToolBarCollectionBase
 
+    Protected intDelHtbl As garviTor.DelegateHashTable
 
     ''' <summary>
     ''' The delegate table is separate from the button list. A button added without a delegate is in

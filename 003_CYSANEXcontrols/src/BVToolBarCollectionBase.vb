@@ -4,6 +4,9 @@ Imports System.Collections
 <CLSCompliant(True)> Partial Public Class BVToolBarCollectionBase
     Implements ICollection, IEnumerable, IList
 
+    Protected tlbar As BVToolBar
+    Protected Alist As System.Collections.ArrayList
+    Private TEnum As BVToolBarEnumerator
 
     ''' <summary>
     ''' Raised after list changes, and forwarded from buttons' VisibilityChange with the button as

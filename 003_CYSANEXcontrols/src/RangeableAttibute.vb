@@ -18,6 +18,9 @@ Public Class RangeableAttibute : Inherits Attribute
   Public Sub New(ByVal Range As RangeF)
     intRange = Range
   End Sub
+  Public Sub New(ByVal Min As Single, ByVal Max As Single)
+    intRange = New RangeF(Min, Max)
+  End Sub
   Public Property Range() As RangeF
     Get
       Range = intRange
