@@ -96,9 +96,9 @@ Public Class GridBase
     ''' <returns>Valor ajustado a la rejilla</returns>
     Public Function ConvertX(ByVal x As Single) As Single
 
-        ' CInt rounds Log10 to the nearest whole number, so a spacing of 0.01 gives -2 and a
-        ' spacing of 0.5 gives 0.
-        Return CSng(RoundNumber(x, CInt(System.Math.Log10(dx))))
+        ' CInt rounds Log10 to the nearest whole number, so a spacing of 0.01 keeps 2 decimals and
+        ' a spacing of 0.5 keeps none.
+        Return CSng(Decimales(x, -CInt(System.Math.Log10(dx))))
     End Function
 
 
@@ -109,7 +109,7 @@ Public Class GridBase
     ''' <returns>Valor ajustado a la rejilla</returns>
     Public Function ConvertY(ByVal y As Single) As Single
 
-        Return CSng(RoundNumber(y, CInt(System.Math.Log10(dy))))
+        Return CSng(Decimales(y, -CInt(System.Math.Log10(dy))))
 
     End Function
 

@@ -29,6 +29,8 @@ Public NotInheritable Class BVStrMath
                 DecodeMultiplos = CSng(Valor)
                 Exit Function
             End If
+            ' Val reads text without a digit as 0, which is no number: fail as below.
+            If Not Valor Like "*#*" Then Throw New FormatException(Valor)
             ' Val stops at the first character it cannot read, so a length match means the trimmed
             ' text was a plain number.
             TStr = Val(Valor.Trim)
@@ -36,7 +38,7 @@ Public NotInheritable Class BVStrMath
                 DecodeMultiplos = CSng(TStr)
                 Exit Function
             End If
-            If Valor Like "-*" Then
+            If Valor Like "-*" And Not Valor Like "*,*" Then
                 TStr = Right(Valor, Len(Valor) - 1)
             End If
             ' One leftover character is treated as the prefix letter.

@@ -5,4 +5,6 @@
 Public Enum ConstantSign
     Plus
     Minus
+    Real = Plus
+    Imaginary = Minus
 End Enum

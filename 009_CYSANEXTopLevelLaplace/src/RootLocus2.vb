@@ -5,6 +5,13 @@ Imports garviTor, CYSANEX.TopLevel.Parsing, CYSANEX.Math
 Partial Public Class RootLocus2
     Inherits CYSANEX.TopLevel.Laplace.RootLocusBase
 
+    ' Set by Initialize, which runs from the base constructor, so no initialisers here.
+    Protected intNumberOfPoints As Single
+    Protected intLRVectorPlus As List(Of ComplexUndefinied)
+    Protected intLRVectorMinus As List(Of ComplexUndefinied)
+    Protected PlanoComplejo As ComplexPolar(,)
+    Protected blnStop As Boolean
+
     Public Sub New()
         MyBase.New()
 
@@ -51,6 +58,9 @@ Partial Public Class RootLocus2
     Public Overrides Sub CalcRootLocus()
         ' The work runs once. intWasCalculated is set only after Af is computed.
         If intWasCalculated Then Return
+        intBranchs.Clear()
+        intLRVectorPlus.Clear()
+        intLRVectorMinus.Clear()
 
         Dim C As ComplexUndefinied
 
@@ -292,7 +302,7 @@ Partial Public Class RootLocus2
     ''' returns True once a point lies on or outside the square of side DXmax, and False if the
     ''' list runs out.
     ''' </summary>
-    Public Function FindNextRoot(ByVal center As ComplexUndefinied, ByVal DXmax As Single, ByVal KPlus As ConstantSign, ByVal brn As Branch) As Boolean
+    Public Overloads Function FindNextRoot(ByVal center As ComplexUndefinied, ByVal DXmax As Single, ByVal KPlus As ConstantSign, ByVal brn As Branch) As Boolean
         Dim C As ComplexUndefinied
         Dim CX As Single, CY As Single
         Dim LRV As List(Of ComplexUndefinied)
@@ -331,7 +341,7 @@ Partial Public Class RootLocus2
                 End If
 
             Next
-            If KPlus Then
+            If KPlus = ConstantSign.Plus Then
                 brn.Add(SigMinM, SingularityType.KPlus)
             Else
                 brn.Add(SigMinM, SingularityType.KMinus)

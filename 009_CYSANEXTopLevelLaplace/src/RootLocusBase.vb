@@ -42,6 +42,15 @@ Public MustInherit Class RootLocusBase
 
     Public Event DataChanged As garviTor.IDataChangeEvent.DataChangedEventHandler
 
+    Public Sub New()
+        MyBase.New()
+        Initialize()
+    End Sub
+
+    Public Sub New(ByVal A As LaplaceFunction, ByVal Beta As LaplaceFunction)
+        Me.New(A, Beta, New Areaf)
+    End Sub
+
     ''' <summary>
     ''' Unlike the property setters, this subscribes without a null check, so A and Beta must not be
     ''' Nothing.
@@ -242,7 +251,7 @@ Public MustInherit Class RootLocusBase
     End Property
 
 
-    Public Property Name() As String Implements garviTor.IDescribible.Name, MidRange.IOutput.Name
+    Public Property Name() As String Implements garviTor.IDescribible.Name
         Get
             Return intDesc.Name
         End Get
@@ -251,7 +260,7 @@ Public MustInherit Class RootLocusBase
         End Set
     End Property
 
-    Public Property BriefDescription() As String Implements garviTor.IDescribible.BriefDescription, MidRange.IOutput.BriefDescription
+    Public Property BriefDescription() As String Implements garviTor.IDescribible.BriefDescription
         Get
             Return intDesc.BriefDescription
         End Get
@@ -260,7 +269,7 @@ Public MustInherit Class RootLocusBase
         End Set
     End Property
 
-    Public Property Description() As String Implements MidRange.IOutput.Description, garviTor.IDescribible.Description
+    Public Property Description() As String Implements garviTor.IDescribible.Description
         Get
             Return intDesc.Description
         End Get

@@ -7,4 +7,7 @@ Public Enum SingularityType
     KMinus
     [Shared]
     Both
+    PartOfTheReal = KPlus
+    CompletePartOfTheImaginary = KMinus
+    Composite = Both
 End Enum

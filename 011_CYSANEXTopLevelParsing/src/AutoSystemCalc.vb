@@ -72,6 +72,18 @@ Public Class AutoSystemCalc
 		s = CType(Me.intBr, LinearSingleScanner).OldValues
 	End Sub
 	''' <summary>
+	''' Calculates the function at every scan value and stores the points; In raises DataChanged.
+	''' Without the shared values this calculator's own scan is run first.
+	''' </summary>
+	Public Sub Storage()
+		If Not intUseShare OrElse s Is Nothing Then Reset()
+		Dim pts(s.GetUpperBound(0)) As PointC
+		For i As Integer = 0 To s.GetUpperBound(0)
+			pts(i) = New PointC(Calc(s(i)), s(i))
+		Next
+		Me.In(pts)
+	End Sub
+	''' <summary>
 	''' The parameter s hides the shared field s. With Frequency, s = 2 is evaluated at (0, 2),
 	''' otherwise at (2, 0).
 	''' </summary>

@@ -19,6 +19,7 @@ Public Class BuitlInFunctionContainer
 		Unary
 		Binary
 		BinaryDependent
+		[Operator] = Binary
 	End Enum
 	''' <summary>
 	''' An OperDelegateU makes a Binary operator and an OperDelegateUU a Unary one.

@@ -31,5 +31,7 @@ Public Class CollectionChangedEventArgs
 		Added
 		Removed
 		Changed
+		Add = Added
+		Remove = Removed
 	End Enum
 End Class

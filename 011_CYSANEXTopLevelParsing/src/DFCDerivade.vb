@@ -13,7 +13,7 @@
     Public Shared Function Derivade(ByVal z1 As Math.ComplexUndefinied, ByVal CalcObj As Math.ICalcU) As Math.ComplexUndefinied
         ' Wraps CalcObj.Calc as a delegate that ComplexDerivade can evaluate.
         Dim del As New Math.OperDelegateUU(AddressOf CalcObj.Calc)
-        Math.BVMathFunctions.ComplexDerivade(z1, del)
+        Return Math.BVMathFunctions.ComplexDerivade(z1, del)
     End Function
 
     Public Overrides ReadOnly Property Value() As Math.ComplexUndefinied

@@ -103,7 +103,7 @@ Public Class [Function]
         ' the cache.
         intChanged = Wchanged.None
         cLastZ = z
-        cLastR = CType(intHTblRanges(K), FunctionItem)(z)
+        cLastR = CType(intHTblRanges(K), FunctionItem).Value(z)
         Return cLastR
     End Function
 
@@ -122,7 +122,7 @@ Public Class [Function]
         End If
         intChanged = Wchanged.None
 
-        Return CType(intHTblRanges(K), FunctionItem)(Parser.Value)
+        Return CType(intHTblRanges(K), FunctionItem).Value(Parser.Value)
     End Function
 
     ''' <summary>
@@ -191,7 +191,7 @@ Public Class FunctionHeader
     ''' Constructed from +infinity and -infinity so that by default the piece covers the whole
     ''' domain.
     ''' </summary>
-    Protected intRange As CYSANEX.Math.IComplexRegion = New CYSANEX.Math.RealRegion(Single.PositiveInfinity, Single.NegativeInfinity) 'Defoult all the domen
+    Protected intRange As CYSANEX.Math.IComplexRegion = New CYSANEX.Math.RealRegion(New CYSANEX.Math.RangeF(Single.PositiveInfinity, Single.NegativeInfinity)) 'Defoult all the domen
 
     Public Sub New(ByVal ParentFunction As [Function])
         intFnParent = ParentFunction

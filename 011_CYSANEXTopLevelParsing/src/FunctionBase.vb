@@ -10,7 +10,7 @@ Public MustInherit Class FunctionBase
     Inherits Parameter
     Implements Math.IFunction, ICalcSC, garviTor.IIconnable
 
-    MustOverride ReadOnly Property IsConstant() As Boolean Implements Math.ICalcSC.IsConstant
+    MustOverride ReadOnly Property IsConstant() As Boolean
 
 
     Protected Enum Wchanged
@@ -37,7 +37,7 @@ Public MustInherit Class FunctionBase
 #End Region
 
     Public MustOverride Function Calc(ByVal z As ComplexUndefinied) As ComplexUndefinied Implements Math.IFunction.Calc
-    Public MustOverride Function Calc(ByVal s As Double) As ComplexUndefinied Implements Math.IFunction.Calc
+    Public MustOverride Function Calc(ByVal s As Double) As ComplexUndefinied Implements ICalcSC.Calc
 
 #Region "Constructors"
 
@@ -103,10 +103,10 @@ Public MustInherit Class FunctionBase
         End Set
     End Property
 
-    Public Overridable Sub BeginCalcs() Implements Math.ICalcSC.BeginCalcs
+    Public Overridable Sub BeginCalcs()
 
     End Sub
-    Public Overrides Function ToString() As String
+    Public Overrides Function ToString() As String Implements Math.IFunction.ToString
         Return MyBase.ToString
     End Function
 

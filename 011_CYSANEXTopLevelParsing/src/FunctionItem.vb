@@ -284,6 +284,8 @@ Public Class FunctionItem
         ArrayItems.Clear()
         intFuncIndex = 0
         intOperation = TypeOperation.OpPlus
+        ' A dependent function's text is written back whole, so a reparse reads "der(f)" again.
+        If intDepFunc IsNot Nothing Then intExpresion = Expresion
         intDepFunc = Nothing
         funcDelegateU = Nothing
         funcDelegateUU = Nothing

@@ -128,17 +128,19 @@ Public Class FunctionManager
     Public Shared Function Add(ByVal Ecuation As String, ByVal FunctionName As String) As [Function]
 
         ' The new function becomes current before parsing starts.
-        intCurrFn = New Math.Function
+        intCurrFn = New [Function]
 
         If intLastParser.IsParsing Then intLastParser = New Parser
 
-        Dim FuncHead As New FunctionHeader(CType(intCurrFn, Math.Function))
+        Dim FuncHead As New FunctionHeader(CType(intCurrFn, [Function]))
 
-        CType(intCurrFn, Math.Function).Add(FuncHead)
+        CType(intCurrFn, [Function]).Add(FuncHead)
 
         ' The header is attached to the function before its text is set and parsed.
         CType(FuncHead, FunctionItem).Expresion = Ecuation
         intLastParser.Parse(FuncHead)
+        ' A der( or int( inside the expression adds its own function, which became current.
+        intCurrFn = FuncHead.Parent
         intLastParser = FunctionManager.Parser
 
         If Not FunctionName = "" Then

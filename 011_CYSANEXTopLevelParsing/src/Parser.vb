@@ -515,7 +515,7 @@ Partial Public NotInheritable Class Parser
     End Function
 
     Public Shared Function Contains(ByVal FuncName As String) As Boolean
-
+        Return intKnowFuncs.ContainsKey(FuncName)
     End Function
 
     ''' <summary>
@@ -593,7 +593,7 @@ Partial Public NotInheritable Class Parser
             StrTmp = Mid(strEcuation, 2, Len(strEcuation) - 2)
             ' VerifieParentesis returns True on failure, so the inner text is taken only when it
             ' is balanced.
-            If Not VerifieParentesis(StrTmp, True) Then
+            If Not VerifieParentesis(StrTmp, False) Then
                 ExtractParentesis = StrTmp
                 strEcuation = StrTmp
             Else
@@ -713,7 +713,7 @@ Partial Public NotInheritable Class Parser
         ElseIf Que = ")" Then
             Return TypeOperation.OpParentesis
         Else
-            Return Nothing
+            Return TypeOperation.OpNone
         End If
 
     End Function
@@ -745,7 +745,7 @@ Partial Public NotInheritable Class Parser
                 ' A ")" that is not the last character must be followed by a character
                 ' FindOperator recognises, so "(z)(z)" or "(z)2" fails here.
                 Posic = FindOperator(Pos + 1, Ecuation)
-                If Posic = 0 And Pos < Len(StrEval) Then
+                If Posic = TypeOperation.OpNone And Pos < Len(StrEval) Then
                     If SendMessageOnFail Then
                         OpResult = TypeOfParseError.EOperatorNeededAfterParenthesis
                         MessageManager.Send(Me, New MessageEventArgs("Operator Needed After Parenthesis", MessageEventArgs.EMessageType.[Error]))
@@ -1067,6 +1067,73 @@ Partial Public NotInheritable Class Parser
         Next
     End Function
 
+    ''' <summary>
+    ''' Parses one item; the children it queues in ParseCollection are visited by DoParse.
+    ''' </summary>
+    Private Sub ParseItem(ByVal Itm As FunctionItem)
+        If Itm.DependentFunction IsNot Nothing Then Exit Sub
+        Itm.TypeOfVariable = NoSNoVal(Itm)
+        Dim StrTmp As String = Itm.Expresion
+        Select Case Itm.TypeOfVariable
+            Case TypeOfVar.pVariableCplx
+                Itm.SubFunctionPtr = VarMain
+            Case TypeOfVar.pVariableRe, TypeOfVar.pVariableIm
+                Dim pItems As New FunctionItem(CurrentHeader)
+                pItems.SubFunctionPtr = VarMain
+                Itm.Add(pItems)
+                If Itm.TypeOfVariable = TypeOfVar.pVariableRe Then
+                    Itm.funcDelegate = HTblFunct("real(").DelegatePointer
+                Else
+                    Itm.funcDelegate = HTblFunct("imag(").DelegatePointer
+                End If
+            Case TypeOfVar.pComplexConst
+                Itm.SubFunctionPtr = CType(ArrConst(StrTmp), Parameter)
+            Case TypeOfVar.pParameter
+                Itm.SubFunctionPtr = ArrParam(FindParamPosition(StrTmp))
+            Case TypeOfVar.pSubFunction
+                Itm.SubFunctionPtr = intKnowFuncs(StrTmp)
+            Case TypeOfVar.pConstante
+                Itm.Value(Nothing) = New ComplexUndefinied(CDbl(StrTmp), 0)
+            Case TypeOfVar.pBetweenParentesis
+                Itm.Expresion = ExtractParentesis(StrTmp)
+                ParseItem(Itm)
+            Case Else
+                ' A leading sign makes the whole text one signed term, as in "-sin(z)".
+                If Left(StrTmp, 1) = "+" OrElse Left(StrTmp, 1) = "-" Then
+                    GetTerms(Itm)
+                    Exit Sub
+                End If
+                Select Case FindMoreSignificantOperator(StrTmp)
+                    Case "+", "-"
+                        GetTerms(Itm)
+                    Case "*", "/"
+                        GetFactors(Itm)
+                    Case "^"
+                        GetPowers(Itm)
+                    Case "Func"
+                        ExtractFunction(Itm)
+                    Case Else
+                        OpResult = TypeOfParseError.EParser
+                        MessageManager.Send(Me, New MessageEventArgs("Unknown variable " & StrTmp, MessageEventArgs.EMessageType.[Error]))
+                End Select
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Classifies the item's text; the first match wins.
+    ''' </summary>
+    Private Function NoSNoVal(ByVal Itm As FunctionItem) As TypeOfVar
+        Dim StrTmp As String = Itm.Expresion
+        If StrTmp = VarMain.Name Then Return TypeOfVar.pVariableCplx
+        If StrTmp = VarMain.RealVariableName Then Return TypeOfVar.pVariableRe
+        If StrTmp = VarMain.ImaginaryVariableName Then Return TypeOfVar.pVariableIm
+        If ArrConst.ContainsKey(StrTmp) Then Return TypeOfVar.pComplexConst
+        If FindParamPosition(StrTmp) >= 0 Then Return TypeOfVar.pParameter
+        If intKnowFuncs.ContainsKey(StrTmp) Then Return TypeOfVar.pSubFunction
+        If IsNumeric(StrTmp) Then Return TypeOfVar.pConstante
+        If Left(StrTmp, 1) = "(" AndAlso ExtractParentesis(StrTmp) <> StrTmp Then Return TypeOfVar.pBetweenParentesis
+        Return TypeOfVar.pEcuacion
+    End Function
 
 #End Region
 

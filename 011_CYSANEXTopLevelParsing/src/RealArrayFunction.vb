@@ -43,7 +43,8 @@ Public Class RealArrayFunction
             Return intIndependentScale.Range
         End Get
         Set(ByVal Value As CYSANEX.Math.RangeF)
-            intIndependentScale.Range = Value
+            ' The range maps onto the sample indices 0 to Length - 1.
+            intIndependentScale.Reset(Value.Max, Value.Min, values.Length - 1, 0)
         End Set
     End Property
 
@@ -138,10 +139,10 @@ Public Class RealArrayFunction
                     ' * (values(3) + values(2)).
                     Return New Math.ComplexUndefinied(InterPolation(values(iIndex1), values(iIndex2)))
                 Else
-                    If (iIndex1 >= values.Length OrElse iIndex1 < 0) Then
+                    If (iIndex1 >= values.Length OrElse iIndex2 < 0) Then
                         Return Nothing
                     Else
-                        Return New Math.ComplexUndefinied(InterPolation(values(iIndex1), 0.0))
+                        Return New Math.ComplexUndefinied(InterPolation(values(iIndex1), values(iIndex2)))
                     End If
 
                 End If

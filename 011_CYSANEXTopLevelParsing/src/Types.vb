@@ -76,7 +76,7 @@ End Enum  ' Tipo de variables
     OpExp
 
     ''' <summary>
-    ''' Numbering restarts at 10 and runs in order up to OpNone at 33. Inserting a member shifts
+    ''' Numbering restarts at 10 and runs in order up to OpParentesis at 34. Inserting a member shifts
     ''' every value after it.
     ''' </summary>
     OpSin = 10
@@ -105,6 +105,8 @@ End Enum  ' Tipo de variables
     OpArctanh
     OpFunc
     OpNone
+    OpParentesis
+    OpSub = OpMinus
 End Enum
 #End Region
 
