@@ -26,6 +26,14 @@ Partial Public Class DesignerButton
         intUsedIcon = UsedIcon.Custom
         Call Initialize(IconName)
     End Sub
+    ''' <summary>
+    ''' Loads the embedded bitmap IconName and sizes the button to it at 0,0.
+    ''' </summary>
+    Protected Sub Initialize(ByVal IconName As String)
+        intIcon = New Bitmap(Me.GetType, IconName)
+        intRectangle = New Rectangle(0, 0, intIcon.Width, intIcon.Height)
+    End Sub
+
     Public Property Icon() As Image
         Get
             Return intIcon
@@ -52,7 +60,7 @@ Partial Public Class DesignerButton
     ''' <summary>
     ''' Moves the button without changing its size, since only the rectangle's location is replaced.
     ''' </summary>
-    Public Property Location() As Point Implements IGraphicsBase.Location
+    Public Property Location() As Point
         Get
             Return intRectangle.Location
         End Get
@@ -61,7 +69,7 @@ Partial Public Class DesignerButton
         End Set
     End Property
 
-    Public Property Rectangle() As System.Drawing.Rectangle Implements IGraphicsBase.Rectangle
+    Public Property Rectangle() As System.Drawing.Rectangle
         Get
             Return intRectangle
         End Get

@@ -1,7 +1,7 @@
 Imports garviTor.Utiles
 
 Public Class Ellipse
-    Inherits Rectangle
+    Inherits RectangleObject
 
     Sub New(ByVal ScreenRectangle As System.Drawing.Rectangle)
         MyBase.new(ScreenRectangle)

@@ -151,13 +151,13 @@ Public Class FrameAxisXY
             rectTmp = New Rectangle( _
                     intBorders.ScreenRectangle.X, _
                     intBorders.ScreenRectangle.Y, _
-                    CInt(OutputDY + intBorders.XLabelsWidth + intBorders.RightBorder), _
+                    CInt(ScreenDY + intBorders.XLabelsWidth + intBorders.RightBorder), _
                     intBorders.DataRectangle.Height)
         Else
             rectTmp = New Rectangle(intBorders.ScreenRectangle.X, _
                 intBorders.ScreenRectangle.Y, _
                 intBorders.DataRectangle.Width, _
-                CInt(OutputDY + intBorders.YLabelsHeight + intBorders.TopBorder))
+                CInt(ScreenDY + intBorders.YLabelsHeight + intBorders.TopBorder))
         End If
         intBorders.ScreenRectangle = rectTmp
 
@@ -382,7 +382,7 @@ Public Class FrameAxisXY
     ' reDraw the axis manage the variables changing and redefine coefficients
     ' if it is Dynamic
     '******************************************************************
-    Public Overrides Sub Redraw(ByVal sender As Object, ByVal p As System.Windows.Forms.PaintEventArgs)
+    Public Overrides Sub Redraw(ByVal sender As Object, ByVal p As System.Windows.Forms.PaintEventArgs) Implements garviTor.IGraphicsBase.Redraw
         '******************************************************************
         ' Redefine Scaling coefficients if is Dynamic
         '******************************************************************

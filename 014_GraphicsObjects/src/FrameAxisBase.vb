@@ -55,7 +55,7 @@ Public MustInherit Class FrameAxisBase
         intAxisLabel.Font = New Font("Arial", 12, FontStyle.Bold)
         ' The borders start as an OutputDY-sized square at the origin, not displaced. Subclasses
         ' set the real screen rectangle afterwards.
-        intBorders = New FrameBorders(New Rectangle(0, 0, CInt(OutputDY), CInt(OutputDY)))
+        intBorders = New FrameBorders(New Rectangle(0, 0, CInt(ScreenDY), CInt(ScreenDY)))
         intBorders.IsDesplaced = False
 
         BVArrayColor = ArrayColors

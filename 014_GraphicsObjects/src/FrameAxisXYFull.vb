@@ -88,7 +88,7 @@ Public Class FrameAxisXYFull
             If intAxisType <> Value Then
                 ' Log and dB scales need Min > 0. Otherwise the type stays unchanged and only
                 ' a message is sent.
-                If Value = EAxisType.DeciBell Or Value = EAxisType.Log10 Then
+                If Value = EAxisType.DeciBell Or Value = EAxisType.Logarithmic Then
                     If Min <= 0 Then
                         RaiseSendMessage(Me, New garviTor.MessageEventArgs("In Logaritmic Scales Minimum value must be grater than 0", garviTor.MessageEventArgs.EMessageType.Error))
                         Exit Property
@@ -119,7 +119,7 @@ Public Class FrameAxisXYFull
             Else
                 Return CStr(1.0E+30)
             End If
-        ElseIf intAxisType = EAxisType.Log10 Then
+        ElseIf intAxisType = EAxisType.Logarithmic Then
             b = PEscale > 0
             If b Then
                 Return CStr(10 ^ ((Value - POriginOrdinate) / PEscale))
@@ -153,7 +153,7 @@ Public Class FrameAxisXYFull
         If Not blnIsCalculated Then CalcInternalValues()
         If intAxisType = EAxisType.Linear Then
             Return MyBase.CalcInv(Value)
-        ElseIf intAxisType = EAxisType.Log10 Then
+        ElseIf intAxisType = EAxisType.Logarithmic Then
             If PEscale <> 0 Then
                 Return 10 ^ ((Value - POriginOrdinate) / PEscale)
             Else
@@ -177,7 +177,7 @@ Public Class FrameAxisXYFull
                     Return -1.0E+30
                 End If
             End If
-        ElseIf intAxisType = EAxisType.InvTrigonometric Then
+        ElseIf intAxisType = EAxisType.Radians Then
             Return MyBase.CalcInv(Value)
         Else
             Return MyBase.CalcInv(Value)
@@ -195,7 +195,7 @@ Public Class FrameAxisXYFull
         Else
             If intAxisType = EAxisType.Linear Then
                 Return MyBase.Calc(Value)
-            ElseIf intAxisType = EAxisType.Log10 Then
+            ElseIf intAxisType = EAxisType.Logarithmic Then
                 If Value > 0 Then
                     Return PEscale * System.Math.Log10(Value) + POriginOrdinate
                 Else
@@ -207,7 +207,7 @@ Public Class FrameAxisXYFull
                 ' The sign is dropped, so a negative value plots at the same place as its
                 ' magnitude.
                 Return (((BVMathFunctions.DeciBell(Math.Abs(Value))) * PEscale + POriginOrdinate))
-            ElseIf intAxisType = EAxisType.InvTrigonometric Then
+            ElseIf intAxisType = EAxisType.Radians Then
                 If intAngleType = EAngleType.RadianAngle Then
                     Return MyBase.Calc(Value)
                 Else
@@ -256,9 +256,9 @@ Public Class FrameAxisXYFull
     End Sub
 
     Protected Overloads Sub CalcInternalValues(ByVal MinTmp As Single, ByVal MaxTmp As Single)
-        If intAxisType = EAxisType.Bearing Then
+        If intAxisType = EAxisType.Degree Then
             CalcLinearValues(BVMathFunctions.Rad2Degree(MinTmp, True), BVMathFunctions.Rad2Degree(MaxTmp, True))
-        ElseIf intAxisType = EAxisType.Log10 Then
+        ElseIf intAxisType = EAxisType.Logarithmic Then
             CalcLogValues(MinTmp, MaxTmp)
         ElseIf intAxisType = EAxisType.DeciBell Then
             CalcDecibellValues(MinTmp, MaxTmp)
@@ -272,7 +272,7 @@ Public Class FrameAxisXYFull
     Protected Overrides Sub CalcValuesFromExternal(ByVal MinTmp As Single, ByVal MaxTmp As Single)
         If intAxisType = EAxisType.Linear Then
             MyBase.CalcValuesFromExternal(MinTmp, MaxTmp)
-        ElseIf intAxisType = EAxisType.Log10 Then
+        ElseIf intAxisType = EAxisType.Logarithmic Then
             ' Continue
         ElseIf intAxisType = EAxisType.DeciBell Then
             ' Decibel bounds are converted to dB by magnitude before the base class uses them.
@@ -285,11 +285,11 @@ Public Class FrameAxisXYFull
     End Sub
 
     Protected Overrides Sub CalcInternalValues()
-        If intAxisType = EAxisType.Log10 Then
+        If intAxisType = EAxisType.Logarithmic Then
             CalcLogValues(Min, Max)
         ElseIf intAxisType = EAxisType.DeciBell Then
             CalcDecibellValues(Min, Max)
-        ElseIf intAxisType = EAxisType.Bearing Then
+        ElseIf intAxisType = EAxisType.Degree Then
             ' Bearing bounds are converted with Rad2Degree for the linear mapping, and then
             ' CalcValues receives the unconverted bounds.
             CalcLinearValues(BVMathFunctions.Rad2Degree(Min, False), BVMathFunctions.Rad2Degree(Max, False))
@@ -309,7 +309,7 @@ Public Class FrameAxisXYFull
             End If
             If intAxisType = EAxisType.Linear Then
                 DrawLinear(sender, p)
-            ElseIf intAxisType = EAxisType.Log10 Then
+            ElseIf intAxisType = EAxisType.Logarithmic Then
                 DrawLog(sender, p)
             ElseIf intAxisType = EAxisType.DeciBell Then
                 ' The dB mapping is linear in dB, so the linear drawing is reused.
@@ -593,7 +593,7 @@ Public Class FrameAxisXYFull
                 ' yp first holds the label value and is then overwritten by GetLabelsPosition
                 ' with a screen position. The label text must be built before that call.
                 yp = intSubAxisLblIncrement * i + subAxisOffsetValue
-                If intAxisType = EAxisType.Bearing Then
+                If intAxisType = EAxisType.Degree Then
                     label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)
                 Else
                     label = CYSANEX.Math.BVStrMath.DegreeToRadianString((BVMathFunctions.Rad2Degree(yp)))
@@ -602,7 +602,7 @@ Public Class FrameAxisXYFull
                         label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)
                     End If
                 End If
-                If intAxisType = EAxisType.Bearing Then
+                If intAxisType = EAxisType.Degree Then
                     SizeLabel = p.Graphics.MeasureString(label, intFont)
                 Else
                     SizeLabel = p.Graphics.MeasureString(label, selectionFont)
@@ -610,7 +610,7 @@ Public Class FrameAxisXYFull
 
 
                 GetLabelsPosition(L1, xp, yp, SizeLabel)
-                If intAxisType = EAxisType.Bearing Then
+                If intAxisType = EAxisType.Degree Then
                     p.Graphics.DrawString(label, intFont, drawBrush, xp, yp)
                 Else
                     p.Graphics.DrawString(label, selectionFont, drawBrush, xp, yp)
@@ -633,9 +633,9 @@ Public Class FrameAxisXYFull
                 ' drawing position.
                 yp = i * intSubAxisLblIncrement + subAxisOffsetValue
 
-                If intAngleType = EAngleType.DegreeAngle And intAxisType = EAxisType.Bearing Then
+                If intAngleType = EAngleType.DegreeAngle And intAxisType = EAxisType.Degree Then
                     label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)
-                ElseIf intAngleType = EAngleType.RadianAngle And intAxisType = EAxisType.InvTrigonometric Then
+                ElseIf intAngleType = EAngleType.RadianAngle And intAxisType = EAxisType.Radians Then
                     label = CYSANEX.Math.BVStrMath.DegreeToRadianString(CSng(yp))
                     ' Numeric radian text is reformatted with the same J as the other labels.
                     If IsNumeric(label) Then
@@ -643,19 +643,19 @@ Public Class FrameAxisXYFull
                     ElseIf label = "" Then
                         label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)
                     End If
-                ElseIf intAngleType = EAngleType.DegreeAngle And intAxisType = EAxisType.InvTrigonometric Then
+                ElseIf intAngleType = EAngleType.DegreeAngle And intAxisType = EAxisType.Radians Then
                     label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)
                 Else
                     label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)
                 End If
-                If intAxisType = EAxisType.Bearing Then
+                If intAxisType = EAxisType.Degree Then
                     SizeLabel = p.Graphics.MeasureString(label, intFont)
                 Else
                     SizeLabel = p.Graphics.MeasureString(label, selectionFont)
                 End If
 
                 GetLabelsPosition(L1, xp, yp, SizeLabel)
-                If intAxisType = EAxisType.Bearing Then
+                If intAxisType = EAxisType.Degree Then
                     p.Graphics.DrawString(label, intFont, drawBrush, xp, yp)
                 Else
                     p.Graphics.DrawString(label, selectionFont, drawBrush, xp, yp)
@@ -680,7 +680,7 @@ Public Class FrameAxisXYFull
     ''' 90, 180, 360). Other types keep the base spacing.
     ''' </summary>
     Protected Overrides Function GetSubDY(ByVal mintmp As Single, ByVal maxtmp As Single) As Single
-        If Not intAxisType = EAxisType.Bearing And Not intAxisType = EAxisType.InvTrigonometric Then
+        If Not intAxisType = EAxisType.Degree And Not intAxisType = EAxisType.Radians Then
             Return MyBase.GetSubDY(mintmp, maxtmp)
         End If
 
@@ -717,7 +717,7 @@ Public Class FrameAxisXYFull
     Public Overrides Function UCalcS(ByVal s As Double) As Double
         If intAxisType = EAxisType.DeciBell Then
             Return BVMathFunctions.DeciBell(s)
-        ElseIf intAxisType = EAxisType.Log10 Then
+        ElseIf intAxisType = EAxisType.Logarithmic Then
             Return System.Math.Log10(s)
         Else
             Return s
@@ -727,7 +727,7 @@ Public Class FrameAxisXYFull
     Public Overrides Function UInvCalcS(ByVal s As Double) As Double
         If intAxisType = EAxisType.DeciBell Then
             Return BVMathFunctions.InvDeciBell(s)
-        ElseIf intAxisType = EAxisType.Log10 Then
+        ElseIf intAxisType = EAxisType.Logarithmic Then
             Return BVMathFunctions.Exp10(s)
         Else
             Return s

@@ -45,10 +45,14 @@ Public Class VisorXYAdvanced
 
     Public Sub New()
         MyBase.New()
+        intXAxisProperties = New FrameAxisProperties(intFrameCalcX, Me, "X Axis")
+        intYAxisProperties = New FrameAxisProperties(intFrameCalcY, Me, "Y Axis")
     End Sub
 
     Public Sub New(ByVal ControlRender As Control)
         MyBase.New(ControlRender)
+        intXAxisProperties = New FrameAxisProperties(intFrameCalcX, Me, "X Axis")
+        intYAxisProperties = New FrameAxisProperties(intFrameCalcY, Me, "Y Axis")
     End Sub
 
 #End Region
@@ -162,7 +166,7 @@ Public Class VisorXYAdvanced
                 ' reset below.
                 If YR.Max > 0 And YR.Min > 0 Then
                 Else
-                    intYAxisProperties.AxisType = EAxisType.LinearFit
+                    intYAxisProperties.AxisType = EAxisType.Linear
                 End If
 
             End If
@@ -183,7 +187,7 @@ Public Class VisorXYAdvanced
 
             ' For an angular axis in radians, the fitted range is turned into degrees before
             ' the reset. For example, a range of 0 to π becomes 0 to 180.
-            If intFrameCalcY.AxisType = EAxisType.AngularInRadians AndAlso intFrameCalcY.AngleType = EAngleType.Radians Then
+            If intFrameCalcY.AxisType = EAxisType.Radians AndAlso intFrameCalcY.AngleType = EAngleType.Radians Then
                 YMaxTmp = Rad2Degree(YMaxTmp, True)
                 YMinTmp = Rad2Degree(YMinTmp, True)
             End If
@@ -193,7 +197,7 @@ Public Class VisorXYAdvanced
             If XIsLogaritmic Then
                 If XR.Max > 0 And XR.Min > 0 Then
                 Else
-                    intXAxisProperties.AxisType = EAxisType.LinearFit
+                    intXAxisProperties.AxisType = EAxisType.Linear
                 End If
 
             End If
@@ -410,7 +414,7 @@ Public Class VisorXYAdvanced
     Public Overrides ReadOnly Property YIsLogaritmic() As Boolean
         Get
             ' Both base-10 and natural logarithmic axes count as logarithmic.
-            If Me.intFrameCalcY.AxisType = EAxisType.LogBase10 Or Me.intFrameCalcY.AxisType = EAxisType.LogNeperiana Then Return True
+            If Me.intFrameCalcY.AxisType = EAxisType.Logarithmic Then Return True
             Return False
         End Get
     End Property
@@ -418,7 +422,7 @@ Public Class VisorXYAdvanced
     <Browsable(False)> _
     Public Overrides ReadOnly Property XIsLogaritmic() As Boolean
         Get
-            If Me.intFrameCalcX.AxisType = EAxisType.LogBase10 Or Me.intFrameCalcX.AxisType = EAxisType.LogNeperiana Then Return True
+            If Me.intFrameCalcX.AxisType = EAxisType.Logarithmic Then Return True
             Return False
         End Get
     End Property
@@ -756,6 +760,9 @@ Public Enum AutoScaleTypes
     ''' Both equals X + Y numerically, although this enum is not marked Flags.
     ''' </summary>
     Both = 3
+    ZoomY = 4
+    CenterScaleX = 8
+    StorageExpand = 16
 End Enum
 
 '''<comment>
@@ -786,6 +793,14 @@ Public Enum EGraphShowOne
     Imaginary
     [Module]
     Angle
+    UseCurrent = 4
+    Fase = Angle
+    Phase = Angle
+    Modul = [Module]
+    ReIm = [Module]
+    OnlyY = Real
+    OnlyYI = Imaginary
+    Both = Real
 End Enum
 
 '''<comment>
@@ -805,6 +820,8 @@ End Enum
 Public Enum EButtonStyle
     Push
     Toggle
+    ButtonToggle = Toggle
+    Reverse = Toggle
 End Enum
 '''<comment>
 ''' This Enumeration defines the different types of Errors that can be found
@@ -846,13 +863,14 @@ Public Interface IDeleteableEvents
     Event OnDeleteObject(ByVal sender As Object, ByVal e As EventArgs)
 
     Delegate Sub BeforeDeletedEventHandler(ByVal sender As Object, ByVal e As EventArgs)
+    Event BeforeDeleted As BeforeDeletedEventHandler
 
 End Interface
 '''<comment>
 ''' Interface for Axis properties of a Chart or GraphOfVisor
 '''</comment>
 Public Interface IFrameAxis
-    Inherits IScale, IGraphicsBase, IAutoScalable
+    Inherits IScale, IGraphicsBase, IAutoScalable, IScreen
 
     Event OnError(ByVal sender As Object, ByVal errDescription As AxisErrorEventArgs)
 

@@ -13,9 +13,10 @@ Public MustInherit Partial Class GrBase
     Protected intBrshBack As SolidBrush
     Protected intIco As Icon
 
-    Public MustOverride Sub Refresh()
+    Public MustOverride Sub Refresh() Implements garviTor.IGraphics.Refresh
+    Public MustOverride Sub Redraw(ByVal sender As Object, ByVal p As PaintEventArgs) Implements garviTor.IGraphicsBase.Redraw
 
-    Public Overridable Property Visible() As Boolean Implements garviTor.IGraphics.Visible
+    Public Overridable Property Visible() As Boolean
         Get
             Visible = intVisible
         End Get
@@ -26,7 +27,7 @@ Public MustInherit Partial Class GrBase
         End Set
     End Property
 
-    Public Overridable Property ForeColor() As Color Implements garviTor.IGraphics.ForeColor
+    Public Overridable Property ForeColor() As Color
         Get
             Return intBrush.Color
         End Get
@@ -35,7 +36,7 @@ Public MustInherit Partial Class GrBase
         End Set
     End Property
 
-    Public Overridable Property BackColor() As Color Implements garviTor.IGraphics.BackColor
+    Public Overridable Property BackColor() As Color
         Get
             Return intBrshBack.Color
         End Get
@@ -161,6 +162,18 @@ Public Partial Class BVButton
 
     End Sub
 
+    ''' <summary>
+    ''' Hooks the control's mouse; removing first keeps one hook when the Size constructor runs
+    ''' Initialize a second time.
+    ''' </summary>
+    Protected Overrides Sub Initialize()
+        MyBase.Initialize()
+        RemoveHandler intControl.MouseDown, AddressOf On_MouseDown
+        RemoveHandler intControl.MouseUp, AddressOf On_MouseUp
+        AddHandler intControl.MouseDown, AddressOf On_MouseDown
+        AddHandler intControl.MouseUp, AddressOf On_MouseUp
+    End Sub
+
     Public Property ToolTipTex() As String
         Get
             Return intToolTipTex
@@ -266,6 +279,32 @@ Public Partial Class VisorLabel
         intLabel = Text
         Initialize()
     End Sub
+
+    ''' <summary>
+    ''' Defaults for every constructor: visible, black text, Arial 10 and a Transparent back, which
+    ''' Redraw does not fill. The size is left as the caller set it.
+    ''' </summary>
+    Protected Overridable Sub Initialize()
+        intVisible = True
+        intBrush = New SolidBrush(Color.Black)
+        intBrshBack = New SolidBrush(Color.Transparent)
+        intFont = New Font("Arial", 10)
+    End Sub
+
+    ''' <summary>
+    ''' Width and Height are the size of the text as drawn in the label's font.
+    ''' </summary>
+    Public ReadOnly Property Width() As Integer
+        Get
+            Return TextRenderer.MeasureText(intLabel, intFont).Width
+        End Get
+    End Property
+
+    Public ReadOnly Property Height() As Integer
+        Get
+            Return TextRenderer.MeasureText(intLabel, intFont).Height
+        End Get
+    End Property
 
     <Browsable(False)> _
     Public Overridable Property Size() As Size

@@ -26,7 +26,7 @@ Partial Public Class GraphOfVisorComplexS
         ' Flags are added, so each AutoScaleTypes member used here must be a distinct bit, or the
         ' sum turns into a different flag.
         intAutoScale = AutoScaleTypes.Y + AutoScaleTypes.X + AutoScaleTypes.ZoomY
-        intShow = EGraphShowOne.Real
+        intShow = EGraphShowOne.Module
         intAutoShow = True
         intLineType = TypeOfVisorLine.Solid
         intIcon = New Icon(Me.GetType, "GoV.ico")
@@ -131,6 +131,30 @@ Partial Public Class GraphOfVisorComplexS
     End Sub
 
 #Region " Points and Matrix values "
+
+    ''' <summary>
+    ''' Maps the point at its abscissa and the component Show names; UseCurrent maps the real part.
+    ''' </summary>
+    Protected Overloads Function UpdatePoints(ByVal p As PointC, ByRef escP As PointF) As Boolean
+        Select Case intShow
+            Case EGraphShowOne.Imaginary
+                escP = intParentVisor.Coordinate(p.Abscissa, p.Imaginary)
+            Case EGraphShowOne.Module
+                escP = intParentVisor.Coordinate(p.Abscissa, p.Module)
+            Case EGraphShowOne.Angle
+                escP = intParentVisor.Coordinate(p.Abscissa, p.Angle)
+            Case Else
+                escP = intParentVisor.Coordinate(p.Abscissa, p.Real)
+        End Select
+        Return True
+    End Function
+
+    Protected Overloads Function UpdatePoints(ByVal p() As PointC, ByVal escP() As PointF) As Boolean
+        For i As Integer = 0 To p.GetUpperBound(0)
+            UpdatePoints(p(i), escP(i))
+        Next
+        Return True
+    End Function
 
     Protected Overrides Sub UpdatePoints(ByVal o As Object)
         If TypeOf (o) Is Array Then

@@ -151,7 +151,7 @@ Partial Public Class GraphOfVisorSimple
         intParentVisor.Refresh()
     End Sub
 
-    Public Overridable Sub Redraw(ByVal sender As Object, ByVal p As System.Windows.Forms.PaintEventArgs) Implements garviTor.IGraphics.Paint
+    Public Overridable Sub Redraw(ByVal sender As Object, ByVal p As System.Windows.Forms.PaintEventArgs) Implements garviTor.IGraphics.Redraw
         If intVisible Then
             ' Drawing is clipped to the data rectangle, and the saved clip is put back before
             ' it is disposed.
@@ -357,7 +357,7 @@ Partial Public Class GraphOfVisorSimple
 
     End Function
     Protected Overridable Function UpdatePoints(ByVal p() As PointF, _
-                                        ByVal escP() As PointF) As Boolean
+                                        ByRef escP() As PointF) As Boolean
         Dim i As Int32
         Try
             ReDim escP(p.GetUpperBound(0))
@@ -369,6 +369,44 @@ Partial Public Class GraphOfVisorSimple
             Debugger.Break()
         End Try
     End Function
+
+    ''' <summary>
+    ''' Maps a complex point twice at its abscissa: escR at the real part, escI at the imaginary.
+    ''' </summary>
+    Protected Overridable Function UpdatePoints(ByVal p As CYSANEX.Math.PointC, _
+                                ByRef escR As PointF, ByRef escI As PointF) As Boolean
+        Try
+            escR = intParentVisor.Coordinate(p.Abscissa, p.Real)
+            escI = intParentVisor.Coordinate(p.Abscissa, p.Imaginary)
+            Return True
+        Catch ex As Exception
+            Debugger.Break()
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' As above for each point, into arrays the caller has sized.
+    ''' </summary>
+    Protected Overridable Function UpdatePoints(ByVal p() As CYSANEX.Math.PointC, _
+                                ByVal escR() As PointF, ByVal escI() As PointF) As Boolean
+        For i As Int32 = 0 To p.GetUpperBound(0)
+            UpdatePoints(p(i), escR(i), escI(i))
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The flag Show also sets; the visor is repainted.
+    ''' </summary>
+    Public Property Visible() As Boolean
+        Get
+            Return intVisible
+        End Get
+        Set(ByVal Value As Boolean)
+            intVisible = Value
+            intParentVisor.Refresh()
+        End Set
+    End Property
 
     Protected Overridable Function CheckOverloads(ByVal p As PointF) As Boolean
         ' The band spans one screen height above the top to twice the height below. For height
@@ -521,7 +559,7 @@ Partial Public Class GraphOfVisorSimple
     End Function
 
 
-    Public Overridable Function Calc(ByVal s As Double) As CYSANEX.Math.ComplexUndefinied Implements CYSANEX.Math.ICalcSC.Calc, CYSANEX.Math.ICalcU.CalcSC
+    Public Overridable Function Calc(ByVal s As Double) As CYSANEX.Math.ComplexUndefinied Implements CYSANEX.Math.ICalcSC.Calc
         ' ICalcSC is preferred. An ICalcU source gets s with a zero second component.
         If TypeOf ptrObject Is CYSANEX.Math.ICalcSC Then
             Return CType(ptrObject, CYSANEX.Math.ICalcSC).Calc(s)

@@ -141,7 +141,7 @@ Public MustInherit Class GraphicObjectBase
     ''' Does nothing without a control. From another thread it calls itself synchronously on the
     ''' control's thread, where InvokeRequired is False and the control is repainted.
     ''' </summary>
-    Public Overloads Sub Refresh()
+    Public Overloads Sub Refresh() Implements garviTor.IGraphics.Refresh
         If RenderControl Is Nothing Then Exit Sub
         If RenderControl.InvokeRequired = True Then
             DelPtr = New simpleDelegate(AddressOf Refresh)
@@ -184,7 +184,8 @@ Public MustInherit Class GraphicObjectBase
     End Sub
 
     Public MustOverride Sub Move(ByVal Dx As Integer, ByVal Dy As Integer)
-    Public MustOverride Sub Redraw(ByVal sender As Object, ByVal p As PaintEventArgs)
+    Public MustOverride Property Location() As Point
+    Public MustOverride Sub Redraw(ByVal sender As Object, ByVal p As PaintEventArgs) Implements garviTor.IGraphicsBase.Redraw
 
 
 #Region "Virtual mouse events."

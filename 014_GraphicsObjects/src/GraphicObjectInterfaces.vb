@@ -12,7 +12,17 @@ Public Interface IGraphicObject
     ''' this signature, which carries MouseEventArgs.
     ''' </summary>
     Shadows Event MouseLeave(ByVal sender As Object, ByVal m As MouseEventArgs)
+    Property Locked() As Boolean
+    Property Sizeable() As Boolean
 
+End Interface
+
+Public Interface IHideable
+    Property Visible() As Boolean
+End Interface
+
+Public Interface IImageChange
+    Function GetPreviewImage() As Image
 End Interface
 
 Public Interface IGraphicsShared
@@ -27,6 +37,7 @@ End Interface
 Public Interface ISelecteable
 
     Event Selected(ByVal sender As Object, ByVal e As EventArgs)
+    Property IsSelected() As Boolean
 
 End Interface
 
@@ -50,7 +61,7 @@ Public Interface IVisorBase
     Inherits IIdentificable
     Inherits CYSANEX.Math.ICalcS
     Inherits CYSANEX.Math.IInvCalcS
-    Inherits IBVGraphics
+    Inherits IGraphics
     Inherits IMidRange.IZoomable
     Inherits IVisorEvents
     Inherits IMidRange.IScreen

@@ -86,6 +86,42 @@ Partial Public Class GraphicUtilities
         DrawPoints(g, Me.intPen, ArrP, TypeOfPoint, Width)
     End Sub
 
+    ''' <summary>
+    ''' One marker Width wide centred on the point: Cross is an x, the triangles point the named way.
+    ''' </summary>
+    Public Shared Sub DrawPoint(ByVal g As GDI.Graphics, ByVal UsedPen As GDI.Pen, ByVal PointValue As GDI.PointF, ByVal TypeOfPoint As ETypeOfPoint, ByVal Width As Single)
+        Dim x As Single = PointValue.X, y As Single = PointValue.Y, h As Single = Width / 2
+        Select Case TypeOfPoint
+            Case ETypeOfPoint.Circle
+                g.DrawEllipse(UsedPen, x - h, y - h, Width, Width)
+            Case ETypeOfPoint.Cross
+                g.DrawLine(UsedPen, x - h, y - h, x + h, y + h)
+                g.DrawLine(UsedPen, x - h, y + h, x + h, y - h)
+            Case ETypeOfPoint.Rectangle
+                g.DrawRectangle(UsedPen, x - h, y - h, Width, Width)
+            Case ETypeOfPoint.UpTriangle
+                g.DrawPolygon(UsedPen, New GDI.PointF() {New GDI.PointF(x, y - h), New GDI.PointF(x + h, y + h), New GDI.PointF(x - h, y + h)})
+            Case ETypeOfPoint.DownTriangle
+                g.DrawPolygon(UsedPen, New GDI.PointF() {New GDI.PointF(x, y + h), New GDI.PointF(x + h, y - h), New GDI.PointF(x - h, y - h)})
+            Case ETypeOfPoint.LeftTriangle
+                g.DrawPolygon(UsedPen, New GDI.PointF() {New GDI.PointF(x - h, y), New GDI.PointF(x + h, y - h), New GDI.PointF(x + h, y + h)})
+            Case ETypeOfPoint.RightTriangle
+                g.DrawPolygon(UsedPen, New GDI.PointF() {New GDI.PointF(x + h, y), New GDI.PointF(x - h, y - h), New GDI.PointF(x - h, y + h)})
+        End Select
+    End Sub
+
+    Public Shared Sub DrawPoints(ByVal g As GDI.Graphics, ByVal UsedPen As GDI.Pen, ByVal ArrP As GDI.PointF(), ByVal TypeOfPoint As ETypeOfPoint, ByVal Width As Single)
+        For Each p As GDI.PointF In ArrP
+            DrawPoint(g, UsedPen, p, TypeOfPoint, Width)
+        Next
+    End Sub
+
+    Public Shared Sub DrawPoints(ByVal g As GDI.Graphics, ByVal UsedPen As GDI.Pen, ByVal ArrP As GDI.Point(), ByVal TypeOfPoint As ETypeOfPoint, ByVal Width As Single)
+        For Each p As GDI.Point In ArrP
+            DrawPoint(g, UsedPen, p, TypeOfPoint, Width)
+        Next
+    End Sub
+
     Public Shared Sub DrawLines(ByVal g As GDI.Graphics, ByVal UsedPen As GDI.Pen, ByVal ArrP As GDI.PointF())
         ' At least one point is required, since an empty array throws at ArrP(0). GDI+
         ' DrawLines needs two points, so a single point becomes a 0.1-pixel line that shows as

@@ -18,10 +18,14 @@ Public Class VisorComplexPlain
 
     Public Sub New()
         MyBase.New()
+        intXFrmAxsPrp = New FrameAxisCplxProperties(intFrameCalcX, Me, "Real Axis")
+        intYFrmAxsPrp = New FrameAxisCplxProperties(intFrameCalcY, Me, "Imaginary Axis")
     End Sub
 
     Public Sub New(ByVal ControlRender As System.Windows.Forms.Control)
         MyBase.New(ControlRender)
+        intXFrmAxsPrp = New FrameAxisCplxProperties(intFrameCalcX, Me, "Real Axis")
+        intYFrmAxsPrp = New FrameAxisCplxProperties(intFrameCalcY, Me, "Imaginary Axis")
     End Sub
 
     <Browsable(False)> _
@@ -54,7 +58,7 @@ Public Class VisorComplexPlain
         End Set
     End Property
 
-    Public Sub Add(ByVal RL As CYSANEX.TopLevel.Laplace.RootLocusBase)
+    Public Overloads Sub Add(ByVal RL As CYSANEX.TopLevel.Laplace.RootLocusBase)
         ' The same root locus object is never added twice. A second Add with it does nothing.
         If Not Contains(RL) Then
             CreateGraph()
@@ -76,7 +80,7 @@ Public Class VisorComplexPlain
         End If
     End Sub
 
-    Public Sub Add(ByVal Lap As CYSANEX.TopLevel.Laplace.LaplaceFunction)
+    Public Overloads Sub Add(ByVal Lap As CYSANEX.TopLevel.Laplace.LaplaceFunction)
         If Lap Is Nothing Then Exit Sub
         If Not Contains(Lap) Then
             CreateGraph()
@@ -86,7 +90,7 @@ Public Class VisorComplexPlain
         End If
     End Sub
 
-    Public Function Contains(ByVal RL As CYSANEX.TopLevel.Laplace.RootLocusBase) As Boolean
+    Public Overloads Function Contains(ByVal RL As CYSANEX.TopLevel.Laplace.RootLocusBase) As Boolean
         Dim Gov As GraphOfVisorComplexPlain
         If RL Is Nothing Then Return False
         ' For Each casts every element, so intArrGoV must hold only GraphOfVisorComplexPlain
@@ -97,7 +101,7 @@ Public Class VisorComplexPlain
         Return False
     End Function
 
-    Public Function Contains(ByVal Lap As CYSANEX.TopLevel.Laplace.LaplaceFunction) As Boolean
+    Public Overloads Function Contains(ByVal Lap As CYSANEX.TopLevel.Laplace.LaplaceFunction) As Boolean
         Dim Gov As GraphOfVisorComplexPlain
         If Lap Is Nothing Then Return False
         For Each Gov In intArrGoV.ToArray
@@ -197,7 +201,7 @@ Partial Public Class GraphOfVisorComplexPlain
 
     Public Sub New(ByVal ParentVisor As IVisorBase, _
                 ByVal Pen1 As Pen, ByVal TypeOfComplexValue As IMidRange.SubGraphType)
-        MyBase.New(ParentVisor, Pen1)
+        MyBase.New(ParentVisor, Pen1, TypeOfComplexValue)
         TypeOfSubGraph = TypeOfComplexValue
     End Sub
 
@@ -354,6 +358,21 @@ Partial Public Class GraphOfVisorComplexPlain
             MyBase.UpdatePoints(A)
         End If
     End Sub
+
+    ''' <summary>
+    ''' Places each value at (real, imaginary) in the array the caller sized.
+    ''' </summary>
+    Protected Overloads Function UpdatePoints(ByVal C As ComplexUndefinied(), ByVal escP As PointF()) As Boolean
+        For i As Integer = 0 To C.GetUpperBound(0)
+            escP(i) = intParentVisor.Coordinate(C(i).Real, C(i).Imaginary)
+        Next
+        Return True
+    End Function
+
+    Protected Overloads Function UpdatePoints(ByVal s As Singularity, ByRef escP As PointF) As Boolean
+        escP = intParentVisor.Coordinate(s.Real, s.Imaginary)
+        Return True
+    End Function
 
     Protected Overloads Sub UpdatePoints(ByVal Sngs As Singularity())
         Dim c0, c1 As Integer

@@ -39,6 +39,7 @@ Public Class Line
     Private intShowPoints As Boolean
 
     Private intSelectedPen As Pen
+    Protected NotUpdate As Boolean
 
     Property ShowPoints() As Boolean
         Get
@@ -273,6 +274,19 @@ Public Class Line
             End If
 
         End If
+    End Sub
+
+    ''' <summary>
+    ''' A grabbed line follows the mouse by the step since the last move.
+    ''' </summary>
+    Protected Overrides Sub On_MouseMove(ByVal sender As System.Object, ByVal m As System.Windows.Forms.MouseEventArgs)
+
+        If IsMoving Then
+            Move(m.X - MouseOldPos.X, m.Y - MouseOldPos.Y)
+        End If
+        MouseOldPos = m.Location
+        RaiseMouseMove(Me, m)
+
     End Sub
 
     Protected Overrides Sub On_MouseUp(ByVal sender As System.Object, ByVal m As System.Windows.Forms.MouseEventArgs)

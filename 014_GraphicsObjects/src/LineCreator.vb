@@ -6,6 +6,7 @@ Imports garviTor
 Partial Public Class LineCreator
     Private intGraphs As GraphicsObjectsContainer
     Protected WithEvents intControl As Control
+    Protected intLine As Line
 Public Event LineCreated(ByVal sender As Object, ByVal e As EventArgs)
 
     ''' <summary>
@@ -55,6 +56,54 @@ Public Event LineCreated(ByVal sender As Object, ByVal e As EventArgs)
 #End Region
 
  
+    ''' <summary>
+    ''' A left click starts the wire at the cursor, or fixes the previewed legs and goes on from
+    ''' their end.
+    ''' </summary>
+    Private Sub On_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles intControl.MouseDown
+        If EnableWire And e.Button = MouseButtons.Left Then
+            If WireWasCreated Then
+                SetPosiblePoints(e.Location)
+                ' With no second leg the first one was the last: the next preview starts across it.
+                If intPosiblePoint(0) <> intPosiblePoint(1) Then
+                    intLine.Add(intPosiblePoint(0))
+                Else
+                    lastwasX = Not lastwasX
+                End If
+                intLine.Add(intPosiblePoint(1))
+            Else
+                ' Between InitAdd and EndAdd the line ignores the clicks that build it.
+                intLine.InitAdd()
+                intLine.Add(e.Location)
+                WireWasCreated = True
+            End If
+            LastPoint = e.Location
+        End If
+    End Sub
+
+    Private Sub On_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles intControl.MouseMove
+        If EnableWire And WireWasCreated Then
+            SetPosiblePoints(e.Location)
+            intLine.DrawLines(intPosiblePoint)
+            intLine.Refresh()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Corner and end of the wire from LastPoint to p: orthogonal legs along X first, or along Y
+    ''' first after lastwasX; a straight segment when not orthogonal.
+    ''' </summary>
+    Private Sub SetPosiblePoints(ByVal p As Point)
+        If Not intIsOrthogonal Then
+            intPosiblePoint(0) = p
+        ElseIf lastwasX Then
+            intPosiblePoint(0) = New Point(LastPoint.X, p.Y)
+        Else
+            intPosiblePoint(0) = New Point(p.X, LastPoint.Y)
+        End If
+        intPosiblePoint(1) = p
+    End Sub
+
     ''' <summary>
     ''' Only a right click finishes the line, and only while armed and after a wire exists.
     ''' </summary>

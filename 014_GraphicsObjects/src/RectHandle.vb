@@ -3,6 +3,16 @@ Imports garviTor
 'An instance of this object represent a small Rectangle
 Partial Public Class RectHandle : Inherits GraphicObjectBase
 
+    Protected intRectangle As System.Drawing.Rectangle
+
+    ''' <summary>
+    ''' The handle is a fixed 6 by 6 square; Clone copies only its location and colour.
+    ''' </summary>
+    Public Sub New(ByVal RenderControl As Control)
+        MyBase.New(RenderControl)
+        intRectangle.Size = New Size(6, 6)
+    End Sub
+
     ''' <summary>
     ''' The position of the handle rectangle; the setter repaints only on change.
     ''' </summary>
@@ -66,6 +76,31 @@ Partial Public Class RectHandle : Inherits GraphicObjectBase
         If k.KeyCode = Keys.Delete And intIsSelected Then
             RaiseBeforeDeleted(Me, New EventArgs())
         End If
+
+    End Sub
+
+    ''' <summary>
+    ''' A click on the handle selects it and, unless it is locked, grabs it for dragging.
+    ''' </summary>
+    Protected Overrides Sub On_MouseDown(ByVal sender As Object, ByVal m As System.Windows.Forms.MouseEventArgs)
+
+        If intRectangle.Contains(m.X, m.Y) Then
+            If Not intIsLocked Then IsMoving = True
+            intIsSelected = True
+            RaiseSelected(Me, New EventArgs())
+        End If
+        MouseOldPos = m.Location
+        RaiseOnMousedown(Me, m)
+
+    End Sub
+
+    Protected Overrides Sub On_MouseMove(ByVal sender As Object, ByVal m As System.Windows.Forms.MouseEventArgs)
+
+        If IsMoving Then
+            Move(m.X - MouseOldPos.X, m.Y - MouseOldPos.Y)
+        End If
+        MouseOldPos = m.Location
+        RaiseMouseMove(Me, m)
 
     End Sub
 

@@ -6,7 +6,7 @@ Imports garviTor
 ''' A selectable box whose geometry lives in intFrameBorder; Ellipse reuses its selection and
 ''' sizing.
 ''' </summary>
-Public Class Rectangle
+Public Class RectangleObject
     Inherits GraphicBlockBase
 
     Sub New(ByVal ScreenRectangle As System.Drawing.Rectangle)
@@ -18,6 +18,12 @@ Public Class Rectangle
     Sub New(ByVal ScreenRectangle As System.Drawing.Rectangle, ByVal RenderControl As Control)
 
         MyBase.New(ScreenRectangle, RenderControl)
+
+    End Sub
+
+    Sub New(ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, ByVal RenderControl As Control)
+
+        MyBase.New(x, y, width, height, RenderControl)
 
     End Sub
 
@@ -178,6 +184,19 @@ Public Class Rectangle
 
     End Sub
 
+    ''' <summary>
+    ''' Dragging with the left button moves a selected box that is not locked.
+    ''' </summary>
+    Protected Overrides Sub On_MouseMove(ByVal sender As Object, ByVal m As System.Windows.Forms.MouseEventArgs)
+
+        If m.Button = MouseButtons.Left And intIsSelected And Not intIsLocked Then
+            Move(m.X - MouseOldPos.X, m.Y - MouseOldPos.Y)
+            MouseOldPos = m.Location
+        End If
+        RaiseMouseMove(Me, m)
+
+    End Sub
+
     Protected Overrides Sub On_MouseUp(ByVal sender As Object, ByVal m As System.Windows.Forms.MouseEventArgs)
 
         ' Releasing outside also deselects unless Shift is held.
@@ -238,7 +257,7 @@ Public Class Rectangle
 
     Public Overrides Function Clone() As Object
         Dim c As Object
-        c = New Rectangle(ScreenRectangle, RenderControl)
+        c = New RectangleObject(ScreenRectangle, RenderControl)
         CloneCommon(c)
         Return c
     End Function

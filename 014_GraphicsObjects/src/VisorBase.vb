@@ -79,16 +79,19 @@ Partial Public MustInherit Class VisorBase
     Public MustOverride Overloads Sub Zoom(ByVal Corner1 As PointF, ByVal Corner2 As PointF) Implements IVisorBase.Zoom
     Public MustOverride Overloads Sub Zoom(ByVal Rect As RectangleF) Implements IVisorBase.Zoom
 
-    Public MustOverride Function Calc(ByVal s As Double) As Double Implements IUnScaledCalc.Calc
-    Public MustOverride Function InvCalc(ByVal s As Double) As Double Implements IUnScaledCalc.InvCalc
-    Public MustOverride Function SCalcX(ByVal s As Double) As Double Implements IUnScaledXYCalc.SCalcX
-    Public MustOverride Function SInvCalcX(ByVal s As Double) As Double Implements IUnScaledXYCalc.SInvCalcX
+    Public MustOverride Function Calc(ByVal s As Double) As Double Implements CYSANEX.Math.ICalcS.Calc
+    Public MustOverride Function InvCalc(ByVal s As Double) As Double Implements CYSANEX.Math.IInvCalcS.InvCalc
+    Public MustOverride Function SCalcX(ByVal s As Double) As Double
+    Public MustOverride Function SInvCalcX(ByVal s As Double) As Double
 
-    Public MustOverride Function SCalcY(ByVal s As Double) As Double Implements IUnScaledXYCalc.SCalcY
-    Public MustOverride Function SInvCalcY(ByVal s As Double) As Double Implements IUnScaledXYCalc.SInvCalcY
+    Public MustOverride Function SCalcY(ByVal s As Double) As Double
+    Public MustOverride Function SInvCalcY(ByVal s As Double) As Double
 
 
     Public MustOverride Sub CopyToClippboard() Implements IVisorBase.CopyToClippboard
+    Public MustOverride Function GetPreviewImage() As Image Implements IMidRange.IGetBitmapBase.GetPreviewImage
+    Public MustOverride Sub Redraw(ByVal sender As Object, ByVal p As PaintEventArgs) Implements garviTor.IGraphicsBase.Redraw
+    Public MustOverride Property Visible() As Boolean Implements IHideable.Visible
     Public MustOverride Function GetPreviewImage(ByVal ImageSize As System.Drawing.Size) As System.Drawing.Image Implements IVisorBase.GetPreviewImage
 
     Public MustOverride Function UCalcS(ByVal s As Double) As Double Implements IUnScaledCalc.UCalcS
@@ -100,9 +103,9 @@ Partial Public MustInherit Class VisorBase
     Public MustOverride Function UInvCalcXS(ByVal s As Double) As Double Implements IUnScaledXYCalc.UInvCalcXS
     Public MustOverride Function UInvCalcYS(ByVal s As Double) As Double Implements IUnScaledXYCalc.UInvCalcYS
 
-    Public MustOverride Overloads Sub Pan(ByVal Direction As garviTor.EDirection) Implements IVisorBase.Pan
-    Public MustOverride Overloads Sub Pan(ByVal Direction As garviTor.EDirection, ByVal Percentage As Single) Implements IVisorBase.Pan
-    Public MustOverride Overloads Sub Pan(ByVal ToPoint As PointF) Implements IVisorBase.Pan
+    Public MustOverride Overloads Sub Pan(ByVal Direction As garviTor.EDirection)
+    Public MustOverride Overloads Sub Pan(ByVal Direction As garviTor.EDirection, ByVal Percentage As Single)
+    Public MustOverride Overloads Sub Pan(ByVal ToPoint As PointF)
 
 #End Region
 

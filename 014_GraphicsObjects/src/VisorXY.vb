@@ -35,6 +35,27 @@ Partial Public Class VisorXY
     End Sub
 
 
+    ''' <summary>
+    ''' Builds the two axes over the visor's screen; Pan steps 10 % of the view.
+    ''' </summary>
+    Protected Overrides Sub Initialize()
+        MyBase.Initialize()
+        intFrameCalcX = New FrameAxisXYFull(intBorders.ScreenRectangle, BVArrayColor)
+        intFrameCalcY = New FrameAxisXYFull(intBorders.ScreenRectangle, BVArrayColor)
+        intFrameCalcY.IsHorizontal = False
+        intPanPercentage = 10
+    End Sub
+
+    ''' <summary>
+    ''' After intBorders changed: a buffer of the new size, and both axes on the new borders.
+    ''' </summary>
+    Protected Sub ResizeFromScreen()
+        intBmp = New Bitmap(intBorders.ScreenRectangle.Width, intBorders.ScreenRectangle.Height)
+        intGraph = Graphics.FromImage(intBmp)
+        intFrameCalcX.FrameBorders = intBorders
+        intFrameCalcY.FrameBorders = intBorders
+    End Sub
+
 #Region " Properties  "
 
     <ComponentModel.Browsable(False)> Public Property AxisXVerticalLabelAlignment() As garviTor.EVAlignment
@@ -373,6 +394,30 @@ Partial Public Class VisorXY
         Zoom(1, ToPoint)
     End Sub
 
+    ''' <summary>
+    ''' Divides both spans by factor around Center; 1 only moves the view there.
+    ''' </summary>
+    Public Overrides Sub Zoom(ByVal factor As Single, ByVal Center As PointF)
+        Dim dx As Single = intFrameCalcX.GetDY / factor, dy As Single = intFrameCalcY.GetDY / factor
+        Zoom(New RectangleF(Center.X - dx / 2, Center.Y - dy / 2, dx, dy))
+    End Sub
+
+    Public Overrides Sub Zoom(ByVal Corner1 As PointF, ByVal Corner2 As PointF)
+        Zoom(New RectangleF(Corner1.X, Corner1.Y, Corner2.X - Corner1.X, Corner2.Y - Corner1.Y))
+    End Sub
+
+    ''' <summary>
+    ''' X becomes Left to Right and Y Top to Bottom; the ranges before are kept for Zoom Back.
+    ''' </summary>
+    Public Overrides Sub Zoom(ByVal Rect As RectangleF)
+        intZoomPreviousRect = New RectangleF(intFrameCalcX.Min, intFrameCalcY.Min, intFrameCalcX.GetDY, intFrameCalcY.GetDY)
+        intFrameCalcX.Reset(Rect.Right, Rect.Left)
+        intFrameCalcY.Reset(Rect.Bottom, Rect.Top)
+        wasRedrawed = False
+        RaiseScaleChange(Me, New EventArgs)
+        Refresh()
+    End Sub
+
 
 #End Region
 
@@ -556,7 +601,7 @@ Partial Public Class VisorXY
 
     <ComponentModel.Browsable(False)> Public Overrides ReadOnly Property YIsLogaritmic() As Boolean
         Get
-            If intFrameCalcY.AxisType = garviTor.EAxisType.Logarithmic OrElse intFrameCalcY.AxisType = garviTor.EAxisType.Log10 Then
+            If intFrameCalcY.AxisType = garviTor.EAxisType.Logarithmic Then
                 Return True
             Else
                 Return False
@@ -566,7 +611,7 @@ Partial Public Class VisorXY
 
     <ComponentModel.Browsable(False)> Public Overrides ReadOnly Property XIsLogaritmic() As Boolean
         Get
-            If intFrameCalcX.AxisType = garviTor.EAxisType.Logarithmic OrElse intFrameCalcX.AxisType = garviTor.EAxisType.Log10 Then
+            If intFrameCalcX.AxisType = garviTor.EAxisType.Logarithmic Then
                 Return True
             Else
                 Return False

@@ -161,13 +161,14 @@ Public Class GraphicMathCls : Implements IGraphicsShared
     End Property
 End Class
 
-Partial Public MustInherit Class GraphicsToolWVisor : Implements IBVGraphics
+Partial Public MustInherit Class GraphicsToolWVisor : Implements IGraphics
     Protected WithEvents intRenderCtl As Control
     Protected WithEvents intVisor2D As Visor2DGoV
 
     Protected MustOverride Sub OnRenderControl_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
     Protected MustOverride Sub OnRenderControl_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
     Protected MustOverride Sub OnRenderControl_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Public MustOverride Sub Redraw(ByVal sender As Object, ByVal p As PaintEventArgs) Implements garviTor.IGraphicsBase.Redraw
 
     ''' <summary>
     ''' Visor2D must be a Visor2DGoV, or the cast throws.
@@ -239,7 +240,7 @@ Partial Public MustInherit Class GraphicsToolWVisor : Implements IBVGraphics
         OnVisorChange()
     End Sub
 
-    Public Overridable Sub Refresh()
+    Public Overridable Sub Refresh() Implements garviTor.IGraphics.Refresh
         intRenderCtl.Refresh()
     End Sub
 
