@@ -11,7 +11,7 @@ Imports System.Drawing.Drawing2D
 '''    propiedades básicas de colores y rectángulos de diseño
 
 <CLSCompliant(True)> _
-Public MustInherit Class ItemBase
+Public MustInherit Class CommonItemBase
     Implements IGraphics
     Implements ISeleccionable
     '###################################################
@@ -62,18 +62,18 @@ Public MustInherit Class ItemBase
         AddHandler Seleccionable.Selected, AddressOf OnSomeSelected
     End Sub
     '################################################### IGraphics
-    Public Overridable ReadOnly Property Height() As Integer Implements garviTor.IGraphics.Height
+    Public Overridable ReadOnly Property Height() As Integer
         Get
             Return b.Height
         End Get
     End Property
-    Public Overridable ReadOnly Property Width() As Integer Implements garviTor.IGraphics.Width
+    Public Overridable ReadOnly Property Width() As Integer
         Get
             Return b.Width
         End Get
     End Property
 
-    Public Overridable Property Rectangle() As Rectangle Implements garviTor.IGraphics.Rectangle
+    Public Overridable Property Rectangle() As Rectangle
         Get
             Return b
         End Get
@@ -82,7 +82,7 @@ Public MustInherit Class ItemBase
         End Set
     End Property
 
-    Public Overridable Property Location() As Point Implements garviTor.IGraphics.Location
+    Public Overridable Property Location() As Point
         Get
             Return b.Location
         End Get
@@ -93,7 +93,7 @@ Public MustInherit Class ItemBase
         End Set
     End Property
 
-    Public Overridable Property Y() As Integer Implements garviTor.IGraphics.Y
+    Public Overridable Property Y() As Integer
         Get
             Return b.Y
         End Get
@@ -102,7 +102,7 @@ Public MustInherit Class ItemBase
         End Set
     End Property
 
-    Public Overridable Property X() As Integer Implements garviTor.IGraphics.X
+    Public Overridable Property X() As Integer
         Get
             Return b.X
         End Get
@@ -110,12 +110,11 @@ Public MustInherit Class ItemBase
             b.X = Value
         End Set
     End Property
-    Public Sub Refresh()
+    Public Sub Refresh() Implements garviTor.IGraphics.Refresh
         ' Repaints the whole host, not only this item's bounds.
         intParentControl.Refresh()
     End Sub
-    Public Overridable Function Contains(ByVal x As Integer, ByVal y As Integer) As Boolean _
-                     Implements garviTor.IGraphics.Contains
+    Public Overridable Function Contains(ByVal x As Integer, ByVal y As Integer) As Boolean
         ' The right and bottom edges are excluded. For bounds (10,10,20,20), x from 10 to 29
         ' is inside and x = 30 is not.
         Return b.Contains(x, y)

@@ -144,9 +144,6 @@ Imports garviTor
     Public Sub Add(ByVal itm As ListItem)
         Me.AList.Add(itm)
         itm.ParentGroup = Me
-        ' Each added item adds one more SendMessage subscription, and Clear removes one per item,
-        ' so the two counts stay matched.
-        AddHandler MessageManager.SendMessage, AddressOf Me.RaiseSendMessage
         AddHandler itm.Selected, AddressOf Me.On_SomeSelected
     End Sub
 
@@ -155,7 +152,6 @@ Imports garviTor
         Dim i As Integer
         For i = 0 To Me.AList.Count - 1
             itm = CType(Me.AList.Item(i), ListItem)
-            RemoveHandler MessageManager.SendMessage, AddressOf Me.RaiseSendMessage
             RemoveHandler itm.Selected, AddressOf Me.On_SomeSelected
         Next
         Me.AList.Clear()

@@ -13,6 +13,11 @@ Imports garviTor
         Me.Initialize(ParentControl, Description)
     End Sub
 
+    Protected Overridable Sub Initialize(ByVal ParentControl As CategorizedList, ByVal MemberName As String)
+        intName = MemberName
+        b = New Rectangle(ParentControl.DefaultRowHeight, 0, ParentControl.Width - ParentControl.DefaultRowHeight, ParentControl.DefaultRowHeight)
+    End Sub
+
     Public Property ParentGroup() As ItemGroup
         Get
             Return Me.intParentGroup
@@ -27,18 +32,18 @@ Imports garviTor
     ''' </summary>
     Public Overrides ReadOnly Property Height() As Integer
         Get
-            Return Me.intBounds.Height
+            Return Me.b.Height
         End Get
     End Property
 
     Protected Sub DrawText(ByVal text As String, ByVal p As PaintEventArgs)
         Dim SizFont As SizeF
-        Dim intRectangle As Rectangle = Me.intBounds
+        Dim intRectangle As Rectangle = Me.b
         SizFont = p.Graphics.MeasureString(text, Me.intFont)
 
         ' Centers the text vertically in the row. A row of 20 with text 14 high puts the text 3
         ' below the top.
-        p.Graphics.DrawString(text, Me.intFont, intBrushText, Me.intBounds.Left + 1, Me.intBounds.Y + 0.5 * Me.intBounds.Height - 0.5 * SizFont.Height)
+        p.Graphics.DrawString(text, Me.intFont, intBrushText, Me.b.Left + 1, Me.b.Y + 0.5 * Me.b.Height - 0.5 * SizFont.Height)
         p.Graphics.DrawRectangle(Me.intPen, intRectangle)
 
     End Sub

@@ -26,6 +26,7 @@ Public Class ListItemGroup
 	''' class's constructor body.
 	''' </summary>
 	Protected Overrides Sub Initialize(ByVal ParentControl As CategorizedList, ByVal MemberName As String)
+		Me.intName = MemberName
 		Me.AList = new BvArrayList
 		Me.intExpanded = True
 		Me.intBVButton = _
@@ -113,16 +114,9 @@ Public Class ListItemGroup
 	''' </summary>
 	Public Sub Add(ByVal itm As ListItem)
 		Me.AList.Add(itm)
-		AddHandler MessageManager.SendMessage, AddressOf Me.RaiseSendMessage
 	End Sub
 
 	Public Sub Clear()
-		Dim itm As ListItem
-		' One removal per item mirrors the one subscription each Add made. Looping over a snapshot
-		' copy keeps the list itself unchanged during the loop.
-		For Each itm In Me.AList.ToArray
-			RemoveHandler MessageManager.SendMessage, AddressOf Me.RaiseSendMessage
-		Next
 		Me.AList.Clear()
 	End Sub
 
