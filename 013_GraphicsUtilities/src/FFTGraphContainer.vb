@@ -28,7 +28,7 @@ Public Class FFTGraphContainer
         SysCalc = SysC
         ' The module curve is built here, and that also creates FFTpatron. Refresh needs
         ' FFTpatron, so it must be called after this step.
-        CreateComponents(MidRange.FFTSystemCalc.EFFTOutputFormat.Module)
+        UpdateComponentState(MidRange.FFTSystemCalc.EFFTOutputFormat.Module, True)
         Refresh()
         AddHandler SysC.DataChanged, AddressOf Me.OnFunctionChange
     End Sub

@@ -293,13 +293,19 @@ Public Class FFTToolStripBar
             ' FunctionCreated; later calls overwrite its first expression, so the chart keeps
             ' a single series.
             lastObj = CYSANEX.TopLevel.Parsing.FunctionManager.Add(eStringAux)
-            intSumSysCalc = New MidRange.ParallelSystemCalc(lastObj)
+            ' Sampled over the time visor's x range, as a function plotted in Linear mode.
+            Dim TimeCalc As New CYSANEX.TopLevel.Parsing.AutoSystemCalc(lastObj)
+            TimeCalc.VariableIsReal = CYSANEX.Math.VariableMain.ImaginaryConstant
+            TimeCalc.Scanner = New MidRange.AdvancedSingleScanner(intTimeVisor.XRange.Max, intTimeVisor.XRange.Min, 200)
+            intSumSysCalc = TimeCalc
             intTimeVisor.Add(intSumSysCalc)
+            TimeCalc.Storage()
             OnFunctionAdded(New CYSANEX.TopLevel.Parsing.CollectionChangedEventArgs(lastObj, CYSANEX.TopLevel.Parsing.CollectionChangedEventArgs.OperationTypes.Added))
             Return lastObj
         Else
             'Elimino el elemento 0 y lo reemplazo por la nueva funcion
-            CType(intSumSysCalc.Function, CYSANEX.TopLevel.Parsing.Function).Expresions(0) = eStringAux
+            CType(intSumSysCalc.Function, CYSANEX.TopLevel.Parsing.Function).Parts(0).Expresion = eStringAux
+            CType(intSumSysCalc, CYSANEX.TopLevel.Parsing.AutoSystemCalc).Storage()
             Return intSumSysCalc.Function
         End If
 

@@ -41,6 +41,24 @@ Partial Public Class FindRootToolStripBar
 
     Private RangeIsChanging As Boolean
 
+    Public Sub New(ByVal Visor2D As IVisorBase, ByVal TlBar As ToolStripContainer)
+        MyBase.New(Visor2D, TlBar)
+        FRoots = New FindRootUtil
+        GMCls = New GraphicsObjects.GraphicMathCls(CType(Visor2D, GraphicsObjects.IVisorCoordinates))
+        FRoots.DrawPointMethod = AddressOf GMCls.DrawPoint
+        FRoots.DrawLineMethod = AddressOf GMCls.DrawLine
+        FRoots.DrawTangentMethod = AddressOf GMCls.DrawTangent
+        FRoots.EnableAnimation = True
+        Tmr = New Timer
+        Tmr.Interval = 500
+        ' The Run button blinks between images 0 and 1.
+        ImgLst.Images.Add(New Icon(Me.GetType, "FRStepByStep.ico"))
+        ImgLst.Images.Add(New Icon(Me.GetType, "FRFalseP.ico"))
+        intFindingRange = New WindowRange(CType(Visor2D, VisorXYAdvanced), FRoots.Range)
+        InitializeMenus()
+        InitializeBands()
+    End Sub
+
     ''' <summary>
     ''' InitializeMenus must run first, because the menu item fields are added to the drop-down
     ''' here.
@@ -187,11 +205,11 @@ Partial Public Class FindRootToolStripBar
         EnableButtons(Not intCalc Is Nothing)
     End Sub
 
-    Private Sub BackedOut(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub BackedOut(ByVal sender As Object, ByVal e As EventArgs) Handles MnuItmBOut.Click
         BackedOut()
     End Sub
 
-    Private Sub BackedIn(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub BackedIn(ByVal sender As Object, ByVal e As EventArgs) Handles MnuItmBIn.Click
         BackedIn()
     End Sub
 
@@ -201,6 +219,11 @@ Partial Public Class FindRootToolStripBar
 
     Private Sub EnableStepping(ByVal sender As Object, ByVal e As EventArgs)
         EnableStepping()
+    End Sub
+
+    Public Sub BackedIn()
+        ' Records every sub-interval of the current range where the function changes sign.
+        FRoots.BrackedIn(New RangeF() {FRoots.Range}, AddressOf CalcDelegate)
     End Sub
 
     Public Sub BackedOut()

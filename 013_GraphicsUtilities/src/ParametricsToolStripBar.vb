@@ -6,7 +6,7 @@ Imports MidRange
 ''' position.
 ''' </summary>
 Public Class ParametricsToolStripBar
-    Inherits Utilities.ToolStripBase
+    Inherits ToolStripBase
 
     Protected WithEvents MainScanner As New ComplexMultiScanner
     Protected intParam As CYSANEX.Math.ParameterBase

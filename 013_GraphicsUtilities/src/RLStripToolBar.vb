@@ -9,7 +9,7 @@ Imports MidRange
 ''' locus and computes it.
 ''' </summary>
 Public Class RLStripToolBar
-    Inherits Utilities.ToolStripUtilitiesBase
+    Inherits ToolStripUtilitiesBase
 
 
 #Region "Interface Variables"
@@ -267,7 +267,9 @@ Public Class RLStripToolBar
             ' locus is added to the view only once.
             RL.FindingArea = New Areaf(intVisor2D.XRange, intVisor2D.YRange)
             RL.CalcRootLocus()
-            If Not intVisor2D.Contains(RL) Then intVisor2D.Add(RL)
+            With CType(intVisor2D, GraphicsObjects.VisorComplexPlain)
+                If Not .Contains(RL) Then .Add(RL)
+            End With
         Else
             If e.ClickedItem Is TlBarBtnAddAmp Then
                 ' With no selected function the click is ignored, and the Get RL state is left
@@ -320,12 +322,9 @@ Public Class RLStripToolBar
     End Sub
 
     Public Sub CreateNewRootLocus()
-        ' A new root locus is created only while RL is Nothing. Once RL is set, this call does
-        ' nothing.
-        If RL Is Nothing Then
-            RL = New Laplace.RootLocus2()
-            Alist.Add(RL)
-        End If
+        ' Each call starts a new root locus and makes it the active one.
+        RL = New Laplace.RootLocus2()
+        Alist.Add(RL)
     End Sub
 
 #Region "Add/Remove Singularity"

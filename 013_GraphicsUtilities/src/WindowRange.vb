@@ -1,6 +1,5 @@
 Option Strict On
 Imports System.Drawing
-Imports System.Windows.Forms
 Imports GraphicsObjects
 Imports CYSANEX.Math
 
@@ -185,10 +184,13 @@ Partial Public Class WindowRange
             intSizeable = Value
         End Set
     End Property
-    Public ReadOnly Property Center() As Single
+    Public Property Center() As Single
         Get
             Center = intRange.Center
         End Get
+        Set(ByVal Value As Single)
+            Range = New RangeF(intRange.Min + Value - intRange.Center, intRange.Max + Value - intRange.Center)
+        End Set
     End Property
 #End Region
 
@@ -405,6 +407,15 @@ Partial Public Class WindowRange
             intPichBtn.Location = intRects(1).Location
             intPichBtn.Y -= 55
         End If
+    End Sub
+
+    Private Sub UpdateRects()
+        Dim xMin As Integer = CInt(objVisor2D.SCalcX(intRange.Min))
+        Dim xMax As Integer = CInt(objVisor2D.SCalcX(intRange.Max))
+        Dim yy As Integer = CInt(objVisor2D.SCalcY(0))
+        intRects(0) = New Rectangle(xMin, yy - 10, 20, 20)
+        intRects(2) = New Rectangle(xMax - 20, yy - 10, 20, 20)
+        intRects(1) = New Rectangle(xMin + 20, yy - 10, Math.Max(0, xMax - xMin - 40), 20)
     End Sub
 
     Private Function CalcScaledDX(ByVal x1 As Integer, ByVal x2 As Integer) As Single

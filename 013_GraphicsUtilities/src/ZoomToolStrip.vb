@@ -114,6 +114,36 @@ Public Class ZoomToolStrip
 #End Region
 
 #Region " Private procedures "
+    Protected Overrides Sub OnRenderControl_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim point As New PointF(CSng(intVisor2D.SInvCalcX(e.X)), CSng(intVisor2D.SInvCalcY(e.Y)))
+        MousePos1 = e.Location
+        intMouseButtonIsPresseed = True
+        If TlBarBtnArea.Checked Then
+            ' First corner; MouseUp takes the second from the visor's cursor.
+            ZoomR = point
+            ZoomRect = New Rectangle(e.X, e.Y, 0, 0)
+        ElseIf TlBarBtnPlus.Checked Then
+            intVisor2D.Zoom(intZoomFactor, point)
+        ElseIf TlBarBtnMinus.Checked Then
+            intVisor2D.Zoom(1 / intZoomFactor, point)
+        End If
+    End Sub
+
+    Protected Overrides Sub OnRenderControl_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        intMouseButtonIsPresseed = (e.Button <> MouseButtons.None)
+        If Not intMouseButtonIsPresseed Then Exit Sub
+        If TlBarBtnArea.Checked Then
+            ZoomRect = New Rectangle(CInt(Math.Min(MousePos1.X, e.X)), CInt(Math.Min(MousePos1.Y, e.Y)), _
+                                     CInt(Math.Abs(e.X - MousePos1.X)), CInt(Math.Abs(e.Y - MousePos1.Y)))
+            intRenderCtl.Refresh()
+        ElseIf TlBarBtnFreePan.Checked Then
+            ' The view's centre moves against the hand, so the plot follows the mouse.
+            intVisor2D.Pan(New PointF(intVisor2D.XRange.Center + CalcScaledDX(CInt(MousePos1.X), e.X), _
+                                      intVisor2D.YRange.Center + CalcScaledDY(CInt(MousePos1.Y), e.Y)))
+            MousePos1 = e.Location
+        End If
+    End Sub
+
     Protected Overrides Sub OnRenderControl_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         ' Area zoom is one-shot. Any mouse-up ends it, even one that triggers no zoom.
         If TlBarBtnArea.Checked Then

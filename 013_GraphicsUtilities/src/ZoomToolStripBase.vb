@@ -205,7 +205,7 @@ Public MustInherit Class ZoomToolStripBase
         ' type; in every other case it goes through the base visor reference.
         Dim v As VisorXYAdvanced = TryCast(intVisor2D, VisorXYAdvanced)
         If v IsNot Nothing Then
-            If (v.AutoScale = EAutoScale.AutoScaleY) Then
+            If v.AutoScale Then
                 Return CSng(v.UCalcYS(Y))
             Else
                 Return CSng(intVisor2D.UCalcYS(Y))
