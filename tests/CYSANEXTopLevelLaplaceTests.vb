@@ -25,8 +25,8 @@ Public Class CYSANEXTopLevelLaplaceTests
     Public Sub LaplaceAmplifierInBodeModeEqualsParseableTwin()
         Dim A As New AutoSystemCalc(Lap("A", 100000, -1000, -100000))
         Dim Twin As New AutoSystemCalc(FunctionManager.Add("100000/((1+z/1000)*(1+z/100000))", ""))
-        A.VariableIsReal = VariableMain.RealConstant
-        Twin.VariableIsReal = VariableMain.RealConstant
+        A.VariableIsReal = VariableMain.Real
+        Twin.VariableIsReal = VariableMain.Real
         For Each w As Double In New Double() {0, 1000, 10000, 1000000}
             Near(Twin.Calc(w), A.Calc(w))
         Next

@@ -151,7 +151,7 @@ Public Class CYSANEXTopLevelParsingTests
         For Each p As PointC In Pts
             Assert.Equal(p.Abscissa ^ 2 + 1, p.Real, 3)
         Next
-        Calc.VariableIsReal = VariableMain.Frequency
+        Calc.VariableIsReal = VariableMain.Real
         Calc.UseSharedScanner = True
         Calc.Storage()
         Assert.Equal(2, Changes)

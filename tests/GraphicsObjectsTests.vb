@@ -66,7 +66,7 @@ Public Class GraphicsObjectsTests
     ' Plots Fn on the visor as the main window does, and returns the graph's points.
     Private Shared Function Plot(ByVal Visor As VisorXYAdvanced, ByVal Fn As ICalcU, ByVal Bode As Boolean, Optional ByVal Scan As MidRange.AdvancedSingleScanner = Nothing) As PointF()
         Dim SysC As New AutoSystemCalc(Fn)
-        If Bode Then SysC.VariableIsReal = VariableMain.RealConstant
+        If Bode Then SysC.VariableIsReal = VariableMain.Real
         If Scan IsNot Nothing Then SysC.Scanner = Scan
         Visor.Add(SysC)
         SysC.Storage()

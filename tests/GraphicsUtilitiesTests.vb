@@ -36,7 +36,7 @@ Public Class GraphicsUtilitiesTests
     ' A function plotted as the program does it: Linear mode, 128 points on -10..10, its module shown.
     Private Function Plot(ByVal Expresion As String) As AutoSystemCalc
         Dim Sys As New AutoSystemCalc(FunctionManager.Add(Expresion))
-        Sys.VariableIsReal = VariableMain.ImaginaryConstant
+        Sys.VariableIsReal = VariableMain.Imaginary
         Sys.Scanner = New AdvancedSingleScanner(10, -10, 128)
         Visor.Add(Sys)
         CType(Visor.CurrentGoV, GraphOfVisorComplexS).Show = EGraphShowOne.Module

@@ -102,11 +102,11 @@ Public Class ScanResponseModifier
 
     Overridable Sub SetValue(ByVal S As Single)
         If intEnable Then
-            If intTargetType = ComplexTarget.ComplexReal Then
+            If intTargetType = ComplexTarget.Real Then
                 intParam.Real = intScale.Calc(S)
-            ElseIf intTargetType = ComplexTarget.ComplexModule Then
+            ElseIf intTargetType = ComplexTarget.[Module] Then
                 intParam.Module = intScale.Calc(S)
-            ElseIf intTargetType = ComplexTarget.ComplexImaginary Then
+            ElseIf intTargetType = ComplexTarget.Imaginary Then
                 intParam.Imaginary = intScale.Calc(S)
             Else
                 ' Any TargetType other than real, module or imaginary writes the angle.

@@ -275,7 +275,7 @@ Partial Public Class RootLocus2
         Do While I < intACalc.PoleCount
             Dim BRN As New Branch
             intBranchs.Add(BRN)
-            If intACalc.Singularities(I).SingularitieType = SingType.Pole Then
+            If intACalc.Singularities(I).SingularitieType = SingType.Polo Then
                 BRN.Add(intACalc.Singularities(I).Value, SingularityType.Shared)
             End If
 
@@ -284,7 +284,7 @@ Partial Public Class RootLocus2
         Do While J < intBCalc.PoleCount
             Dim BRN As New Branch
             intBranchs.Add(BRN)
-            If intBCalc.Singularities(J).SingularitieType = SingType.Pole Then
+            If intBCalc.Singularities(J).SingularitieType = SingType.Polo Then
                 BRN.Add(intBCalc.Singularities(J).Value, SingularityType.Shared)
             End If
             I = I + 1

@@ -386,7 +386,7 @@ Public MustInherit Class RootLocusBase
                 If .Order > 1 Then
                     fct = BVMathFunctions.Power(fct, New ComplexUndefinied(.Order, 0))
                 End If
-                If .SingularitieType = SingType.Pole Then
+                If .SingularitieType = SingType.Polo Then
                     sInS *= fct
                 Else
                     Try
@@ -436,7 +436,7 @@ Public MustInherit Class RootLocusBase
                     End If
                 End If
                 If .Order > 1 Then sngPartialAngle *= .Order
-                If .SingularitieType = SingType.Pole Then
+                If .SingularitieType = SingType.Polo Then
                     dblAngle -= sngPartialAngle
                 Else
                     dblAngle += sngPartialAngle

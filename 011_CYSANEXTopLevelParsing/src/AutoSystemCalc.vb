@@ -41,7 +41,7 @@ Public Class AutoSystemCalc
 		MyBase.New([Function])
 		' Every instance starts with its own scanner.
 		intBr = New AdvancedSingleScanner(10, -10, 200)
-		intRealIsScanVariable = VariableMain.No
+		intRealIsScanVariable = VariableMain.UnKnown
 	End Sub
 	Public Property Scanner() As LinearSingleScanner
 		Get
@@ -88,7 +88,7 @@ Public Class AutoSystemCalc
 	''' otherwise at (2, 0).
 	''' </summary>
 	Public Overrides Function Calc(ByVal s As Double) As CYSANEX.Math.ComplexUndefinied
-		If Me.intRealIsScanVariable <> VariableMain.Frequency Then
+		If Me.intRealIsScanVariable <> VariableMain.Real Then
 			Return Me.intFunction.Calc(New ComplexUndefinied(s, 0))
 		Else
 			Return Me.intFunction.Calc(New ComplexUndefinied(0, s))

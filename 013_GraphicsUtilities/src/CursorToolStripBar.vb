@@ -705,7 +705,7 @@ Public Class CursorToolStripBar
             Dim Cmpl As CYSANEX.Math.ComplexUndefinied
             ' The sample value is passed as the real part, unless the graph declares x as its real
             ' variable; in that case it becomes the imaginary part.
-            If Not TypeOf intCalc Is MidRange.IVariableIsReal OrElse CType(intCalc, MidRange.IVariableIsReal).VariableIsReal <> CYSANEX.Math.VariableMain.x Then
+            If Not TypeOf intCalc Is MidRange.IVariableIsReal OrElse CType(intCalc, MidRange.IVariableIsReal).VariableIsReal <> CYSANEX.Math.VariableMain.Real Then
                 Cmpl = MathDeleg.Calc(New CYSANEX.Math.ComplexUndefinied(x, 0))
             Else
                 Cmpl = MathDeleg.Calc(New CYSANEX.Math.ComplexUndefinied(0, x))

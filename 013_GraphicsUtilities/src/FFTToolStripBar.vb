@@ -295,7 +295,7 @@ Public Class FFTToolStripBar
             lastObj = CYSANEX.TopLevel.Parsing.FunctionManager.Add(eStringAux)
             ' Sampled over the time visor's x range, as a function plotted in Linear mode.
             Dim TimeCalc As New CYSANEX.TopLevel.Parsing.AutoSystemCalc(lastObj)
-            TimeCalc.VariableIsReal = CYSANEX.Math.VariableMain.ImaginaryConstant
+            TimeCalc.VariableIsReal = CYSANEX.Math.VariableMain.Imaginary
             TimeCalc.Scanner = New MidRange.AdvancedSingleScanner(intTimeVisor.XRange.Max, intTimeVisor.XRange.Min, 200)
             intSumSysCalc = TimeCalc
             intTimeVisor.Add(intSumSysCalc)

@@ -17,7 +17,7 @@ Public Class FrameAxisXYFull
         MyBase.New(DrawingRectangle, ArrayColors)
         ' A new axis starts linear and in degrees.
         intAxisType = EAxisType.Linear
-        intAngleType = EAngleType.DegreeAngle
+        intAngleType = EAngleType.Degree
     End Sub
 
 
@@ -208,7 +208,7 @@ Public Class FrameAxisXYFull
                 ' magnitude.
                 Return (((BVMathFunctions.DeciBell(Math.Abs(Value))) * PEscale + POriginOrdinate))
             ElseIf intAxisType = EAxisType.Radians Then
-                If intAngleType = EAngleType.RadianAngle Then
+                If intAngleType = EAngleType.Radians Then
                     Return MyBase.Calc(Value)
                 Else
                     Return MyBase.Calc(BVMathFunctions.Rad2Degree(Value))
@@ -216,7 +216,7 @@ Public Class FrameAxisXYFull
             Else
                 ' For Bearing and any other remaining type, a radian-mode axis converts
                 ' incoming degrees, so the base mapping works in radians.
-                If intAngleType = EAngleType.RadianAngle Then
+                If intAngleType = EAngleType.Radians Then
                     Return MyBase.Calc(BVMathFunctions.Degree2Rad(Value))
                 Else
                     Return MyBase.Calc(Value)
@@ -633,9 +633,9 @@ Public Class FrameAxisXYFull
                 ' drawing position.
                 yp = i * intSubAxisLblIncrement + subAxisOffsetValue
 
-                If intAngleType = EAngleType.DegreeAngle And intAxisType = EAxisType.Degree Then
+                If intAngleType = EAngleType.Degree And intAxisType = EAxisType.Degree Then
                     label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)
-                ElseIf intAngleType = EAngleType.RadianAngle And intAxisType = EAxisType.Radians Then
+                ElseIf intAngleType = EAngleType.Radians And intAxisType = EAxisType.Radians Then
                     label = CYSANEX.Math.BVStrMath.DegreeToRadianString(CSng(yp))
                     ' Numeric radian text is reformatted with the same J as the other labels.
                     If IsNumeric(label) Then
@@ -643,7 +643,7 @@ Public Class FrameAxisXYFull
                     ElseIf label = "" Then
                         label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)
                     End If
-                ElseIf intAngleType = EAngleType.DegreeAngle And intAxisType = EAxisType.Radians Then
+                ElseIf intAngleType = EAngleType.Degree And intAxisType = EAxisType.Radians Then
                     label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)
                 Else
                     label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)

@@ -128,10 +128,10 @@ Public MustInherit Class GraphOfVisorBase
     Public Overridable Property VariableIsReal() As CYSANEX.Math.VariableMain Implements MidRange.IVariableIsReal.VariableIsReal
         Get
             ' The value comes from ptrObject only when it implements IVariableIsReal; otherwise
-            ' VariableMain.Null is returned.
+            ' VariableMain.UnKnown is returned.
             If TypeOf ptrObject Is MidRange.IVariableIsReal Then
                 Return CType(ptrObject, MidRange.IVariableIsReal).VariableIsReal
-            Else : Return VariableMain.Null
+            Else : Return VariableMain.UnKnown
             End If
         End Get
         Set(ByVal value As CYSANEX.Math.VariableMain)

@@ -385,7 +385,7 @@ Partial Public Class GraphOfVisorComplexPlain
         If intLap.ZeroCount > 0 Then ReDim intCeros(intLap.ZeroCount - 1)
         For Each sng In intLap.Singularities
             UpdatePoints(sng, Ptos)
-            If sng.SingularitieType = SingType.Pole Then
+            If sng.SingularitieType = SingType.Polo Then
                 intPoles(c0) = Ptos
                 c0 += 1
             Else
