@@ -108,8 +108,6 @@ Public Enum SingType As Integer
     Zero
     AnaliticalPoint = 10
     BranchPoint = 11
-    Pole = Polo
-    Cero = Zero
 End Enum
 #End Region
 
@@ -137,10 +135,6 @@ Public Enum ComplexTarget As Integer
     Imaginary
     [Module]
     Phase
-    ComplexReal = Real
-    ComplexImaginary = Imaginary
-    ComplexModule = [Module]
-    Modul = [Module]
 End Enum
 
 #End Region
@@ -150,18 +144,10 @@ Public Enum VariableMain As Integer
     Real
     Imaginary
     UnKnown
-    Frequency = Real
-    RealConstant = Real
-    x = Real
-    ImaginaryConstant = Imaginary
-    No = UnKnown
-    Null = UnKnown
 End Enum
 Public Enum EAngleType As Integer
     Radians
     Degree
     Null
-    RadianAngle = Radians
-    DegreeAngle = Degree
 End Enum
 #End Region

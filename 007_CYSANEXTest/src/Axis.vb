@@ -40,6 +40,27 @@ Public Class Axis
         w = 1
     End Sub
 
+    ''' <summary>
+    ''' Draws the segment from O to O + l*(x, y, z) through the camera, and the label at its end
+    ''' when LabelVisible.
+    ''' </summary>
+    Public Overrides Sub Draw(ByVal Device As Direct3D.Device, ByVal camera As Samples.DirectX.UtilityToolkit.ModelViewerCamera)
+        If lin Is Nothing Then lin = New Direct3D.Line(Device)
+        verts(0) = O
+        verts(1) = New Vector3(O.X + l * x, O.Y + l * y, O.Z + l * z)
+        lin.Width = w
+        lin.Begin()
+        lin.DrawTransform(verts, camera.WorldMatrix * camera.ViewMatrix * camera.ProjectionMatrix, Color.White)
+        lin.End()
+        If Not intLabelVisible Then Exit Sub
+        If drawingFont Is Nothing Then
+            currentFont = New System.Drawing.Font("Arial", 10)
+            drawingFont = New Direct3D.Font(Device, currentFont)
+        End If
+        Dim p As Vector3 = Vector3.Project(verts(1), Device.Viewport, camera.ProjectionMatrix, camera.ViewMatrix, camera.WorldMatrix)
+        drawingFont.DrawText(Nothing, intLabel, CInt(p.X), CInt(p.Y), Color.White)
+    End Sub
+
     Public Property LabelVisible() As Boolean
         Get
             Return intLabelVisible

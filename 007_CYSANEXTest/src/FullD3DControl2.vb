@@ -128,7 +128,7 @@ Partial Public Class FullD3DControl2
         aspectRatio = CSng(desc.Width) / CSng(desc.Height)
         ' The field of view is pi/4 (45 degrees) with near and far planes at 0.1 and 1000. The
         ' aspect ratio follows the back buffer, e.g. 640 / 480 = 1.333.
-        camera.SetProjectionParameters(CSng(Math.PI) / 4, aspectRatio, 0.1F, 1000.0F)
+        camera.SetProjectionParameters(CSng(System.Math.PI) / 4, aspectRatio, 0.1F, 1000.0F)
         camera.SetWindow(desc.Width, desc.Height)
         camera.MaximumRadius = 30
 

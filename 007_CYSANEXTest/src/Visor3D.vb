@@ -29,6 +29,23 @@ Partial Public Class Visor3D
 
     Private intState As EngineState
 
+    Public Sub New()
+        intState = EngineState.Initializing
+        Max3DValue = defaultMax3DValue
+        intScale = New BVScale
+        Cutil = New RGBFunctions
+        htblOverflows = New List(Of Integer())
+        htblNegOverflows = New List(Of Integer())
+        NumberOfPoints = constVerticesPerEdge
+        intArea = New Areaf(New RangeF(-DefaultLimit, DefaultLimit), New RangeF(-DefaultLimit, DefaultLimit))
+        intAutoScale = True
+        intXAxis = New Axis
+        intYAxis = New Axis : intYAxis.IsVertical = True
+        intZAxis = New Axis : intZAxis.IsTrasversal = True
+        ResetScale()
+        intState = EngineState.Ready
+    End Sub
+
     Public Sub Initilize(ByVal Device As Microsoft.DirectX.Direct3D.Device)
         ' Position is three floats at byte offset 0, so the colour starts at offset 12 (3 x 4
         ' bytes) as four floats. This layout must match the Vertex structure written to the vertex
@@ -215,7 +232,7 @@ Partial Public Class Visor3D
     Public Sub ResetScale()
         ' A linear modulus cannot be negative, so the screen range starts at 0. dB values and the
         ' other targets can be negative, so they use -1 to 1.
-        If intShow = ComplexTarget.Module AndAlso intAxisType <> garviTor.EAxisType.EdBs Then
+        If intShow = ComplexTarget.Module AndAlso intAxisType <> garviTor.EAxisType.Decibell Then
             intScale.ResetScreen(1, 0)
         Else
             intScale.ResetScreen(1, -1)
@@ -239,7 +256,7 @@ Partial Public Class Visor3D
                 Else
                     intPlanoComplejo(i, j) = intPlanoComplejoCU(i, j).Angle
                 End If
-                If intAxisType = garviTor.EAxisType.EdBs Then
+                If intAxisType = garviTor.EAxisType.Decibell Then
                     ' 20*log10 of a modulus of 10 gives 20 dB. Log10 returns -Infinity for 0 and
                     ' NaN for negative input, which can happen with the real or imaginary part.
                     intPlanoComplejo(i, j) = 20 * System.Math.Log10(intPlanoComplejo(i, j))
@@ -305,7 +322,7 @@ Partial Public Class Visor3D
                 intPlanoComplejo(indexX, indexY) = value.Angle
             End If
 
-            If intAxisType = garviTor.EAxisType.EdBs Then
+            If intAxisType = garviTor.EAxisType.Decibell Then
                 intPlanoComplejo(indexX, indexY) = 20 * System.Math.Log10(intPlanoComplejo(indexX, indexY))
             End If
 

@@ -410,9 +410,14 @@ Partial Public Class WindowRange
     End Sub
 
     Private Sub UpdateRects()
-        Dim xMin As Integer = CInt(objVisor2D.SCalcX(intRange.Min))
-        Dim xMax As Integer = CInt(objVisor2D.SCalcX(intRange.Max))
-        Dim yy As Integer = CInt(objVisor2D.SCalcY(0))
+        Dim x1 As Double = objVisor2D.SCalcX(intRange.Min)
+        Dim x2 As Double = objVisor2D.SCalcX(intRange.Max)
+        Dim y0 As Double = objVisor2D.SCalcY(0)
+        ' On a log or dB axis a bound or y = 0 has no pixel: the hit areas stay as they were.
+        If Not (Math.Abs(x1) + Math.Abs(x2) + Math.Abs(y0) < Integer.MaxValue) Then Exit Sub
+        Dim xMin As Integer = CInt(x1)
+        Dim xMax As Integer = CInt(x2)
+        Dim yy As Integer = CInt(y0)
         intRects(0) = New Rectangle(xMin, yy - 10, 20, 20)
         intRects(2) = New Rectangle(xMax - 20, yy - 10, 20, 20)
         intRects(1) = New Rectangle(xMin + 20, yy - 10, Math.Max(0, xMax - xMin - 40), 20)
