@@ -8,7 +8,7 @@ Imports Xunit
 
 Public Class CYSANEXTestTests
     ' The main window as Main builds it, with the stand-in framework, shown so that Load runs.
-    Private Shared Sub WithMainWindow(ByVal job As Action(Of FormBodeViewer))
+    Friend Shared Sub WithMainWindow(ByVal job As Action(Of FormBodeViewer))
         Using fw As New Framework()
             Dim f As New FormBodeViewer(fw)
             f.Show()
@@ -21,14 +21,14 @@ Public Class CYSANEXTestTests
     End Sub
 
     ' A private field of the window; a WithEvents field is a property.
-    Private Shared Function Field(Of T)(ByVal o As Object, ByVal name As String) As T
+    Friend Shared Function Field(Of T)(ByVal o As Object, ByVal name As String) As T
         Const flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
         Dim p As PropertyInfo = o.GetType().GetProperty(name, flags)
         If p IsNot Nothing Then Return CType(p.GetValue(o), T)
         Return CType(o.GetType().GetField(name, flags).GetValue(o), T)
     End Function
 
-    Private Shared Function Texts(ByVal nodes As TreeNodeCollection) As String()
+    Friend Shared Function Texts(ByVal nodes As TreeNodeCollection) As String()
         Return nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
     End Function
 
