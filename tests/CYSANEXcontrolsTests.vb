@@ -37,6 +37,8 @@ Public Class CYSANEXcontrolsTests
             Dim e = LastScroll(bar, 95, True)
             Assert.Equal(100.0F, bar.Value)
             Assert.Equal(ScrollEventType.Last, e.Type)
+            Assert.Equal(95, e.OldValue)
+            Assert.Equal(100, e.NewValue)
         Next
     End Sub
 

@@ -71,17 +71,17 @@ Imports System.Math
 
             If gap = intMin Then
                 Me.OnScroll(New ScrollEventArgs(ScrollEventType.First, _
-                intValue, i, ScrollOrientation.VerticalScroll))
+                i, intValue, ScrollOrientation.VerticalScroll))
             ElseIf gap = intMax Then
                 ' These events report VerticalScroll orientation, the same as the base class.
                 Me.OnScroll(New ScrollEventArgs(ScrollEventType.Last, _
-                intValue, i, ScrollOrientation.VerticalScroll))
+                i, intValue, ScrollOrientation.VerticalScroll))
             ElseIf intValue > i Then
                 Me.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, _
-                intValue, i, ScrollOrientation.VerticalScroll))
+                i, intValue, ScrollOrientation.VerticalScroll))
             Else
                 Me.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, _
-                intValue, i, ScrollOrientation.VerticalScroll))
+                i, intValue, ScrollOrientation.VerticalScroll))
             End If
         End If
     End Sub

@@ -122,10 +122,10 @@ Public Class ScrollBar
             intValue = intMax
             ' Both subclasses report VerticalScroll orientation.
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.Last, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         Else
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         End If
     End Sub
 
@@ -137,10 +137,10 @@ Public Class ScrollBar
         If intValue > intMax Then
             intValue = intMax
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.Last, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         Else
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.SmallIncrement, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         End If
     End Sub
 
@@ -152,10 +152,10 @@ Public Class ScrollBar
         If intValue < intMin Then
             intValue = intMin
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.First, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         Else
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.SmallDecrement, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         End If
     End Sub
 
@@ -167,10 +167,10 @@ Public Class ScrollBar
         If intValue < intMin Then
             intValue = intMin
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.First, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         Else
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         End If
     End Sub
 
@@ -199,17 +199,17 @@ Public Class ScrollBar
         If intValue < intMin Then
             intValue = intMin
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.First, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         ElseIf intValue > intMax Then
             intValue = intMax
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.Last, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         ElseIf e.Delta > 0 Then
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.LargeDecrement, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         Else
             Me.OnScroll(New ScrollEventArgs(ScrollEventType.LargeIncrement, _
-            intValue, i, ScrollOrientation.VerticalScroll))
+            i, intValue, ScrollOrientation.VerticalScroll))
         End If
         ' The step methods leave the thumb where it is, so every caller must reposition it
         ' afterwards.
