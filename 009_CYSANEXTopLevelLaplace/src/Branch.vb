@@ -1,4 +1,3 @@
-Imports CYSANEX.Math
 ''' <summary>
 ''' One root locus branch: the points for K &gt; 0 and those for K &lt; 0. A Shared or Both point
 ''' (the seed pole) goes to both lists.

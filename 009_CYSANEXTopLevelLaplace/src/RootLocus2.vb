@@ -5,7 +5,7 @@ Imports garviTor, CYSANEX.TopLevel.Parsing, CYSANEX.Math
 Partial Public Class RootLocus2
     Inherits CYSANEX.TopLevel.Laplace.RootLocusBase
 
-    ' Set by Initialize, which runs from the base constructor, so no initialisers here.
+    ' No initialisers: Initialize, run from the base constructor, sets the ones it uses.
     Protected intNumberOfPoints As Single
     Protected intLRVectorPlus As List(Of ComplexUndefinied)
     Protected intLRVectorMinus As List(Of ComplexUndefinied)
