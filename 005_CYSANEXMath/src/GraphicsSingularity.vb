@@ -55,6 +55,7 @@ Public Class GraphicsSingularity
 
 #Region "Propiedades"
 
+    <System.Xml.Serialization.XmlIgnore()> _
     Public Property Icon() As System.Drawing.Icon Implements IIconnable.Icon
         Get
             If intSingularitieType = SingType.Polo Then

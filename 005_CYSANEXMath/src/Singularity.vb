@@ -72,7 +72,7 @@ Partial Public Class Singularity
 
 #Region "Propiedades"
 
-    <System.ComponentModel.Browsable(False)> _
+    <System.ComponentModel.Browsable(False), System.Xml.Serialization.XmlIgnore()> _
     Public Property Conjugate() As Singularity
         Get
             Return intConjugate

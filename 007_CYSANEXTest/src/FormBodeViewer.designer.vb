@@ -1216,6 +1216,7 @@ Partial Class FormBodeViewer
         '
         'ParametricToolbarToolStripMenuItem
         '
+        Me.ParametricToolbarToolStripMenuItem.CheckOnClick = True
         Me.ParametricToolbarToolStripMenuItem.Name = "ParametricToolbarToolStripMenuItem"
         Me.ParametricToolbarToolStripMenuItem.Size = New System.Drawing.Size(179, 22)
         Me.ParametricToolbarToolStripMenuItem.Text = "Parametric Toolbar"

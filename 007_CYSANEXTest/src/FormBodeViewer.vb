@@ -105,7 +105,7 @@ Partial Public Class FormBodeViewer
     Private ZoomToolBar As ZoomToolStrip
     Private RLToolBar As RLStripToolBar
     Private FRToolBar As FindRootToolStripBar
-    Private FFTToolBar As FFTToolStripBar
+    Private WithEvents FFTToolBar As FFTToolStripBar
 
     Private MainScanner As AdvancedSingleScanner
 
@@ -321,7 +321,7 @@ Partial Public Class FormBodeViewer
 
         ParamToolBar = New ParametricsToolStripBar(ToolStripContainer1)
         ParamToolBar.Location = New Point(0, 25)
-        ParamToolBar.Visible = False
+        ParamToolBar.ToolBarIsVisible = False
 
         CursorToolBar = New CursorToolStripBar(intVisorM, ToolStripContainer1)
         CursorToolBar.Container.Location = New Point(0, 25)
@@ -644,7 +644,7 @@ Partial Public Class FormBodeViewer
         For Each TN In TNC
             If TN.Parent Is ParentNode Then
                 RemoveControledNode = TN
-                TreeViewItems.Nodes.Remove(TN)
+                TN.Remove()
                 Exit Function
             End If
         Next
@@ -749,6 +749,8 @@ Partial Public Class FormBodeViewer
             SystemCalc = htblfnSysC(fn)
         Else
             SystemCalc = New AutoSystemCalc(fn)
+            ' Bode or Linear variable, as AddFn2Graph sets it.
+            SystemCalc.VariableIsReal = If(ToolStripComboBoxMainOptions.SelectedIndex = 1, VariableMain.Real, VariableMain.Imaginary)
             SystemCalc.Scanner = MainScanner
             htblfnSysC.Add(fn, SystemCalc)
         End If
@@ -809,7 +811,7 @@ Partial Public Class FormBodeViewer
         Dim nd As TreeNode = htblObjNode.Item(LapFn)
         If Sing.SingularitieType = SingType.Zero Then
             If Sing.IsConjugated Then
-                AddSubNode(nd, Sing.Conjugate, Sing.Conjugate.Name, ImageIndexes.ConjugatedSingularityCero)
+                AddSubNode(nd, Sing, Sing.Name, ImageIndexes.ConjugatedSingularityCero)
                 ' Singularity icons in the list view use the tree image index less 2.
                 AddListViewItem(Sing.Name, Sing, ImageIndexes.ConjugatedSingularityCero - 2)
             Else
@@ -964,20 +966,10 @@ Partial Public Class FormBodeViewer
     End Sub
 
     Private Sub RemoveFunction(ByVal Fn As FunctionBase)
-        ' The main graph table is searched first, then the phase table; a function in neither
-        ' breaks into the debugger and nothing is removed.
-        If htblfnGoV.ContainsKey(Fn) Then
-            Dim Gov As GraphicsObjects.GraphOfVisorSimple = htblfnGoV.Item(Fn)
-            htblfnGoV.Remove(Fn)
-            RemoveFunction(Fn, Gov)
-        ElseIf htblfnGoVP.ContainsKey(Fn) Then
-            Dim Gov As GraphicsObjects.GraphOfVisorSimple = htblfnGoVP.Item(Fn)
-            htblfnGoVP.Remove(Fn)
-            RemoveFunction(Fn, Gov)
-        Else
-            Stop
-            Exit Sub
-        End If
+        ' Gov stays Nothing for a function without a module graph.
+        Dim Gov As GraphicsObjects.GraphOfVisorSimple = Nothing
+        htblfnGoV.TryGetValue(Fn, Gov)
+        RemoveFunction(Fn, Gov)
     End Sub
 
     Private Sub RemoveFunction(ByVal Fn As FunctionBase, ByVal Gov As GraphicsObjects.GraphOfVisorSimple)
@@ -986,8 +978,11 @@ Partial Public Class FormBodeViewer
             Exit Sub 'No Nos hemos arrepentido
         End If
 
-        'Removemos el grafico
-        RemoveGraph(Gov)
+        'Removemos el grafico (module and phase graphs, whichever exist)
+        If Gov IsNot Nothing Then RemoveGraph(Gov)
+        htblfnGoV.Remove(Fn)
+        If htblfnGoVP.ContainsKey(Fn) Then RemoveGraph(htblfnGoVP.Item(Fn))
+        htblfnGoVP.Remove(Fn)
 
         'Removemos el sistema de control
         If htblfnSysC.ContainsKey(Fn) Then
@@ -1089,6 +1084,16 @@ Partial Public Class FormBodeViewer
         RemoveFunction()
     End Sub
 
+    ''' <summary>
+    ''' File > New does the same. The nodes are copied first, since each removal moves one to the
+    ''' recycle bin.
+    ''' </summary>
+    Private Sub ClearFunctionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearFunctionToolStripMenuItem.Click, NewToolStripMenuItem.Click
+        For Each nd As TreeNode In tnParseableFn.Nodes.Cast(Of TreeNode).Concat(tnLaplaceFn.Nodes.Cast(Of TreeNode)).ToArray
+            RemoveFunction(CType(htblNodeObj(nd), FunctionBase))
+        Next
+    End Sub
+
     Private Sub ToolStripMenuItemAddFn2Graph_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemAddFn2Graph.Click
         If TypeOf selectedObj Is CYSANEX.TopLevel.Parsing.FunctionBase Then
             AddFn2Graph(CType(selectedObj, CYSANEX.TopLevel.Parsing.FunctionBase))
@@ -1126,7 +1131,7 @@ Partial Public Class FormBodeViewer
         End If
     End Sub
 
-    Private Sub ToolStripMenuItemRemoveGraph_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveGraphToolStripMenuItem.Click
+    Private Sub ToolStripMenuItemRemoveGraph_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveGraphToolStripMenuItem.Click, ToolStripMenuItem5.Click
         If TypeOf selectedObj Is GraphicsObjects.GraphOfVisorSimple Then
             If MsgBox("Are you sure to remove selected Graph?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.No Then
                 Exit Sub
@@ -1764,12 +1769,13 @@ Partial Public Class FormBodeViewer
         Dim Func As TopLevel.Parsing.Function
         Dim Grph As GraphOfVisorComplexS
         Dim Paramt As math.Parameter = CreateParameter()
-        Paramt.Real = 2
         With AddParameterForControl(Paramt)
             .Enable = True
         End With
         ParamToolBar.Scanner.ScannerProperties.Range = New RangeF(0.1, 4)
         ParamToolBar.Scanner.ScannerProperties.NumberOfPoints = 20
+        ' Set after the range, which moves the enabled parameter to its minimum.
+        Paramt.Real = 2
 
         ' The layout is forced to split mode before the FFT bar is attached. intVisorP then
         ' renders into VisorCtlPH2.
@@ -1976,6 +1982,7 @@ Partial Public Class FormBodeViewer
 
                     selectedObj = sender
                     RLToolBar.SelectedSingularity = CType((sender), Singularity)
+                    SelectedSing = CType((sender), Singularity)
                     PropertyGrid1.SelectedObject = sender
                     ParamToolBar.SelectedParameter = sender
                     ToolStripMenuItemRemoveSings.Enabled = True
@@ -2124,25 +2131,26 @@ Partial Public Class FormBodeViewer
             If LapFn.SingCount > 0 Then
                 Dim sing As Singularity
                 For Each sing In LapFn.Singularities
-                    ' Icons: zero 6, conjugated zero 8, pole or any other non-zero type 7,
-                    ' conjugated 9.
+                    ' Icons: zero 7, conjugated zero 9, pole or any other non-zero type 6,
+                    ' conjugated 8.
                     If sing.SingularitieType = SingType.Zero Then
-                        If sing.IsConjugated Then
-                            AddListViewItem(sing.Name, sing, 8)
-                        Else
-                            AddListViewItem(sing.Name, sing, 6)
-                        End If
-                    Else
                         If sing.IsConjugated Then
                             AddListViewItem(sing.Name, sing, 9)
                         Else
                             AddListViewItem(sing.Name, sing, 7)
+                        End If
+                    Else
+                        If sing.IsConjugated Then
+                            AddListViewItem(sing.Name, sing, 8)
+                        Else
+                            AddListViewItem(sing.Name, sing, 6)
                         End If
                     End If
                 Next
             End If
         End If
 
+        Me.LapFn = LapFn
         PropertyGrid1.SelectedObject = LapFn
         RLToolBar.LaplaceSelectedObject = LapFn
         ToolStripButtonShow3D.Enabled = True
@@ -2273,6 +2281,10 @@ Partial Public Class FormBodeViewer
         Next
     End Sub
 
+    Private Sub OnFFTFunctionCreated(ByVal sender As Object, ByVal e As CollectionChangedEventArgs) Handles FFTToolBar.FunctionCreated
+        AddFunction(CType(e.ObjectChanged, FunctionBase))
+    End Sub
+
     Private Sub On3DVisor_change(ByVal sender As Object, ByVal e As EventArgs)
         Refresh3DGraph()
     End Sub
@@ -2285,15 +2297,15 @@ Partial Public Class FormBodeViewer
             Exit Sub
         End If
 
-        ' The first function shown is stored and subscribed, so each later data change re-runs
+        ' The function shown is stored and subscribed, so each later data change re-runs
         ' the 3D display through the button handler. And evaluates both operands.
         If Me.Selected3Dfn Is Nothing And Not Selected3Dfn Is Nothing Then
             Me.Selected3Dfn = Selected3Dfn
             AddHandler Selected3Dfn.DataChange, AddressOf ToolStripButtonShow3D_Click
         ElseIf Selected3Dfn Is Me.Selected3Dfn Then
-        ElseIf Selected3Dfn IsNot selectedObj Then
-            RemoveHandler Selected3Dfn.DataChange, AddressOf ToolStripButtonShow3D_Click
-            Selected3Dfn = CType(selectedObj, FunctionBase)
+        Else
+            RemoveHandler Me.Selected3Dfn.DataChange, AddressOf ToolStripButtonShow3D_Click
+            Me.Selected3Dfn = Selected3Dfn
             AddHandler Selected3Dfn.DataChange, AddressOf ToolStripButtonShow3D_Click
         End If
 
@@ -2357,6 +2369,8 @@ Partial Public Class FormBodeViewer
         If Me.InvokeRequired Then
             DelPtr = New simpleDelegate(AddressOf Show3DSelectedFunction)
             BeginInvoke(DelPtr)
+        ElseIf sender Is ToolStripButtonShow3D AndAlso TypeOf selectedObj Is FunctionBase Then
+            Show3DSelectedFunction(CType(selectedObj, FunctionBase))
         Else
             Show3DSelectedFunction()
         End If
@@ -2383,6 +2397,7 @@ Partial Public Class FormBodeViewer
             If intVisorM.Contains(c) Then
                 sys = CType(htblfnSysC(key), AutoSystemCalc)
                 sys.Scanner.Range = intVisorM.XRange
+                sys.Reset()
                 sys.Storage()
             End If
         Next
@@ -2576,19 +2591,37 @@ Partial Public Class FormBodeViewer
 
 #Region " Menu: File "
 
-    Private Sub ToolStripMenuItemSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemSave.Click
+    ''' <summary>
+    ''' The file last chosen by Save As or Open; Save writes to it.
+    ''' </summary>
+    Private strFileName As String
 
+    Private Sub ToolStripMenuItemSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemSave.Click
+        If strFileName Is Nothing Then
+            SaveAsToolStripMenuItem_Click(sender, e)
+        Else
+            saveXml(strFileName)
+        End If
+    End Sub
+
+    Private Sub SaveAsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveAsToolStripMenuItem.Click
+        Dim dlg As New SaveFileDialog
+        dlg.Filter = "XML files (*.xml)|*.xml|All files (*.*)|*.*"
+        If dlg.ShowDialog() = DialogResult.OK Then
+            strFileName = dlg.FileName
+            saveXml(strFileName)
+        End If
     End Sub
 
     ''' <summary>
     ''' Every function key in htblfnGoV is written, one XML document after another, to the same
     ''' stream.
     ''' </summary>
-    Private Sub saveXml()
-        If File.Exists("D:\test.xml") Then
-            File.Delete("D:\test.xml")
+    Private Sub saveXml(ByVal FileName As String)
+        If File.Exists(FileName) Then
+            File.Delete(FileName)
         End If
-        Dim sw As New StreamWriter("D:\test.xml")
+        Dim sw As New StreamWriter(FileName)
         Dim xs As XmlSerializer
         Dim f As FunctionBase
 
@@ -2610,6 +2643,7 @@ Partial Public Class FormBodeViewer
         If FnProp Is Nothing Then System.Diagnostics.Debugger.Break() : Exit Sub
 
         FormPropertyEditorUI.Editor.Value = FnProp.Expresion
+        FormPropertyEditorUI.Editor.Reload()
         ' The handler is attached before ShowDialog because ShowDialog blocks until the editor
         ' closes. Hiding the editor is what writes the value back.
         AddHandler FormPropertyEditorUI.Editor.VisibleChanged, AddressOf OnFormExpresionHide
@@ -2632,7 +2666,45 @@ Partial Public Class FormBodeViewer
     End Sub
 
     Private Sub ToolStripMenuItemOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemOpen.Click
+        Dim dlg As New OpenFileDialog
+        dlg.Filter = "XML files (*.xml)|*.xml|All files (*.*)|*.*"
+        If dlg.ShowDialog() = DialogResult.OK Then
+            strFileName = dlg.FileName
+            openXml(strFileName)
+        End If
+    End Sub
 
+    ''' <summary>
+    ''' Reads back what saveXml wrote: each XML document in turn, its type from its root element,
+    ''' added to the tree and the module graph. Anything else is refused with a message.
+    ''' </summary>
+    Private Sub openXml(ByVal FileName As String)
+        Dim xs As XmlSerializer
+        Dim xr As System.Xml.XmlReader
+        Dim f As FunctionBase
+
+        For Each strDoc As String In File.ReadAllText(FileName).Split(New String() {"<?xml"}, StringSplitOptions.RemoveEmptyEntries)
+            Try
+                xr = System.Xml.XmlReader.Create(New StringReader("<?xml" & strDoc))
+                xr.MoveToContent()
+                If xr.Name = GetType(LaplaceFunction).Name Then
+                    xs = New XmlSerializer(GetType(LaplaceFunction))
+                Else
+                    xs = New XmlSerializer(GetType([Function]))
+                End If
+                f = CType(xs.Deserialize(xr), FunctionBase)
+            Catch ex As Exception
+                MessageManager.Send(Me, New MessageEventArgs("Not a functions file: " & FileName, MessageEventArgs.EMessageType.Alert_Error))
+                Exit Sub
+            End Try
+            AddFunction(f)
+            If TypeOf f Is LaplaceFunction Then
+                For Each sng As Singularity In CType(f, LaplaceFunction).Singularities
+                    AddSing(sng, CType(f, LaplaceFunction))
+                Next
+            End If
+            AddFn2Graph(f)
+        Next
     End Sub
 
     Private Sub ToolStripButtonAutoRefresh2D_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonAutoRefresh2D.Click
@@ -2654,7 +2726,7 @@ Partial Public Class FormBodeViewer
         ElseIf sender Is ToolStripMenuItemFFTToolBar Then
             FFTToolBar.Visible = mnuItm.Checked
         ElseIf sender Is ParametricToolbarToolStripMenuItem Then
-            ParamToolBar.Visible = mnuItm.Checked
+            ParamToolBar.ToolBarIsVisible = mnuItm.Checked
         ElseIf sender Is ToolStripMenuItemZoomToolbar Then
             ZoomToolBar.Visible = mnuItm.Checked
         ElseIf sender Is ToolStripMenuItemRootFinderToolBar Then

@@ -1,10 +1,10 @@
-Imports CYSANEX.Math
 ''' <summary>
 ''' F(s) = K·Π(1 - s/zᵢ)^n / Π(1 - s/pᵢ)^n, a plain s factor for a singularity at the origin. K is
 ''' the function's Value (the gain set through Real), so F(0) = K. Any singularity that is not a
 ''' Polo counts as a zero.
 ''' </summary>
 <CLSCompliant(True)> _
+<System.Xml.Serialization.XmlInclude(GetType(GraphicsSingularity))> _
 Public Class LaplaceFunction
     Inherits CYSANEX.TopLevel.Parsing.FunctionBase
 
@@ -36,10 +36,16 @@ Public Class LaplaceFunction
     ''' <summary>
     ''' A new array on each call, so callers may remove while looping over it.
     ''' </summary>
-    Public ReadOnly Property Singularities() As Singularity()
+    Public Property Singularities() As Singularity()
         Get
             Return intSings.ToArray
         End Get
+        Set(ByVal value As Singularity())
+            ' Read back from a file: each singularity is added.
+            For Each sng As Singularity In value
+                Add(sng)
+            Next
+        End Set
     End Property
 
     Public ReadOnly Property SingCount() As Integer

@@ -110,8 +110,8 @@ Public Class FormEditor
 #Region "Events"
 
   ''' <summary>
-  ''' ButtonOK has no DialogResult and both buttons only hide the form, so callers read IsCanceled
-  ''' and Value. The instance stays usable afterwards.
+  ''' Both buttons end the dialog and hide the form; callers read IsCanceled and Value. The
+  ''' instance stays usable afterwards.
   ''' </summary>
   Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
     IntValue = qcTextEditor.Text
@@ -125,6 +125,8 @@ Public Class FormEditor
   End Sub
 
   Protected Sub StartClose()
+    ' Ends ShowDialog; under Mono a Hide alone leaves the owner window disabled.
+    Me.DialogResult = If(IntIsCanceled, DialogResult.Cancel, DialogResult.OK)
     Me.Hide()
   End Sub
 

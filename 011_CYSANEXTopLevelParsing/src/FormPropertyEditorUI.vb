@@ -19,7 +19,8 @@ Public Class FormPropertyEditorUI
         ' A null value is shown as an empty string.
         If Not CurrentValue Is Nothing Then str = CurrentValue.ToString()
 
-        myControl.Value = str
+        ' The grid also calls this while painting (GetEditStyle); an open editor keeps its text.
+        If Not myControl.Visible Then myControl.Value = str
         Return myControl
 
     End Function

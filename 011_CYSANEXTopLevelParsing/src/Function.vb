@@ -33,7 +33,7 @@ Public Class [Function]
 
     ''' <summary>The expresions for the function</summary>
     <System.ComponentModel.Browsable(False)> _
-    Public ReadOnly Property Expresions() As String()
+    Public Property Expresions() As String()
         Get
             Dim cnt As Integer
             Dim rvalue(intArrItm.Count - 1) As String
@@ -43,6 +43,15 @@ Public Class [Function]
             Next
             Return rvalue
         End Get
+        Set(ByVal value As String())
+            ' Read back from a file: one parsed header per expression, as FunctionManager.Add makes.
+            For Each strExp As String In value
+                Dim FuncHead As New FunctionHeader(Me)
+                Add(FuncHead)
+                CType(FuncHead, FunctionItem).Expresion = strExp
+                FunctionManager.Parse(FuncHead)
+            Next
+        End Set
     End Property
 
     <System.ComponentModel.Browsable(False)> _

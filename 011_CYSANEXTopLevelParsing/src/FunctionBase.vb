@@ -94,6 +94,7 @@ Public MustInherit Class FunctionBase
         End Set
     End Property
 
+    <System.Xml.Serialization.XmlIgnore()> _
     Public Property Icon() As Icon Implements garviTor.IIconnable.Icon
         Get
             Return ico
