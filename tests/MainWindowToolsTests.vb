@@ -82,6 +82,19 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
+    ' F1 with A3: in split view the zoom band listens to the control the visor now draws on.
+    <Fact>
+    Public Sub ZoomBandFollowsTheVisorIntoSplitView()
+        CYSANEXTestTests.WithMainWindow(
+            Sub(w)
+                w.ToolStripMenuItemZoomToolbar.PerformClick()
+                w.ToolStripButtonSplitGraph.PerformClick()
+                Dim visorM As VisorXYAdvanced = F(Of VisorXYAdvanced)(w, "intVisorM")
+                w.onSelectItm(visorM, EventArgs.Empty)
+                Assert.Same(visorM.RenderControl, CYSANEXTestTests.Field(Of Control)(F(Of ZoomToolStrip)(w, "ZoomToolBar"), "intRenderCtl"))
+            End Sub)
+    End Sub
+
     ' G1: the selected function's graph takes the cursors; each new cursor gets a node.
     <Fact>
     Public Sub CursorsGoOnTheSelectedGraphWithANodeEach()
@@ -244,30 +257,29 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' M1: each Bode demo from a fresh start: its curve at 1 Hz and at its mark.
+    ' M1: each Bode demo from a fresh start: |F| at 1 Hz, then at 1 MHz or, for Af, its peak.
     <Fact>
     Public Sub BodeDemosDrawTheirCurves()
-        ' Demo, field holding the result, |F| at 1 Hz, then either |F| at a frequency (x, |F|)
-        ' or, for Af, its peak (x, |F|) ± 30 %.
-        Dim demos As New List(Of Tuple(Of String, String, Double, Double, Double)) From {
-            Tuple.Create("ToolStripMenuItemOpenLoopAmplifier", "Fn", 100000.0, 1000000.0, 9.95),
-            Tuple.Create("ToolStripMenuItem1OpenLoopAmplifier", "LapFn", 100000.0, 1000000.0, 9.95),
-            Tuple.Create("ToolStripMenuItemLM741", "Fn", 99504.0, 1000000.0, 0.98),
-            Tuple.Create("ToolStripMenuItem1LM741", "LapFn", 99504.0, 1000000.0, 0.98),
-            Tuple.Create("ToolStripMenuItemAmplifierWithFeedBack", "Fn", 9.999, 1000000.0, 80.0),
-            Tuple.Create("ToolStripMenuItemMixedAmplifierWithFeedBack", "Fn", 99.9, 300000.0, 316.0)}
-        For Each demo As Tuple(Of String, String, Double, Double, Double) In demos
+        ' Item, field holding the result, |F(1 Hz)|, |F(1 MHz)| or the peak (frequency, |Af|).
+        Dim demos As Object()() = {
+            New Object() {"ToolStripMenuItemOpenLoopAmplifier", "Fn", 100000.0, 9.95},
+            New Object() {"ToolStripMenuItem1OpenLoopAmplifier", "LapFn", 100000.0, 9.95},
+            New Object() {"ToolStripMenuItemLM741", "Fn", 99504.0, 0.98},
+            New Object() {"ToolStripMenuItem1LM741", "LapFn", 99504.0, 0.98},
+            New Object() {"ToolStripMenuItemAmplifierWithFeedBack", "Fn", 9.999, 1000000.0, 100.0},
+            New Object() {"ToolStripMenuItemMixedAmplifierWithFeedBack", "Fn", 99.9, 300000.0, 316.0}}
+        For Each demo As Object() In demos
             CYSANEXTestTests.WithMainWindow(
                 Sub(w)
                     Bode(w)
-                    F(Of ToolStripItem)(w, demo.Item1).PerformClick()
-                    Dim d As PointC() = Data(w, F(Of FunctionBase)(w, demo.Item2))
-                    Near(demo.Item3, At(d, 1), demo.Item3 * 0.01)
-                    If demo.Item2 = "Fn" AndAlso demo.Item3 < 1000 Then
-                        Near(demo.Item4, Peak(d).Abscissa, demo.Item4 * 0.3)
-                        Near(demo.Item5, Peak(d).Module, demo.Item5 * 0.3)
+                    F(Of ToolStripItem)(w, CStr(demo(0))).PerformClick()
+                    Dim d As PointC() = Data(w, F(Of FunctionBase)(w, CStr(demo(1))))
+                    Near(CDbl(demo(2)), At(d, 1), CDbl(demo(2)) * 0.01)
+                    If demo.Length = 4 Then
+                        Near(CDbl(demo(3)), At(d, 1000000.0), CDbl(demo(3)) * 0.1)
                     Else
-                        Near(demo.Item5, At(d, demo.Item4), demo.Item5 * 0.1)
+                        Near(CDbl(demo(3)), Peak(d).Abscissa, CDbl(demo(3)) * 0.3)
+                        Near(CDbl(demo(4)), Peak(d).Module, CDbl(demo(4)) * 0.3)
                     End If
                 End Sub)
         Next

@@ -189,9 +189,10 @@ Partial Public MustInherit Class GraphicsToolWVisor : Implements IGraphics
             Return intVisor2D
         End Get
         Set(ByVal Value As IVisorBase)
-            ' Assigning the current visor or Nothing leaves the subscriptions untouched, so no
-            ' handler is attached twice.
-            If Value Is intVisor2D Then Exit Property
+            ' Assigning the current visor on the same control, or Nothing, leaves the subscriptions
+            ' untouched, so no handler is attached twice; a visor moved to another control (split
+            ' view) is followed there.
+            If Value Is intVisor2D AndAlso intRenderCtl Is intVisor2D.RenderControl Then Exit Property
             If Value Is Nothing Then Exit Property
             ' Handlers are detached before the fields are replaced, because RemoveHandler
             ' needs the old control and visor instances.
