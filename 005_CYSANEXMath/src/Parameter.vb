@@ -35,7 +35,7 @@ Public Class Parameter
 #End Region
 
 #Region " Propiedades "
-    <System.ComponentModel.Category("Value"), System.ComponentModel.Description("Valor del Parámetro")> _
+    <System.ComponentModel.Category("Values"), System.ComponentModel.Description("Valor del Parámetro")> _
     Public Overridable Property Value() As CYSANEX.Math.ComplexUndefinied
         Get
             Return Me.intValue
@@ -50,7 +50,7 @@ Public Class Parameter
             End If
         End Set
     End Property
-    <System.ComponentModel.Description("Valor de la parte real del Parámetro"), System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Description("Valor de la parte real del Parámetro"), System.ComponentModel.Category("Values")> _
     Public Overridable Property Real() As Double
         Get
             Return Me.intValue.Real
@@ -64,7 +64,7 @@ Public Class Parameter
             End If
         End Set
     End Property
-    <System.ComponentModel.Description("Valor de la parte imaginario del Parámetro"), System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Description("Valor de la parte imaginario del Parámetro"), System.ComponentModel.Category("Values")> _
     Public Overridable Property Imaginary() As Double
         Get
             Return Me.intValue.Imaginary
@@ -76,7 +76,7 @@ Public Class Parameter
             End If
         End Set
     End Property
-    <System.ComponentModel.Description("Modelo del valor del Parámetro"), System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Description("Modelo del valor del Parámetro"), System.ComponentModel.Category("Values")> _
     Public Overridable Property [Module]() As Double
         Get
             Return Me.intValue.Module
@@ -88,7 +88,7 @@ Public Class Parameter
             End If
         End Set
     End Property
-    <System.ComponentModel.Description("Argumento del Valor del Parámetro"), System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Description("Argumento del Valor del Parámetro"), System.ComponentModel.Category("Values")> _
     Public Overridable Property Angle() As Double
         Get
             Return Me.intValue.Angle

@@ -157,7 +157,7 @@ Public Class RealParameter
         MyBase.New(Name)
     End Sub
 
-    <Category("Value")> _
+    <Category("Values")> _
     Overridable Property Value() As Single
         Get
             Return intValue

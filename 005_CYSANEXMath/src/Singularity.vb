@@ -95,7 +95,7 @@ Partial Public Class Singularity
     End Property
 
     <System.ComponentModel.Browsable(True)> _
-    <System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Category("Values")> _
     <System.ComponentModel.Description("Orden de la singularidad")> _
     Public Property Order() As Integer
         Get
@@ -116,7 +116,7 @@ Partial Public Class Singularity
             End If
         End Set
     End Property
-    <System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Category("Values")> _
     <System.ComponentModel.Description("Tipo de Singurlaridad")> _
     Public Property SingularitieType() As SingType
         Get
@@ -200,7 +200,7 @@ Partial Public Class Singularity
         End Get
     End Property
 
-    <System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Category("Values")> _
     <System.ComponentModel.Description("Parte Real del valor complejo donde se halla de singularidad")> _
     Public Overrides Property Real() As Double
         Get
@@ -218,7 +218,7 @@ Partial Public Class Singularity
         End Set
     End Property
 
-    <System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Category("Values")> _
     <System.ComponentModel.Description("Parte Imaginaria del valor complejo donde se halla de singularidad")> _
     Public Overrides Property Imaginary() As Double
         Get
@@ -236,7 +236,7 @@ Partial Public Class Singularity
     End Property
 
     <System.ComponentModel.Description("Modulo del valor complejo donde se halla de singularidad")> _
-    <System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Category("Values")> _
     Public Overrides Property [Module]() As Double
         Get
             Return intValue.Module
@@ -251,7 +251,7 @@ Partial Public Class Singularity
         End Set
     End Property
 
-    <System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Category("Values")> _
     <System.ComponentModel.Description("Argumento o Angulo del valor complejo donde se halla de singularidad")> _
     Public Overrides Property Angle() As Double
         Get
@@ -269,7 +269,7 @@ Partial Public Class Singularity
         End Set
     End Property
 
-    <System.ComponentModel.Category("Value")> _
+    <System.ComponentModel.Category("Values")> _
     <System.ComponentModel.Description("Valor complejo donde se halla de singularidad")> _
     Public Overrides Property Value() As ComplexUndefinied
         Get
