@@ -366,6 +366,14 @@ Partial Public Class FormBodeViewer
             ToolStripComboBox3DLimits.Text = intD3DManager.AnalisysArea.XRange.ToString()
             Disable3DLimitChange = False
         End If
+        ' Mono lays the top strips out before their items are measured, and sizes the panel for
+        ' fewer rows than it places: lay each strip out again and keep the panel's rows.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            ToolStripContainer1.TopToolStripPanel.AutoSize = False
+            For Each ts As ToolStrip In ToolStripContainer1.TopToolStripPanel.Controls
+                ts.PerformLayout()
+            Next
+        End If
     End Sub
     Private Sub FillExpresionEditor()
         cbItmMathFn = New WordItemBase("Built IN Functions", "Built IN Functions")
