@@ -48,8 +48,12 @@ Public Class GraphicsUtilitiesTests
         Return New Point(CInt(Visor.SCalcX(x)), CInt(Visor.SCalcY(y)))
     End Function
 
-    ' A band item as the user sees it: by tooltip, or by text inside a drop-down.
     Private Function Item(ByVal Tip As String) As ToolStripItem
+        Return BandItem(Bars, Tip)
+    End Function
+
+    ' A band item as the user sees it: by tooltip, or by text inside a drop-down.
+    Friend Shared Function BandItem(ByVal Bars As ToolStripContainer, ByVal Tip As String) As ToolStripItem
         ' The newest band first, where several bars share the container.
         For b As Integer = Bars.TopToolStripPanel.Controls.Count - 1 To 0 Step -1
             For Each I As ToolStripItem In CType(Bars.TopToolStripPanel.Controls(b), ToolStrip).Items
@@ -68,21 +72,9 @@ Public Class GraphicsUtilitiesTests
         Assert.True(Math.Abs(R.Min - Min) <= Tol AndAlso Math.Abs(R.Max - Max) <= Tol, "expected " & Min & ".." & Max & ", got " & R.ToString)
     End Sub
 
-    Private Shared Sub Near(ByVal Expected As Double, ByVal Actual As Double, ByVal Tol As Double)
+    Friend Shared Sub Near(ByVal Expected As Double, ByVal Actual As Double, ByVal Tol As Double)
         Assert.InRange(Actual, Expected - Tol, Expected + Tol)
     End Sub
-
-    Private Shared Function Messages(ByVal action As Action) As List(Of String)
-        Dim got As New List(Of String)
-        Dim handler As MessageManager.SendMessageEventHandler = Sub(s, e) got.Add(e.Message)
-        AddHandler MessageManager.SendMessage, handler
-        Try
-            action()
-        Finally
-            RemoveHandler MessageManager.SendMessage, handler
-        End Try
-        Return got
-    End Function
 
     ' F2: Full Y fits y, Full fits x and y to the graph, Previous undoes the last zoom.
     <Fact>
@@ -218,7 +210,7 @@ Public Class GraphicsUtilitiesTests
     Public Sub EachMethodFindsTheRoot()
         Dim Bar As FindRootToolStripBar = RootBar("2*x-3")
         For Each Method As String In {"Bisection", "False Position", "Secant Method", "Ridders Method", "Newton Raphson"}
-            Dim Msg As List(Of String) = Messages(Sub() Item(Method).PerformClick())
+            Dim Msg As List(Of String) = MathUtilitiesTests.Messages(Sub() Item(Method).PerformClick()).Select(Function(m) m.Message).ToList()
             Assert.True(Bar.RootFinderObject.RootFounded, Method)
             Near(1.5, Bar.RootFinderObject.RootValue, 0.005)
             Assert.Contains("Root Found at x = " & CStr(Bar.RootFinderObject.RootValue), Msg)

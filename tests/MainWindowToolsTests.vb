@@ -15,19 +15,8 @@ Public Class MainWindowToolsTests
         Return CYSANEXTestTests.Field(Of T)(w, name)
     End Function
 
-    ' A band item by its tooltip, or by its text inside a drop-down.
     Private Shared Function Item(ByVal w As FormBodeViewer, ByVal tip As String) As ToolStripItem
-        For Each band As ToolStrip In w.ToolStripContainer1.TopToolStripPanel.Controls
-            For Each i As ToolStripItem In band.Items
-                If i.ToolTipText = tip Then Return i
-                If TypeOf i Is ToolStripDropDownItem Then
-                    For Each d As ToolStripItem In CType(i, ToolStripDropDownItem).DropDownItems
-                        If d.Text = tip Then Return d
-                    Next
-                End If
-            Next
-        Next
-        Throw New ArgumentException(tip)
+        Return GraphicsUtilitiesTests.BandItem(w.ToolStripContainer1, tip)
     End Function
 
     ' Fn > Add Function, the expression typed, Graphs > Add Function To Graph, then selected.
@@ -52,10 +41,6 @@ Public Class MainWindowToolsTests
     Private Shared Function Peak(ByVal d As PointC()) As PointC
         Return d.OrderByDescending(Function(p) p.Module).First()
     End Function
-
-    Private Shared Sub Near(ByVal expected As Double, ByVal actual As Double, ByVal tol As Double)
-        Assert.InRange(actual, expected - tol, expected + tol)
-    End Sub
 
     Private Shared Sub Bode(ByVal w As FormBodeViewer)
         w.ToolStripComboBoxMainOptions.SelectedIndex = 1
@@ -121,7 +106,7 @@ Public Class MainWindowToolsTests
                 Item(w, "Add Selected Function").PerformClick()
                 Item(w, "Bisection").PerformClick()
                 Dim finder As FindRootToolStripBar = F(Of FindRootToolStripBar)(w, "FRToolBar")
-                Near(1.5, finder.RootFinderObject.RootValue, 0.005)
+                GraphicsUtilitiesTests.Near(1.5, finder.RootFinderObject.RootValue, 0.005)
                 Assert.Equal("Root Found at x = " & CStr(finder.RootFinderObject.RootValue), w.ToolStripStatusLabel1.Text)
                 Assert.Contains(w.ToolStripStatusLabel1.Text, w.TextBoxLog.Text)
             End Sub)
@@ -244,16 +229,16 @@ Public Class MainWindowToolsTests
                 Dim second As [Function] = FunctionManager.Add("2*z")
                 w.SelectItm(first, Nothing)
                 w.ToolStripButtonShow3D.PerformClick()
-                Near(14.142, d3d.ComplexPlainMatrix(0, 0), 0.001)
+                GraphicsUtilitiesTests.Near(14.142, d3d.ComplexPlainMatrix(0, 0), 0.001)
                 w.SelectItm(second, Nothing)
                 w.ToolStripButtonShow3D.PerformClick()
-                Near(28.284, d3d.ComplexPlainMatrix(0, 0), 0.001)
+                GraphicsUtilitiesTests.Near(28.284, d3d.ComplexPlainMatrix(0, 0), 0.001)
                 w.SelectItm(New Parameter("PL1"), Nothing)
                 w.ToolStripButtonShow3D.PerformClick()
-                Near(28.284, d3d.ComplexPlainMatrix(0, 0), 0.001)
+                GraphicsUtilitiesTests.Near(28.284, d3d.ComplexPlainMatrix(0, 0), 0.001)
                 w.SelectItm(first, Nothing)
                 second.Parts(0).Expresion = "3*z"
-                Near(42.426, d3d.ComplexPlainMatrix(0, 0), 0.001)
+                GraphicsUtilitiesTests.Near(42.426, d3d.ComplexPlainMatrix(0, 0), 0.001)
             End Sub)
     End Sub
 
@@ -274,12 +259,12 @@ Public Class MainWindowToolsTests
                     Bode(w)
                     F(Of ToolStripItem)(w, CStr(demo(0))).PerformClick()
                     Dim d As PointC() = Data(w, F(Of FunctionBase)(w, CStr(demo(1))))
-                    Near(CDbl(demo(2)), At(d, 1), CDbl(demo(2)) * 0.01)
+                    GraphicsUtilitiesTests.Near(CDbl(demo(2)), At(d, 1), CDbl(demo(2)) * 0.01)
                     If demo.Length = 4 Then
-                        Near(CDbl(demo(3)), At(d, 1000000.0), CDbl(demo(3)) * 0.1)
+                        GraphicsUtilitiesTests.Near(CDbl(demo(3)), At(d, 1000000.0), CDbl(demo(3)) * 0.1)
                     Else
-                        Near(CDbl(demo(3)), Peak(d).Abscissa, CDbl(demo(3)) * 0.3)
-                        Near(CDbl(demo(4)), Peak(d).Module, CDbl(demo(4)) * 0.3)
+                        GraphicsUtilitiesTests.Near(CDbl(demo(3)), Peak(d).Abscissa, CDbl(demo(3)) * 0.3)
+                        GraphicsUtilitiesTests.Near(CDbl(demo(4)), Peak(d).Module, CDbl(demo(4)) * 0.3)
                     End If
                 End Sub)
         Next
@@ -300,7 +285,7 @@ Public Class MainWindowToolsTests
                     demo.Key.PerformClick()
                     Dim d As PointC() = Data(w, F(Of FunctionBase)(w, "Fn"))
                     For i As Integer = 0 To demo.Value.GetUpperBound(0)
-                        Near(demo.Value(i, 1), At(d, demo.Value(i, 0)), 0.2)
+                        GraphicsUtilitiesTests.Near(demo.Value(i, 1), At(d, demo.Value(i, 0)), 0.2)
                     Next
                 Next
             End Sub)
@@ -316,9 +301,9 @@ Public Class MainWindowToolsTests
                 Dim bar As ParametricsToolStripBar = F(Of ParametricsToolStripBar)(w, "ParamToolBar")
                 w.ToolStripMenuItemParabolicFunction.PerformClick()
                 Dim parabola As FunctionBase = F(Of FunctionBase)(w, "Fn")
-                Near(12.5, At(Data(w, parabola), -5), 0.1)
+                GraphicsUtilitiesTests.Near(12.5, At(Data(w, parabola), -5), 0.1)
                 Item(w, "Step Forward Parameter Value").PerformClick()
-                Near(11.5, At(Data(w, parabola), -5), 0.1)
+                GraphicsUtilitiesTests.Near(11.5, At(Data(w, parabola), -5), 0.1)
 
                 w.ToolStripMenuItemVariableWidthPulse.PerformClick()
                 Dim pulse As PointC() = Data(w, F(Of FunctionBase)(w, "Fn"))
@@ -328,14 +313,14 @@ Public Class MainWindowToolsTests
 
                 w.ToolStripMenuItemRLCResonantCircuit.PerformClick()
                 Dim vt As PointC() = Data(w, F(Of FunctionBase)(w, "Fn"))
-                Near(0, vt.First().Abscissa, 0.00001)
-                Near(0.002, vt.Last().Abscissa, 0.0001)
+                GraphicsUtilitiesTests.Near(0, vt.First().Abscissa, 0.00001)
+                GraphicsUtilitiesTests.Near(0.002, vt.Last().Abscissa, 0.0001)
                 Assert.Equal(New RangeF(0.1, 1000), bar.Scanner.ScannerProperties.Range)
                 Assert.Equal("RLCinPlain", F(Of FunctionBase)(w, "Selected3Dfn").Name)
 
                 w.ToolStripMenuItemSincWaves.PerformClick()
                 Dim sinc As FunctionBase = F(Of FunctionBase)(w, "Fn")
-                Near(0, Peak(Data(w, sinc)).Abscissa, 0.1)
+                GraphicsUtilitiesTests.Near(0, Peak(Data(w, sinc)).Abscissa, 0.1)
                 Assert.Same(sinc, F(Of FunctionBase)(w, "Selected3Dfn"))
             End Sub)
     End Sub

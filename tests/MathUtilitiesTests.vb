@@ -10,7 +10,7 @@ Public Class MathUtilitiesTests
         Function(u, c, d) u.FRbisection(Nothing, c), Function(u, c, d) u.FRRidders(Nothing, c),
         Function(u, c, d) u.FRNewtonRaphsonSafe(Nothing, c, d), Function(u, c, d) u.FRNewtonRaphson(c, d)}
 
-    Private Shared Function Messages(ByVal action As Action) As List(Of MessageEventArgs)
+    Friend Shared Function Messages(ByVal action As Action) As List(Of MessageEventArgs)
         Dim got As New List(Of MessageEventArgs)
         Dim handler As MessageManager.SendMessageEventHandler = Sub(s, e) got.Add(e)
         AddHandler MessageManager.SendMessage, handler
