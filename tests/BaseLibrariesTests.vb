@@ -93,6 +93,19 @@ Public Class BaseLibrariesTests
         Assert.Equal(0.0, d.Imaginary, 6)
     End Sub
 
+    ' M4: sqr() of a negative real is imaginary; setting the angle turns the whole vector.
+    <Fact>
+    Public Sub SquareRootOfNegativeRealIsImaginary()
+        Dim r As ComplexUndefinied = BVMathFunctions.Sqr(New ComplexUndefinied(-4, 0))
+        Assert.Equal(0.0, r.Real, 9)
+        Assert.Equal(2.0, r.Imaginary, 9)
+        Dim z As New ComplexUndefinied(3, 4)
+        z.AngleType = EAngleType.Degree
+        z.Angle = 180
+        Assert.Equal(-5.0, z.Real, 9)
+        Assert.Equal(0.0, z.Imaginary, 9)
+    End Sub
+
     ' P6 / F4: typed zoom ranges, and the zoom combo's write-back read again in any culture.
     ' L3: a single limit, else one range, else an area, told apart by DecodeMultiplos' Error.
     <Fact>

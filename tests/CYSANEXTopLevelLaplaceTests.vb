@@ -62,6 +62,23 @@ Public Class CYSANEXTopLevelLaplaceTests
         Assert.True(fn.IsConstant)
     End Sub
 
+    ' D2, D3: a conjugated pair gives F both factors and counts twice; removing either takes both.
+    <Fact>
+    Public Sub ConjugatedPairIsHeldWhole()
+        Dim fn As LaplaceFunction = Lap("A", 1)
+        Dim p As New Singularity(New ComplexUndefinied(-10, 20))
+        Dim c As New Singularity
+        c.Conjugate = p
+        fn.Add(p)
+        Dim s As New ComplexUndefinied(0, 1000)
+        Dim pv As New ComplexUndefinied(-10, 20), cv As New ComplexUndefinied(-10, -20)
+        Near(1 / ((1 - s / pv) * (1 - s / cv)), fn.Calc(s))
+        Assert.Equal(2, fn.PoleCount)
+        Assert.True(fn.Contains(c))
+        fn.Remove(c)
+        Assert.Equal(0, fn.SingCount)
+    End Sub
+
     ' The integrator/derivator demos: a singularity at the origin is a plain s factor; Order is
     ' a power; anything not a pole is a zero.
     <Fact>

@@ -145,6 +145,24 @@ Public Class GraphicsObjectsTests
         Assert.True(At(Zero, 3) And At(Zero, -3) And Not At(Zero, 0))
     End Sub
 
+    ' E3, D6: a conjugated pair is marked twice; a zero turned into a pole leaves no circle.
+    <Fact>
+    Public Sub ComplexPlaneMarksFollowTheFunction()
+        Dim Visor As New VisorComplexPlain(New MousePanel)
+        Visor.XRange = New RangeF(-20, 20)
+        Visor.YRange = New RangeF(-20, 20)
+        Dim Zero As New Singularity(New ComplexUndefinied(-8, 0), 1, False)
+        Dim Pair As New Singularity(New ComplexUndefinied(-10, 5)), Conj As New Singularity
+        Conj.Conjugate = Pair
+        Visor.Add(Lap(10, Zero, Pair))
+        Zero.SingularitieType = SingType.Polo
+        Dim Bmp As Bitmap = CType(Visor.GetPreviewImage(), Bitmap)
+        Dim Ink As Integer = Visor.CurrentGoV.Pen.Color.ToArgb
+        Dim At As Func(Of PointF, Single, Boolean) = Function(p, dx) Bmp.GetPixel(CInt(p.X + dx), CInt(p.Y)).ToArgb = Ink
+        Assert.True(At(Visor.Coordinate(-10, -5), 0))
+        Assert.True(At(Visor.Coordinate(-8, 0), 0) And Not At(Visor.Coordinate(-8, 0), 3))
+    End Sub
+
     ' F2, F3: zoom by a factor at a point, pan, zoom to two corners, to a rectangle; Back undoes
     ' the last of these; Full and Full Y fit the plotted graph, and do nothing without one.
     <Fact>

@@ -214,8 +214,9 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' D2: the four items act on the function picked in the tree, with whole random values; the
-    ' list shows pole 6, zero 7, conjugated pole 8, conjugated zero 9 (the list-view image keys).
+    ' D2: the four items act on the function picked in the tree, with whole random values; a
+    ' conjugated pair gives F both singularities and one node; the list shows pole 6, zero 7,
+    ' conjugated pole 8, conjugated zero 9 (the list-view image keys).
     <Fact>
     Public Sub PolesAndZerosGoToThePickedFunction()
         WithMainWindow(Sub(w)
@@ -224,13 +225,13 @@ Public Class MainWindowEditTests
                            w.AddCeroToolStripMenuItem.PerformClick()
                            w.AddConjugatedPolesToolStripMenuItem.PerformClick()
                            w.AddConjugatedCerosToolStripMenuItem.PerformClick()
-                           Assert.Equal(4, fn.SingCount)
-                           Assert.Equal(2, fn.PoleCount)
+                           Assert.Equal(6, fn.SingCount)
+                           Assert.Equal(3, fn.PoleCount)
+                           Assert.Equal(4, Node(w, fn).Nodes.Count)
                            For Each s As Singularity In fn.Singularities
-                               Assert.Same(Node(w, fn), Node(w, s).Parent)
                                Assert.InRange(s.Real, -100, 0)
                                Assert.Equal(System.Math.Round(s.Real), s.Real)
-                               If s.IsConjugated Then Assert.InRange(s.Imaginary, 0, 100)
+                               If s.IsConjugated Then Assert.Equal(-s.Conjugate.Imaginary, s.Imaginary)
                            Next
                            Pick(w, fn)
                            Assert.Equal({6, 7, 8, 9}, w.ListViewSubItems.Items.Cast(Of ListViewItem)().Select(Function(i) i.ImageIndex).ToArray())

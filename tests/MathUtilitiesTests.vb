@@ -79,25 +79,27 @@ Public Class MathUtilitiesTests
         Assert.Equal(-10.0F, fr.Range.Min)
     End Sub
 
-    ' H6: safe Newton-Raphson finds 5+0j for 5-z on x 0..10, y 0, and raises RootFound.
+    ' H6: safe Newton-Raphson finds 2+0j for z^2-4 on x 0..5, y 0 (a root off the midpoint, with
+    ' a negative value at one end), and raises RootFound.
     <Fact>
     Public Sub ComplexNewtonRaphsonSafeFindsRoot()
         Dim fc As New FindComplexRootUtil()
         Dim raised As Boolean = False
         AddHandler fc.RootFound, Sub(s, e) raised = True
-        Dim calc As OperDelegateUU = Function(z) 5 - z
-        Dim r = fc.FRNewtonRaphsonSafe(New Areaf(New RangeF(0, 10), New RangeF(0, 0)), calc,
+        Dim calc As OperDelegateUU = Function(z) z * z - 4
+        Dim r = fc.FRNewtonRaphsonSafe(New Areaf(New RangeF(0, 5), New RangeF(0, 0)), calc,
                                        Function(z, c, a) BVMathFunctions.ComplexDerivade(z, c))
         Assert.True(raised)
-        Assert.Equal(5.0, r.Real, 3)
+        Assert.Equal(2.0, r.Real, 3)
         Assert.Equal(0.0, r.Imaginary, 3)
     End Sub
 
-    ' H6: BrackedOut moves the end with the smaller modulus out by 1.6 spans: 1 -> 2.6 -> 6.76.
+    ' H6: BrackedOut moves the end with the smaller modulus out by 1.6 spans until the values
+    ' change sign: 1 -> 2.6 -> 6.76 for z-5.
     <Fact>
     Public Sub ComplexBrackedOutWidensIntoKnownAreas()
         Dim fc As New FindComplexRootUtil()
-        Dim calc As OperDelegateUU = Function(z) z - New ComplexUndefinied(2, 1)
+        Dim calc As OperDelegateUU = Function(z) z - 5
         Assert.True(fc.BrackedOut(New ComplexUndefinied(0, 0), New ComplexUndefinied(1, 0), calc))
         Dim a As Areaf = fc.KnownAreas.Single()
         Assert.Equal(0.0F, a.XMin)

@@ -129,13 +129,13 @@ Public Structure ComplexUndefinied
                 If intETypeOfComplex = CYSANEX.Math.ETypeOfComplex.Polar Then
                     Me.intY = Value
                 Else
-                    Me.intY = CYSANEX.Math.BVMathFunctions.RotateVector(Me, Value).Imaginary
+                    Me.Binomical = CYSANEX.Math.BVMathFunctions.RotateVector(Me, Value).Binomical
                 End If
             Else
                 If intETypeOfComplex = CYSANEX.Math.ETypeOfComplex.Polar Then
                     Me.intY = CYSANEX.Math.BVMathFunctions.Degree2Rad(Value, False)
                 Else
-                    Me.intY = CYSANEX.Math.BVMathFunctions.RotateVector(Me, CYSANEX.Math.BVMathFunctions.Degree2Rad(Value, False)).Imaginary
+                    Me.Binomical = CYSANEX.Math.BVMathFunctions.RotateVector(Me, CYSANEX.Math.BVMathFunctions.Degree2Rad(Value, False)).Binomical
                 End If
             End If
         End Set

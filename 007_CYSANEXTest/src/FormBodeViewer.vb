@@ -1029,9 +1029,8 @@ Partial Public Class FormBodeViewer
         For Each Sing As Singularity In LapFn.Singularities
             LapFn.Remove(Sing)
 
-            'Removemos el nodo
-            Dim nd As TreeNode = htblObjNode.Item(Sing)
-            MoveNode(tnRecycleBin, nd)
+            'Removemos el nodo (one per conjugated pair: the partner has none)
+            If htblObjNode.ContainsKey(Sing) Then MoveNode(tnRecycleBin, htblObjNode.Item(Sing))
         Next
     End Sub
 #End Region
@@ -2139,6 +2138,8 @@ Partial Public Class FormBodeViewer
             If LapFn.SingCount > 0 Then
                 Dim sing As Singularity
                 For Each sing In LapFn.Singularities
+                    ' As in the tree, one item per conjugated pair: the partner has no node.
+                    If Not htblObjNode.ContainsKey(sing) Then Continue For
                     ' Icons: zero 7, conjugated zero 9, pole or any other non-zero type 6,
                     ' conjugated 8.
                     If sing.SingularitieType = SingType.Zero Then
@@ -2708,6 +2709,8 @@ Partial Public Class FormBodeViewer
             AddFunction(f)
             If TypeOf f Is LaplaceFunction Then
                 For Each sng As Singularity In CType(f, LaplaceFunction).Singularities
+                    ' One node per conjugated pair, on the first of the two.
+                    If sng.IsConjugated AndAlso htblObjNode.ContainsKey(sng.Conjugate) Then Continue For
                     AddSing(sng, CType(f, LaplaceFunction))
                 Next
             End If

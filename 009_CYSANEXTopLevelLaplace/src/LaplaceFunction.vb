@@ -41,8 +41,12 @@ Public Class LaplaceFunction
             Return intSings.ToArray
         End Get
         Set(ByVal value As Singularity())
-            ' Read back from a file: each singularity is added.
+            ' Read back from a file: each singularity is added, and a conjugated pair (saved as
+            ' two) is linked again.
             For Each sng As Singularity In value
+                For Each prev As Singularity In intSings
+                    If sng.IsComplex AndAlso Not prev.IsConjugated AndAlso prev.IsConjugate(sng) Then sng.Conjugate = prev : Exit For
+                Next
                 Add(sng)
             Next
         End Set
@@ -79,12 +83,15 @@ Public Class LaplaceFunction
     Public Sub Add(ByVal Sing As Singularity)
         intSings.Add(Sing)
         AddHandler Sing.DataChange, AddressOf OnParamChange
+        ' A conjugated pair is held whole: F gains both factors.
+        If Sing.IsConjugated AndAlso Not intSings.Contains(Sing.Conjugate) Then Add(Sing.Conjugate)
         RaiseDataChanged(New EventArgs)
     End Sub
 
     Public Sub Remove(ByVal Sing As Singularity)
         If intSings.Remove(Sing) Then
             RemoveHandler Sing.DataChange, AddressOf OnParamChange
+            If Sing.IsConjugated Then Remove(Sing.Conjugate)
             RaiseDataChanged(New EventArgs)
         End If
     End Sub

@@ -67,9 +67,9 @@ Public Class FindComplexRootUtil
         'Call Function(x2)
         fh = Calc(fnh)
 
-        ' The corners (XMin, YMin) and (XMax, YMax) are the endpoints. Angles on the same side
+        ' The corners (XMin, YMin) and (XMax, YMax) are the endpoints. Values on the same side
         ' of zero mean no sign change between them.
-        piv = ((SignedAngle(fl) > 0.0) AndAlso (SignedAngle(fh) > 0.0)) Or ((SignedAngle(fl) < 0.0) AndAlso (SignedAngle(fh) < 0.0))
+        piv = ((RealSign(fl) > 0.0) AndAlso (RealSign(fh) > 0.0)) Or ((RealSign(fl) < 0.0) AndAlso (RealSign(fh) < 0.0))
 
         If piv Then
             MessageManager.Send(Me, New MessageEventArgs("Jumped out of brackets in rtnewt", MessageEventArgs.EMessageType.Warning))
@@ -79,9 +79,9 @@ Public Class FindComplexRootUtil
         If fl.Module = 0.0 Then Return frl
         If fh.Module = 0.0 Then Return fnh
 
-        ' xl always holds the endpoint with negative angle, so the bracket updates below keep
+        ' xl always holds the endpoint with a negative value, so the bracket updates below keep
         ' the sign change inside it.
-        If (SignedAngle(fl) < 0.0) Then
+        If (RealSign(fl) < 0.0) Then
             xl = frl
             xh = fnh
         Else
@@ -103,7 +103,7 @@ Public Class FindComplexRootUtil
             'DO ROOT FINDING
             'Keep the root bracketed by bisection if the bisection step
             'evalutes function so its faster
-            piv = SignedAngle(((Me.intRootValue - xh) * dfrtn - f) * ((Me.intRootValue - xl) * dfrtn - f)) > 0.0
+            piv = RealSign(((Me.intRootValue - xh) * dfrtn - f) * ((Me.intRootValue - xl) * dfrtn - f)) > 0.0
             ' Also bisect when the Newton step would exceed half the previous step, since |2f|
             ' > |dxold * df| means |f / df| > |dxold| / 2.
             piv = piv Or ((2.0 * f).Module > (dxold * dfrtn).Module)
@@ -157,7 +157,7 @@ Public Class FindComplexRootUtil
             f = Calc(intRootValue)
 
             ' Maintain the bracket
-            If (SignedAngle(f) < 0.0) Then xl = Me.intRootValue Else xh = Me.intRootValue
+            If (RealSign(f) < 0.0) Then xl = Me.intRootValue Else xh = Me.intRootValue
 
         Next intIterations
 
@@ -189,7 +189,7 @@ Public Class FindComplexRootUtil
 
         For j = 1 To Ntry
             Vct = V1 * V2
-            If SignedAngle(Vct) < 0.0 Then
+            If RealSign(Vct) < 0.0 Then
                 ARanges.Add(New Areaf(New RangeF(CType(X1.Real, Single), CType(X2.Real, Single)), _
                             New RangeF(CType(X1.Imaginary, Single), CType(X2.Imaginary, Single))))
                 Return True
@@ -209,10 +209,11 @@ Public Class FindComplexRootUtil
     End Function
 
     ''' <summary>
-    ''' Angle on -π…π (the Angle property gives 0…2π), so the sign tests can read below zero.
+    ''' The side of zero a value stands on, read from its real part, so a real value keeps its own
+    ''' sign (its angle, 0 or π, never reads below zero).
     ''' </summary>
-    Private Shared Function SignedAngle(ByVal Z As ComplexUndefinied) As Double
-        Return BVMathFunctions.Angle(Z.Real, Z.Imaginary, False)
+    Private Shared Function RealSign(ByVal Z As ComplexUndefinied) As Double
+        Return System.Math.Sign(Z.Real)
     End Function
 #End Region
 End Class

@@ -380,9 +380,10 @@ Partial Public Class GraphOfVisorComplexPlain
         Dim sng As Singularity
         ' The arrays are sized from PoleCount and ZeroCount, so those counts must equal the number
         ' of Pole and non-Pole singularities. For example, 2 poles and 1 zero give intPoles(0..1)
-        ' and intCeros(0). Every singularity that is not a Pole is stored as a zero.
-        If intLap.PoleCount > 0 Then ReDim intPoles(intLap.PoleCount - 1)
-        If intLap.ZeroCount > 0 Then ReDim intCeros(intLap.ZeroCount - 1)
+        ' and intCeros(0); a kind with none gets an empty array. Every singularity that is not a
+        ' Pole is stored as a zero.
+        ReDim intPoles(intLap.PoleCount - 1)
+        ReDim intCeros(intLap.ZeroCount - 1)
         For Each sng In intLap.Singularities
             UpdatePoints(sng, Ptos)
             If sng.SingularitieType = SingType.Polo Then
