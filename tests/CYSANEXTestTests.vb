@@ -137,6 +137,7 @@ Public Class CYSANEXTestTests
                        End Sub)
     End Sub
 
+    ' L4: the close box, or Esc while the 3D control has the keys, puts the control back.
     <Fact>
     Public Sub FullScreenMovesThe3DControlOutAndBack()
         WithMainWindow(Sub(w)
@@ -144,6 +145,10 @@ Public Class CYSANEXTestTests
                            Dim full As Form = w.FullD3DControl1.FindForm()
                            Assert.IsType(Of SecundaryForms.FrmFullScreen)(full)
                            full.Close()
+                           Assert.Same(w.TabPage3DGraph, w.FullD3DControl1.Parent)
+                           w.ToolStripMenuItemX2.PerformClick()
+                           Dim esc As Message = Message.Create(w.FullD3DControl1.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero)
+                           GetType(Control).GetMethod("ProcessKeyMessage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(w.FullD3DControl1, New Object() {esc})
                            Assert.Same(w.TabPage3DGraph, w.FullD3DControl1.Parent)
                        End Sub)
     End Sub

@@ -28,13 +28,19 @@ Public Class MainWindowEditTests
         Return t
     End Function
 
-    ' Answers the expression editor once it shows: the text and OK, or Cancel when text is Nothing.
-    Private Shared Sub AnswerEditor(ByVal text As String)
+    ' Whether the completion list showed when the editor last opened.
+    Private Shared ListAtOpening As Boolean
+
+    ' Answers the expression editor once it shows: the text and OK, or Cancel when text is Nothing;
+    ' a key typed first (such as "+") opens the completion list.
+    Private Shared Sub AnswerEditor(ByVal text As String, Optional ByVal key As String = Nothing)
         Dim ed As FormEditor = FormPropertyEditorUI.Editor
         Dim t As New Timer() With {.Interval = 20}
         AddHandler t.Tick, Sub()
                                If Not ed.Visible Then Return
                                t.Stop()
+                               ListAtOpening = Field(Of ListView)(ed, "lstv_Commands").Visible
+                               If key IsNot Nothing Then GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Field(Of Control)(ed, "qcTextEditor"), New Object() {New KeyPressEventArgs(key(0))})
                                If text Is Nothing Then
                                    Field(Of Button)(ed, "ButtonCancel").PerformClick()
                                Else
@@ -150,11 +156,16 @@ Public Class MainWindowEditTests
                            AnswerEditor("x^2")
                            w.ToolStripButtonShowExpresionEditor.PerformClick()
                            Assert.Equal(25.0, At(Data(w, fn), 5).Module, 1)
-                           AnswerEditor(Nothing)
+                           AnswerEditor(Nothing, "+")
                            w.ToolStripButtonShowExpresionEditor.PerformClick()
                            Assert.Equal(9.0, fn.Calc(3.0).Real, 6)
                            Assert.NotNull(Field(Of ListView)(FormPropertyEditorUI.Editor, "lstv_Commands").Items(fn.Name))
                            Assert.True(w.Enabled)
+                           ' Closed with the completion list open: the next opening starts without it.
+                           AnswerEditor("x^3")
+                           w.ToolStripButtonShowExpresionEditor.PerformClick()
+                           Assert.False(ListAtOpening)
+                           Assert.Equal(27.0, fn.Calc(3.0).Real, 6)
                        End Sub)
     End Sub
 
@@ -339,11 +350,12 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' E4: the module visor clicked, its graph picked in the list, Graphs > Remove Graph, Yes.
+    ' E4: the module visor clicked, its graph picked in the list, Graphs > Remove Graph, Yes;
+    ' Save then writes no function, and the function can be plotted again.
     <Fact>
     Public Sub RemoveGraphTakesThePickedCurve()
         WithMainWindow(Sub(w)
-                           Plot(w, "x")
+                           Dim fn As [Function] = Plot(w, "x")
                            Dim visor As VisorXYAdvanced = Field(Of VisorXYAdvanced)(w, "intVisorM")
                            w.onSelectItm(visor, EventArgs.Empty)
                            w.ListViewSubItems.Items(0).Selected = True
@@ -351,6 +363,14 @@ Public Class MainWindowEditTests
                            w.ToolStripMenuItem5.PerformClick()
                            t.Stop()
                            Assert.Equal(0, visor.GraphCount)
+                           Dim path As String = System.IO.Path.GetTempFileName()
+                           Run(w, "saveXml", path)
+                           Assert.Equal("", System.IO.File.ReadAllText(path))
+                           System.IO.File.Delete(path)
+                           Pick(w, fn)
+                           w.ToolStripMenuItemAddFn2Graph.PerformClick()
+                           Assert.Equal(1, visor.GraphCount)
+                           Assert.Equal(5.0, At(Data(w, fn), 5).Module, 1)
                        End Sub)
     End Sub
 
@@ -366,17 +386,20 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' E6: after a Run the curves share the scan; Adjust must still rescan over the visor's range.
+    ' E6: after a Run the curves share the scan; Adjust must still rescan each over the range the
+    ' visor showed.
     <Fact>
     Public Sub AdjustAnalysisRecomputesOverTheVisorRange()
         WithMainWindow(Sub(w)
-                           Dim fn As [Function] = Plot(w, "x")
+                           Dim fns As [Function]() = {Plot(w, "x^2"), Plot(w, "2*x+1")}
                            w.ToolStripButtonRun.PerformClick()
                            Field(Of VisorXYAdvanced)(w, "intVisorM").XRange = New RangeF(1, 100)
                            w.ToolStripButtonAdjustAnalisys.PerformClick()
-                           Dim d As PointC() = Data(w, fn)
-                           Assert.Equal(1.0, d.Min(Function(p) p.Abscissa), 3)
-                           Assert.InRange(d.Max(Function(p) p.Abscissa), 99, 100)
+                           For Each fn As [Function] In fns
+                               Dim d As PointC() = Data(w, fn)
+                               Assert.Equal(1.0, d.Min(Function(p) p.Abscissa), 3)
+                               Assert.InRange(d.Max(Function(p) p.Abscissa), 99, 100)
+                           Next
                        End Sub)
     End Sub
 

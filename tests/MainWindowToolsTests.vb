@@ -292,8 +292,8 @@ Public Class MainWindowToolsTests
     End Sub
 
     ' M4, J3: the parametric demos in a row: parabolic swept by p; the pulse p = 2, 1 on 0..2,
-    ' split, its spectrum below; RLC's Vt over 0..2 ms, R controlled, RLCinPlain in 3D; then the
-    ' 3D Sinc takes the 3D view.
+    ' split, its spectrum below; RLC's Vt from 0 settling at 1 over 0..2 ms, R = 100 swept
+    ' 0.1..1000, RLCinPlain in 3D; then the 3D Sinc takes the 3D view.
     <Fact>
     Public Sub ParametricDemosRunInARow()
         CYSANEXTestTests.WithMainWindow(
@@ -315,7 +315,15 @@ Public Class MainWindowToolsTests
                 Dim vt As PointC() = Data(w, F(Of FunctionBase)(w, "Fn"))
                 GraphicsUtilitiesTests.Near(0, vt.First().Abscissa, 0.00001)
                 GraphicsUtilitiesTests.Near(0.002, vt.Last().Abscissa, 0.0001)
+                GraphicsUtilitiesTests.Near(0, vt.First().Module, 0.001)
+                GraphicsUtilitiesTests.Near(1, vt.Last().Module, 0.001)
                 Assert.Equal(New RangeF(0.1, 1000), bar.Scanner.ScannerProperties.Range)
+                Dim r As Parameter = bar.Scanner.Items.Single(Function(m) m.Target.Name = "R").Target
+                Assert.Equal(100.0, r.Real)
+                Item(w, "Reset Parameter to Min Value").PerformClick()
+                GraphicsUtilitiesTests.Near(0.1, r.Real, 0.0001)
+                Item(w, "Set Parameter To Max Value").PerformClick()
+                GraphicsUtilitiesTests.Near(1000, r.Real, 0.01)
                 Assert.Equal("RLCinPlain", F(Of FunctionBase)(w, "Selected3Dfn").Name)
 
                 w.ToolStripMenuItemSincWaves.PerformClick()

@@ -24,6 +24,7 @@ Partial Class FrmFullScreen
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(320, 282)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.KeyPreview = True
         Me.Name = "FrmFullScreen"
         Me.Text = "BodeViewer XP"
 

@@ -953,7 +953,8 @@ Partial Public Class FormBodeViewer
     End Function
 
     ''' <summary>
-    ''' The graph is removed from whichever visor holds it, then disposed.
+    ''' The graph is removed from whichever visor holds it, then disposed. Its function no longer
+    ''' maps to it (so it can be plotted again), and drops its calculation once it has no graph.
     ''' </summary>
     Private Sub RemoveGraph(ByVal Gov As GraphicsObjects.GraphOfVisorSimple)
         If intVisorM.Contains(Gov) Then
@@ -966,6 +967,11 @@ Partial Public Class FormBodeViewer
             intVisorP.Remove(Gov)
         End If
         Gov.Dispose()
+        For Each fn As FunctionBase In htblfnSysC.Keys.ToArray
+            If htblfnGoV.ContainsKey(fn) AndAlso htblfnGoV(fn) Is Gov Then htblfnGoV.Remove(fn)
+            If htblfnGoVP.ContainsKey(fn) AndAlso htblfnGoVP(fn) Is Gov Then htblfnGoVP.Remove(fn)
+            If Not htblfnGoV.ContainsKey(fn) AndAlso Not htblfnGoVP.ContainsKey(fn) Then htblfnSysC.Remove(fn)
+        Next
     End Sub
 
     Private Sub RemoveFunction()
@@ -1827,13 +1833,19 @@ Partial Public Class FormBodeViewer
         ' Paramt is reassigned for L, C and R, so only R reaches AddParameterForControl below.
         ' L and C keep the fixed values set here and get no control.
         Paramt = CreateParameter("R")
-        Paramt.Real = 100
         Dim FuncSigma, FuncW0, FuncS1, FuncS2, FuncA1 As TopLevel.Parsing.Function
         With AddParameterForControl(Paramt)
             .Enable = True
+            ' R takes the scanner's value one to one over the scanned range.
+            .ControlerRange = New RangeF(0.1, 1000)
+            .Range = .ControlerRange
         End With
         ParamToolBar.Scanner.ScannerProperties.Range = New RangeF(0.1, 1000)
         ParamToolBar.Scanner.ScannerProperties.NumberOfPoints = 40
+        ' Set after the range, which moves the enabled parameter to its minimum; the scanner
+        ' stands there too, so steps, Reset and Set to Max go from R = 100.
+        ParamToolBar.Scanner.ScannerProperties.Value = 100
+        Paramt.Real = 100
 
         Dim Descr As String
         Descr = "RLC Resonant Circuit." + vbCrLf + vbCrLf
@@ -1859,7 +1871,7 @@ Partial Public Class FormBodeViewer
         Func3 = CreateFunction("1/(L*C*" + FuncS1.Name + "*(" + FuncS1.Name + "-" + FuncS2.Name + "))", "B", "")
         Func4 = CreateFunction("1/(L*C*" + FuncS2.Name + "*(" + FuncS2.Name + "-" + FuncS1.Name + "))", "D", "")
 
-        FuncExp = CreateFunction(FuncA1.Name + "+" + Func3.Name + "*e^(-" + FuncS1.Name + "*z)+" + Func4.Name + "*e^(" + FuncS2.Name + "*z)", "Vt", "")
+        FuncExp = CreateFunction(FuncA1.Name + "+" + Func3.Name + "*e^(" + FuncS1.Name + "*z)+" + Func4.Name + "*e^(" + FuncS2.Name + "*z)", "Vt", "")
 
         Grph = AddFn2Graph(FuncExp)
         Grph.Show = EGraphShowOne.Modul
@@ -2022,6 +2034,9 @@ Partial Public Class FormBodeViewer
                         ParamToolBar.SelectedParameter = Nothing
                         RLToolBar.LaplaceSelectedObject = Nothing
                         PropertyGrid1.SelectedObject = FnProp
+                        ' The same descriptor with another function: Mono's grid redraws only on
+                        ' a refresh.
+                        PropertyGrid1.Refresh()
                     End If
 
                     ' A function with no graph keeps the cursor toolbar's current graph.
@@ -2399,13 +2414,15 @@ Partial Public Class FormBodeViewer
         If intVisorM.GraphCount = 0 Then Exit Sub
         Dim c As GraphOfVisorSimple
         Dim sys As AutoSystemCalc
-        ' Only functions plotted in intVisorM take the visor's current X range. Each such key
-        ' must also be present in htblfnSysC.
+        ' Only functions plotted in intVisorM take the visor's X range, as it was shown when the
+        ' button was pressed (each Storage re-fits the visor). Each such key must also be present
+        ' in htblfnSysC.
+        Dim rng As RangeF = intVisorM.XRange
         For Each key As FunctionBase In htblfnGoV.Keys
             c = htblfnGoV(key)
             If intVisorM.Contains(c) Then
                 sys = CType(htblfnSysC(key), AutoSystemCalc)
-                sys.Scanner.Range = intVisorM.XRange
+                sys.Scanner.Range = rng
                 sys.Reset()
                 sys.Storage()
             End If
@@ -2671,6 +2688,7 @@ Partial Public Class FormBodeViewer
         If FnProp Is Nothing Then System.Diagnostics.Debugger.Break() : Exit Sub
         If Not FormPropertyEditorUI.Editor.IsCanceled Then
             FnProp.Expresion = FormPropertyEditorUI.Editor.Value
+            PropertyGrid1.Refresh()
         End If
     End Sub
 

@@ -125,7 +125,9 @@ Public Class FormEditor
   End Sub
 
   Protected Sub StartClose()
-    ' Ends ShowDialog; under Mono a Hide alone leaves the owner window disabled.
+    ' Ends ShowDialog; under Mono a Hide alone leaves the owner window disabled. The completion
+    ' list is hidden too, so the next opening starts with the text in reach.
+    lstv_Commands.Hide()
     Me.DialogResult = If(IntIsCanceled, DialogResult.Cancel, DialogResult.OK)
     Me.Hide()
   End Sub
