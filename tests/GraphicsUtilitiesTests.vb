@@ -76,11 +76,15 @@ Public Class GraphicsUtilitiesTests
         Assert.InRange(Actual, Expected - Tol, Expected + Tol)
     End Sub
 
-    ' F2: Full Y fits y, Full fits x and y to the graph, Previous undoes the last zoom.
+    ' F2: Full Y fits y, Full fits x and y to the graph, Previous undoes the last zoom or fit;
+    ' with no earlier view kept it leaves the view.
     <Fact>
     Public Sub FullYFullAndPreviousFitTheGraph()
-        Plot("x/2")
         Dim Bar As New ZoomToolStrip(Visor, Bars)
+        Item("Zoom to previous area").PerformClick()
+        InRange(-10, 10, Visor.XRange)
+        InRange(-12, 12, Visor.YRange)
+        Plot("x/2")
         Visor.XRange = New RangeF(-2, 2)
         Visor.YRange = New RangeF(-50, 50)
         Item("Zoom to full Y axis scale").PerformClick()
@@ -93,6 +97,12 @@ Public Class GraphicsUtilitiesTests
         Item("Zoom to previous area").PerformClick()
         InRange(-10, 10, Visor.XRange)
         InRange(0, 5, Visor.YRange)
+        Visor.XRange = New RangeF(-5, 5)
+        Visor.YRange = New RangeF(-2, 2)
+        Item("Zoom to full X and Y axis scale").PerformClick()
+        Item("Zoom to previous area").PerformClick()
+        InRange(-5, 5, Visor.XRange)
+        InRange(-2, 2, Visor.YRange)
     End Sub
 
     ' F3: zoom in / out at a click, area drag and free pan change the visor's ranges.
@@ -160,7 +170,8 @@ Public Class GraphicsUtilitiesTests
             .Invoke(Box.ComboBox, New Object() {New KeyEventArgs(Keys.Enter)})
     End Sub
 
-    ' G1: two cursors on sin(x); a click at 1.571 reads 1.000 from the curve.
+    ' G1: two cursors on sin(x); a click at 1.571 reads 1.000 from the curve; after a zoom the
+    ' mark stands at its values on the curve.
     <Fact>
     Public Sub CursorsReadThePlottedFunction()
         Plot("sin(x)")
@@ -175,9 +186,14 @@ Public Class GraphicsUtilitiesTests
         Near(1, P.Y1, 0.005)
         Near(1, P.Y2, 0.005)
         Near(-Math.PI, P.DeltaX, 0.1)
+        Visor.Zoom(New RectangleF(0, -2, 4, 4))
+        Dim Mark As Point = Bar.SelectedLeftCursor.Location
+        Near(Visor.Coordinate(P.X1, P.Y1).X, Mark.X, 1)
+        Near(Visor.Coordinate(P.X1, P.Y1).Y, Mark.Y, 1)
     End Sub
 
-    ' G2: the derivative cursor on x^2 at x = 2 draws a line of slope 4 through (2, 4).
+    ' G2: the derivative cursor on x^2 at x = 2 draws a line of slope 4 through (2, 4), also after
+    ' a zoom.
     <Fact>
     Public Sub DerivativeLineHasTheSlope()
         Plot("x^2")
@@ -188,10 +204,13 @@ Public Class GraphicsUtilitiesTests
         Pnl.Down(Px(2, Visor.YRange.Center))
         ' The tangent runs from the curve's point to where it meets y = 0: (2, 4) and (1, 0).
         Dim x As Single = Visor.Cursor1Position.X
-        Dim A As PointF = Field(Of PointF)(Bar, "PA1")
-        Dim B As PointF = Field(Of PointF)(Bar, "PA2")
-        Near(Visor.Coordinate(x, x * x).Y, A.Y, 0.5)
-        Near(Visor.Coordinate(x / 2, 0).X, B.X, 0.5)
+        For Each Zoomed As Boolean In {False, True}
+            If Zoomed Then Visor.Zoom(1.3!, New PointF(0, 0))
+            Dim A As PointF = Field(Of PointF)(Bar, "PA1")
+            Dim B As PointF = Field(Of PointF)(Bar, "PA2")
+            Near(Visor.Coordinate(x, x * x).Y, A.Y, 0.5)
+            Near(Visor.Coordinate(x / 2, 0).X, B.X, 0.5)
+        Next
     End Sub
 
     Private Shared Function Field(Of T)(ByVal o As Object, ByVal Name As String) As T
@@ -225,10 +244,15 @@ Public Class GraphicsUtilitiesTests
         Assert.False(Bar.RootFinderObject.RootFounded)
     End Sub
 
-    ' H2: dragging the shown region moves and resizes the search range; Adjust takes the visor's.
+    ' H2: hidden, the region takes no drag; shown, dragging moves and resizes the search range;
+    ' Adjust takes the visor's.
     <Fact>
     Public Sub RegionDragSetsTheRange()
         Dim Bar As FindRootToolStripBar = RootBar("2*x-3")
+        Pnl.Down(Px(0, 0))
+        Pnl.Move(Px(2.5F, 0))
+        Pnl.Up(Px(2.5F, 0))
+        InRange(-10, 10, Bar.RootFinderObject.Range)
         Item("Show/Hide Find Region").PerformClick()
         Pnl.Down(Px(0, 0))
         Pnl.Move(Px(2.5F, 0))
@@ -287,7 +311,7 @@ Public Class GraphicsUtilitiesTests
     End Function
 
     ' I1, I2: the module spectrum of sin(2*pi*x) on -10..10 peaks at harmonic 20; unchecking
-    ' Module hides its curve; Remove drops the function.
+    ' Module hides its curve; Remove drops the function and its curve; Analize then only tells.
     <Fact>
     Public Sub SpectrumOfAPlottedSine()
         Dim Lower As New VisorXYAdvanced(New Panel With {.Size = New Size(400, 300)})
@@ -304,6 +328,9 @@ Public Class GraphicsUtilitiesTests
         Assert.False(Bar.Items(0).Graphics(0).Visible)
         Item("Remove selected Function from FFT analisys").PerformClick()
         Assert.False(Bar.Contains(Bar.SelectedFunction))
+        Assert.Equal(0, Lower.GraphCount)
+        Dim Msg = MathUtilitiesTests.Messages(Sub() Item("Analize selected Function from FFT analisys - Show armonics y Time Domain").PerformClick())
+        Assert.Equal(MessageEventArgs.EMessageType.Information, Msg.Single().MessageType)
     End Sub
 
     ' I3, I4: Analize plots the series in time over the time visor's x range; with 5 harmonics

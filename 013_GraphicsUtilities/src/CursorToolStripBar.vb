@@ -166,7 +166,7 @@ Public Class CursorToolStripBar
                 RemoveHandler intRenderCtl.Paint, AddressOf Me.Redraw
 
                 RemoveHandler intRenderCtl.Resize, AddressOf OnRenderControl_Resize
-
+                RemoveHandler intVisor2D.ScaleChange, AddressOf OnVisorChange
             End If
             ' CType throws InvalidCastException for any viewer that is not a Visor2DGoV.
             intVisor2D = CType(value, GraphicsObjects.Visor2DGoV)
@@ -178,7 +178,7 @@ Public Class CursorToolStripBar
             AddHandler intRenderCtl.Paint, AddressOf Me.Redraw
 
             AddHandler intRenderCtl.Resize, AddressOf OnRenderControl_Resize
-
+            AddHandler intVisor2D.ScaleChange, AddressOf OnVisorChange
         End Set
     End Property
 
@@ -356,20 +356,21 @@ Public Class CursorToolStripBar
 
 #Region "RenderControl events"
     Protected Sub OnRenderControl_Resize(ByVal sender As Object, ByVal e As EventArgs)
-        ' Recomputes pixel locations from the stored data positions after a resize. A cursor that
-        ' maps outside the range from minus one to two control sizes is skipped. Because the
-        ' method returns there, an out-of-range cursor 2 also leaves cursor 1 where it was.
-        y = intVisor2D.YCoordinate(intCursor2Position.Y)
-        x = intVisor2D.XCoordinate(intCursor2Position.X)
-
-        If x > 2 * intRenderCtl.Width OrElse x < (0 - intRenderCtl.Width) Then Return
-        If y > 2 * intRenderCtl.Height OrElse y < (0 - intRenderCtl.Height) Then Return
+        ' Recomputes pixel locations from the stored data positions, and the tangent while it
+        ' shows, after a resize or a change of the visor's scale. A cursor that maps beyond one
+        ' control size outside the control is held there, off the view.
+        Dim w As Single = intRenderCtl.Width, h As Single = intRenderCtl.Height
+        y = System.Math.Max(-h, System.Math.Min(2 * h, intVisor2D.YCoordinate(intCursor2Position.Y)))
+        x = System.Math.Max(-w, System.Math.Min(2 * w, intVisor2D.XCoordinate(intCursor2Position.X)))
         SetCursor2PointsPosition(x, y, intCursor2Position.X, intCursor2Position.Y)
-        y = intVisor2D.YCoordinate(intCursor1Position.Y)
-        x = intVisor2D.XCoordinate(intCursor1Position.X)
-        If y > 2 * intRenderCtl.Height OrElse y < (0 - intRenderCtl.Height) Then Return
-        If x > 2 * intRenderCtl.Width OrElse x < (0 - intRenderCtl.Width) Then Return
+        y = System.Math.Max(-h, System.Math.Min(2 * h, intVisor2D.YCoordinate(intCursor1Position.Y)))
+        x = System.Math.Max(-w, System.Math.Min(2 * w, intVisor2D.XCoordinate(intCursor1Position.X)))
         SetCursor1PointsPosition(x, y, intCursor1Position.X, intCursor1Position.Y)
+        If TlBarBtnShowDerivade.Checked AndAlso intCalc IsNot Nothing Then DoDerivade()
+    End Sub
+
+    Protected Overrides Sub OnVisorChange()
+        OnRenderControl_Resize(Me, EventArgs.Empty)
     End Sub
 
 

@@ -178,9 +178,14 @@ Public Class FFTToolStripBar
     End Function
 
     ''' <summary>
-    ''' Returns False when fn is not held.
+    ''' Returns False when fn is not held. Its spectrum curves leave the visor with it.
     ''' </summary>
     Public Function Remove(ByVal fn As CYSANEX.TopLevel.Parsing.FunctionBase) As Boolean
+        If htblIn.ContainsKey(fn) Then
+            For Each gov As GraphOfVisorComplexS In htblIn(fn).Graphics
+                If gov IsNot Nothing Then htblIn(fn).Visor.Remove(gov)
+            Next
+        End If
         Return htblIn.Remove(fn)
     End Function
 
@@ -210,9 +215,12 @@ Public Class FFTToolStripBar
         End If
         If intSys Is Nothing Then Return Nothing
         If intTimeVisor Is Nothing Then Return Nothing
+        ' The lookup is keyed on the selected system's function, not on SelectedFunction.
+        If Not htblIn.ContainsKey(intSys.Function) Then
+            MessageManager.Send(Me, New MessageEventArgs("Must add the function for FFT analisys First", MessageEventArgs.EMessageType.Information))
+            Return Nothing
+        End If
 
-        ' The lookup is keyed on the selected system's function, not on SelectedFunction, and
-        ' the indexer throws KeyNotFoundException if that system was never added.
         FFTc = htblIn(intSys.Function)
         intSysCalc = FFTc.FFTSystems
 

@@ -54,7 +54,8 @@ Partial Public Class FindRootToolStripBar
         ' The Run button blinks between images 0 and 1.
         ImgLst.Images.Add(New Icon(Me.GetType, "FRStepByStep.ico"))
         ImgLst.Images.Add(New Icon(Me.GetType, "FRFalseP.ico"))
-        intFindingRange = New WindowRange(CType(Visor2D, VisorXYAdvanced), FRoots.Range)
+        ' Hidden, as Show/Hide Find Region starts unchecked; Refresh keeps the two together.
+        intFindingRange = New WindowRange(CType(Visor2D, VisorXYAdvanced), FRoots.Range) With {.Visible = False}
         InitializeMenus()
         InitializeBands()
     End Sub
@@ -341,6 +342,7 @@ Partial Public Class FindRootToolStripBar
     Public Overrides Sub Refresh()
         ' When the region is shown, copies FRoots.Range into the drawn region before
         ' repainting.
+        intFindingRange.Visible = TlBarBtnShowBracket.Checked
         If TlBarBtnShowBracket.Checked Then
             OnRangeChange(Me, New EventArgs())
         End If

@@ -294,6 +294,8 @@ Partial Public Class WindowRange
     End Sub
 
     Protected Sub OnMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' A hidden region takes no drag, as it draws nothing.
+        If Not intVisible Then Exit Sub
         ' The handles are tested before the body, so where they overlap the body, the handle
         ' wins.
         If intRects(0).Contains(e.X, e.Y) Then

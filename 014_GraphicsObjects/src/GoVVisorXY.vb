@@ -147,6 +147,8 @@ Public Class VisorXYAdvanced
         If ZoomOption = EZoomType.PreviousZoom Then
             'Como el previo SIEMPRE esta relacionado con la GRAFICA
             'permito que cada una lo gestione
+            ' With no earlier view kept, the view stays as it is.
+            If intZoomPreviousRect.IsEmpty Then Exit Sub
             intFrameCalcX.Reset(intZoomPreviousRect.Right, intZoomPreviousRect.Left)
             intFrameCalcY.Reset(intZoomPreviousRect.Bottom, intZoomPreviousRect.Top)
         Else
@@ -202,6 +204,8 @@ Public Class VisorXYAdvanced
 
             End If
 
+            ' The view shown before the fit is kept for Previous, as Zoom(Rect) keeps it.
+            intZoomPreviousRect = New RectangleF(intFrameCalcX.Min, intFrameCalcY.Min, intFrameCalcX.GetDY, intFrameCalcY.GetDY)
             If ZoomOption = EZoomType.ZoomByXAndY Then
                 intFrameCalcX.Reset(XR.Max, XR.Min)
                 ' The Y axis is reset only when the Y data span a non-zero width. When every Y
