@@ -187,9 +187,9 @@ Public Class GraphicsUtilitiesTests
         Near(1, P.Y2, 0.005)
         Near(-Math.PI, P.DeltaX, 0.1)
         Visor.Zoom(New RectangleF(0, -2, 4, 4))
-        Dim Mark As Point = Bar.SelectedLeftCursor.Location
-        Near(Visor.Coordinate(P.X1, P.Y1).X, Mark.X, 1)
-        Near(Visor.Coordinate(P.X1, P.Y1).Y, Mark.Y, 1)
+        Dim Mark As Point = Bar.SelectedLeftCursor.Location, OnCurve As PointF = Visor.Coordinate(P.X1, P.Y1)
+        Near(OnCurve.X, Mark.X, 1)
+        Near(OnCurve.Y, Mark.Y, 1)
     End Sub
 
     ' G2: the derivative cursor on x^2 at x = 2 draws a line of slope 4 through (2, 4), also after

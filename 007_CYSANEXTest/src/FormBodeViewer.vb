@@ -992,11 +992,10 @@ Partial Public Class FormBodeViewer
             Exit Sub 'No Nos hemos arrepentido
         End If
 
-        'Removemos el grafico (module and phase graphs, whichever exist)
+        'Removemos el grafico (module and phase graphs, whichever exist; RemoveGraph drops them
+        'from the tables)
         If Gov IsNot Nothing Then RemoveGraph(Gov)
-        htblfnGoV.Remove(Fn)
         If htblfnGoVP.ContainsKey(Fn) Then RemoveGraph(htblfnGoVP.Item(Fn))
-        htblfnGoVP.Remove(Fn)
 
         'Removemos el sistema de control
         If htblfnSysC.ContainsKey(Fn) Then

@@ -83,15 +83,16 @@ Public Class LaplaceFunction
     Public Sub Add(ByVal Sing As Singularity)
         intSings.Add(Sing)
         AddHandler Sing.DataChange, AddressOf OnParamChange
-        ' A conjugated pair is held whole: F gains both factors.
-        If Sing.IsConjugated AndAlso Not intSings.Contains(Sing.Conjugate) Then Add(Sing.Conjugate)
+        ' A conjugated pair is held whole: F gains both factors, and the partner's Add tells of
+        ' the change once for the two.
+        If Sing.IsConjugated AndAlso Not intSings.Contains(Sing.Conjugate) Then Add(Sing.Conjugate) : Return
         RaiseDataChanged(New EventArgs)
     End Sub
 
     Public Sub Remove(ByVal Sing As Singularity)
         If intSings.Remove(Sing) Then
             RemoveHandler Sing.DataChange, AddressOf OnParamChange
-            If Sing.IsConjugated Then Remove(Sing.Conjugate)
+            If Sing.IsConjugated AndAlso intSings.Contains(Sing.Conjugate) Then Remove(Sing.Conjugate) : Return
             RaiseDataChanged(New EventArgs)
         End If
     End Sub

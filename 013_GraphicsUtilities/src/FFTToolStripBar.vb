@@ -181,9 +181,10 @@ Public Class FFTToolStripBar
     ''' Returns False when fn is not held. Its spectrum curves leave the visor with it.
     ''' </summary>
     Public Function Remove(ByVal fn As CYSANEX.TopLevel.Parsing.FunctionBase) As Boolean
-        If htblIn.ContainsKey(fn) Then
-            For Each gov As GraphOfVisorComplexS In htblIn(fn).Graphics
-                If gov IsNot Nothing Then htblIn(fn).Visor.Remove(gov)
+        Dim FFTc As FFTGraphContainer = Nothing
+        If htblIn.TryGetValue(fn, FFTc) Then
+            For Each gov As GraphOfVisorComplexS In FFTc.Graphics
+                If gov IsNot Nothing Then FFTc.Visor.Remove(gov)
             Next
         End If
         Return htblIn.Remove(fn)
