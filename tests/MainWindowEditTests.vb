@@ -283,16 +283,23 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
+    ' D5: its graphs leave the module visor and the complex plane; another function's plane graph stays.
     <Fact>
     Public Sub RemoveLaplaceFunctionMovesThePickedOneToTheBin()
         WithMainWindow(Sub(w)
+                           Dim kept As LaplaceFunction = NewLaplace(w)
+                           w.ToolStripMenuItemAddLaplaceFunctionToComplexPlain.PerformClick()
                            Dim fn As LaplaceFunction = NewLaplace(w)
                            w.ToolStripMenuItemAddFn2Graph.PerformClick()
+                           w.ToolStripMenuItemAddLaplaceFunctionToComplexPlain.PerformClick()
                            Dim t As Timer = AnswerYes()
                            w.RemoveLaplaceFunctionToolStripMenuItem.PerformClick()
                            t.Stop()
                            Assert.Same(Field(Of TreeNode)(w, "tnRecycleBin"), Node(w, fn).Parent)
                            Assert.Equal(0, Field(Of VisorXYAdvanced)(w, "intVisorM").GraphCount)
+                           Dim plane As VisorComplexPlain = Field(Of VisorComplexPlain)(w, "intVisor2CP")
+                           Assert.Equal(1, plane.GraphCount)
+                           Assert.True(plane.Contains(kept))
                        End Sub)
     End Sub
 

@@ -993,9 +993,12 @@ Partial Public Class FormBodeViewer
         End If
 
         'Removemos el grafico (module and phase graphs, whichever exist; RemoveGraph drops them
-        'from the tables)
+        'from the tables), and the complex plane graph bound to the function
         If Gov IsNot Nothing Then RemoveGraph(Gov)
         If htblfnGoVP.ContainsKey(Fn) Then RemoveGraph(htblfnGoVP.Item(Fn))
+        For Each GoVCP As GraphicsObjects.GraphOfVisorSimple In intVisor2CP.ArrGraphs
+            If GoVCP.BindedObject Is Fn Then RemoveGraph(GoVCP)
+        Next
 
         'Removemos el sistema de control
         If htblfnSysC.ContainsKey(Fn) Then
