@@ -120,17 +120,18 @@ Public Class ColorComboBox
             ' Entries with focus get the highlight colors, and all others get the window colors.
             If (e.State And DrawItemState.Focus) = 0 Then
                 ' Not selected
-                e.Graphics.FillRectangle(New SolidBrush(SystemColors.Window), e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
+                e.Graphics.FillRectangle(SystemBrushes.Window, e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
                 ' The text starts one row-height in, leaving a square for the sample. A 16-high
                 ' row gets a 12x12 sample at offset 2, with the text starting at x + 16.
-                e.Graphics.DrawString(Me.Items(e.Index).ToString, Me.afont, New SolidBrush(SystemColors.WindowText), e.Bounds.X + e.Bounds.Height, e.Bounds.Y)
+                e.Graphics.DrawString(Me.Items(e.Index).ToString, Me.afont, SystemBrushes.WindowText, e.Bounds.X + e.Bounds.Height, e.Bounds.Y)
             Else
                 ' Selected
-                e.Graphics.FillRectangle(New SolidBrush(SystemColors.Highlight), e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
-                e.Graphics.DrawString(Me.Items(e.Index).ToString, Me.afont, New SolidBrush(SystemColors.HighlightText), e.Bounds.X + e.Bounds.Height, e.Bounds.Y)
+                e.Graphics.FillRectangle(SystemBrushes.Highlight, e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
+                e.Graphics.DrawString(Me.Items(e.Index).ToString, Me.afont, SystemBrushes.HighlightText, e.Bounds.X + e.Bounds.Height, e.Bounds.Y)
             End If
 
             ' Draw sample
+            If intBrush IsNot Nothing Then intBrush.Dispose()
             intBrush = New SolidBrush(Color.FromName(Me.Items(e.Index).ToString))
             e.Graphics.FillRectangle(intBrush, New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, e.Bounds.Height - 4, e.Bounds.Height - 4))
 
@@ -143,6 +144,7 @@ Public Class ColorComboBox
         ' Adds 30 to the widest measured name to make room for the sample and a margin. The width
         ' only grows, and it covers only entries already measured.
         Me.DropDownWidth = (Me.maxwid + 30)
+        MyBase.OnDropDown(e)
     End Sub
 
 End Class
