@@ -57,9 +57,9 @@ Public MustInherit Class CommonItemBase
         intBrushText = New SolidBrush(intForeColor)
         ' This is the host's Font object itself, not a copy, so it is shared with the host.
         intFont = ParentControl.Font
-        ' Each item subscribes to the shared Seleccionable.Selected event. That shared
-        ' subscription is what keeps at most one item selected after a double-click.
-        AddHandler Seleccionable.Selected, AddressOf OnSomeSelected
+        ' Each item subscribes to the shared Seleccionable.Selected event through a weak
+        ' handler. That shared subscription is what keeps at most one item selected after a double-click.
+        AddHandler Seleccionable.Selected, AddressOf New WeakSelectedHandler(Me).OnSelected
     End Sub
     '################################################### IGraphics
     Public Overridable ReadOnly Property Height() As Integer
@@ -180,4 +180,18 @@ Public MustInherit Class CommonItemBase
 
     '###################################################
     '###################################################
+    Private NotInheritable Class WeakSelectedHandler
+        Private ReadOnly target As WeakReference
+        Public Sub New(ByVal item As CommonItemBase)
+            target = New WeakReference(item)
+        End Sub
+        Public Sub OnSelected(ByVal sender As Object, ByVal e As EventArgs)
+            Dim item As CommonItemBase = TryCast(target.Target, CommonItemBase)
+            If item Is Nothing Then
+                RemoveHandler Seleccionable.Selected, AddressOf Me.OnSelected
+            Else
+                item.OnSomeSelected(sender, e)
+            End If
+        End Sub
+    End Class
 End Class
