@@ -61,7 +61,7 @@ Imports garviTor
             Return Me.intText
         End Get
         Set(ByVal Value As String)
-            If Me.intText = "" Then Return
+            If Value = "" Then Return
             Me.intText = Value
         End Set
     End Property
@@ -169,7 +169,7 @@ Imports garviTor
             CType(Me.AList.Item(i), CommonItemBase).Y = y
             y += CType(Me.AList.Item(i), CommonItemBase).Height
         Next
-        Me.intRect.Height = y + 2
+        Me.intRect.Height = y - Me.intRect.Y + 2
     End Sub
 
     ''' <summary>

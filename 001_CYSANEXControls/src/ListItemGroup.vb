@@ -143,7 +143,7 @@ Public Class ListItemGroup
 			CType(Me.AList.Item(i), CommonItemBase).Y = y
 			y += CType(Me.AList.Item(i), CommonItemBase).Height
 		Next
-		Me.intRect.Height = y + 2
+		Me.intRect.Height = y - Me.intRect.Y + 2
 	End Sub
 
 	Protected Sub OnButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles intBVButton.Click
