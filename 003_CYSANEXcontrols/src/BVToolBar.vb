@@ -198,6 +198,7 @@ Imports System.ComponentModel
             End If
         End If
         mbIsInResizeTest = False
+        MyBase.OnResize(e)
     End Sub
 
     Protected Sub OnCollectionChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles AList.Change
@@ -245,9 +246,9 @@ Imports System.ComponentModel
 
 
         If intBorderStyle = BorderStyle.FixedSingle Then
-            ControlPaint.DrawBorder3D(P.Graphics, Me.Location.X + 1, Me.Location.Y + 1, Me.Width - 2, Me.Height - 1, Border3DStyle.RaisedOuter)
+            ControlPaint.DrawBorder3D(P.Graphics, 1, 1, Me.Width - 2, Me.Height - 1, Border3DStyle.RaisedOuter)
         ElseIf intBorderStyle = BorderStyle.Fixed3D Then
-            ControlPaint.DrawBorder(P.Graphics, New Rectangle(Me.Location.X + 1, Me.Location.Y + 1, Me.Width - 2, Me.Height - 1), ControlPaint.Dark(Me.BackColor), ButtonBorderStyle.Outset)
+            ControlPaint.DrawBorder(P.Graphics, New Rectangle(1, 1, Me.Width - 2, Me.Height - 1), ControlPaint.Dark(Me.BackColor), ButtonBorderStyle.Outset)
         End If
 
         ' Bands are drawn after the border, so they paint over it.
