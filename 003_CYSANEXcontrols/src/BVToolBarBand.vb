@@ -132,7 +132,7 @@ Partial Public Class BVToolBarBand
 			' not re-parented.
 			If intParent Is newVal Then Exit Property
 			If Not intParent Is Nothing Then
-				If intParent Is newVal Then intParent.Bands.Remove(Me)
+				If Not intParent Is newVal Then intParent.Bands.Remove(Me)
 			End If
 			' The tooltip, the collection and each button must point at the same toolbar,
 			' because they refresh and draw through it.
@@ -377,6 +377,7 @@ Partial Public Class BVToolBarBand
 								' than ButtonSize, then drawn greyed.
 								Dim disImg As New Bitmap(img, intParent.ButtonSize.Width - 4, intParent.ButtonSize.Height - 4)
 								ControlPaint.DrawImageDisabled(P.Graphics, disImg, x + 2, y + 2, Color.Gray)
+								disImg.Dispose()
 							End If
 						Else
 							If AList(i).ImageIndex < imgLst.Images.Count AndAlso AList(i).ImageIndex > -1 Then
@@ -393,6 +394,7 @@ Partial Public Class BVToolBarBand
 				End If
 			End If
 		Next
+		pn.Dispose()
 	End Sub
 
 	''' <summary>
