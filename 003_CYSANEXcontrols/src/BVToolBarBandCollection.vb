@@ -41,6 +41,7 @@ Public Class BVToolBarBandCollection
                     RemoveHandler CType(Me.Alist.Item(index), BVToolBarBand).ButtonClick, AddressOf OnButtonClick
                 End If
                 Me.Alist.Item(index) = value
+                value.Parent = Me.tlbar
                 OnChange(Me, New EventArgs)
                 ' Both Change and VisibilityChange route to OnChange, so any change to a band
                 ' raises the collection's change.
@@ -100,6 +101,7 @@ Public Class BVToolBarBandCollection
         AddHandler band.Change, AddressOf OnChange
         AddHandler band.VisibilityChange, AddressOf OnChange
         AddHandler band.ButtonClick, AddressOf OnButtonClick
+        Return Me.Alist.Count - 1
     End Function
 
     ''' <summary>
