@@ -167,7 +167,7 @@ End Class
         End Get
         Set(ByVal Value As BVToolBar)
             If Not Me.intParent Is Nothing Then
-                If Me.intParent Is Value Then
+                If Not Me.intParent Is Value Then
                     Me.intParent.Bands.Remove(Me)
                 End If
             End If
