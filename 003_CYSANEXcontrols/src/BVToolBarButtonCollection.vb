@@ -39,6 +39,7 @@
                     RemoveHandler CType(MyBase.Item(index), bvToolBarButton).VisibilityChange, AddressOf OnChange
                 End If
                 MyBase.Item(index) = Value
+                Value.Parent = Me.tlbar
                 OnChange(Me, New System.EventArgs())
                 AddHandler Value.VisibilityChange, AddressOf OnChange
             End If
@@ -46,10 +47,11 @@
     End Property
 
     Public Overloads Function Add(ByVal Btn As bvToolBarButton) As Integer
-        MyBase.Add(Btn)
+        Dim n As Integer = MyBase.Add(Btn)
         ' Parent is set after the base Add has already raised Change.
         Btn.Parent = Me.tlbar
         AddHandler Btn.VisibilityChange, AddressOf OnChange
+        Return n
     End Function
 
     Public Overloads Function Add(ByVal Text As String) As Integer
@@ -57,7 +59,7 @@
 
         btn.Text = Text
 
-        Me.Add(btn)
+        Return Me.Add(btn)
     End Function
 
     ''' <summary>
