@@ -43,7 +43,8 @@ Partial Public Class Button : Inherits System.Windows.Forms.UserControl
           ' --- The file exists
 
           ' --- Computes intImage
-          intIcon = New System.Drawing.Bitmap(ImageName)
+          intLoadedIcon = New System.Drawing.Bitmap(ImageName)
+          intIcon = intLoadedIcon
 
           ' --- Adapt the size of the control to the size of the image
           Me.Size = intIcon.Size
@@ -228,6 +229,14 @@ Partial Public Class Button : Inherits System.Windows.Forms.UserControl
   End Sub
 
   Protected intbrush As System.Drawing.SolidBrush
+
+  ' --- Bitmap loaded by the ImageName constructor, owned by this button
+  Private intLoadedIcon As Drawing.Bitmap
+
+  Private Sub On_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+      If intbrush IsNot Nothing Then intbrush.Dispose()
+      If intLoadedIcon IsNot Nothing Then intLoadedIcon.Dispose()
+  End Sub
 
 #End Region
 
