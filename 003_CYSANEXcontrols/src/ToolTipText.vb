@@ -89,6 +89,7 @@ Public Class ToolTipText
     ''' before the link to the parent control is dropped.
     ''' </summary>
     Protected Overridable Sub DeInitialize()
+        intTimer.Stop()
         RemoveHandler intPopUpFrm.Paint, AddressOf Redraw
         intPopUpFrm.Dispose()
         intPopUpFrm = Nothing
@@ -335,6 +336,7 @@ Public Class ToolTipText
                 LnKX1 += 2
                 TxtHOffset += 4
                 p.Graphics.DrawLine(PenTckr, LnKX1, TxtHOffset, LnKX2, TxtHOffset)
+                PenTckr.Dispose()
             End If
 
         End If
