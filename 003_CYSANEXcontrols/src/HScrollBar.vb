@@ -65,14 +65,14 @@ Imports System.Math
                 gap = Me.ScrollAreaRange
             End If
             Me.btnMiddle.Location = New Point(gap, 0)
-            ' With Width 152 and 22-pixel arrows the track is 108, so a left edge of 76 gives 100
-            ' * (76 - 22) / 108 = 50.
-            Me.intValue = Me.intMax * (gap - btnLeft.Width) / ((Me.Width - Me.btnLeft.Width - Me.btnRight.Width))
+            ' With Width 152, 22-pixel arrows and a 22-pixel thumb the travel is 86, so a left edge
+            ' of 65 gives 100 * (65 - 22) / 86 = 50.
+            Me.intValue = Me.intMax * (gap - btnLeft.Width) / ((Me.Width - Me.btnLeft.Width - Me.btnRight.Width - Me.btnMiddle.Width))
 
-            If gap = intMin Then
+            If intValue = intMin Then
                 Me.OnScroll(New ScrollEventArgs(ScrollEventType.First, _
                 i, intValue, ScrollOrientation.VerticalScroll))
-            ElseIf gap = intMax Then
+            ElseIf intValue = intMax Then
                 ' These events report VerticalScroll orientation, the same as the base class.
                 Me.OnScroll(New ScrollEventArgs(ScrollEventType.Last, _
                 i, intValue, ScrollOrientation.VerticalScroll))

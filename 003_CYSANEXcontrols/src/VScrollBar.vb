@@ -67,14 +67,14 @@ Public Class VScrollBar
                 gap = Me.ScrollAreaRange
             End If
             Me.btnMiddle.Location = New Point(0, gap)
-            ' Maps the thumb's position to a value. With Height 150 and 22-pixel arrows the track
-            ' is 106, so top 75 gives 100 * (75 - 22) / 106 = 50.
-            Me.intValue = Me.intMax * (gap - btnUp.Height) / ((Me.Height - Me.btnUp.Height - Me.btnDown.Height))
+            ' Maps the thumb's position to a value. With Height 150, 22-pixel arrows and a 22-pixel
+            ' thumb the travel is 84, so top 64 gives 100 * (64 - 22) / 84 = 50.
+            Me.intValue = Me.intMax * (gap - btnUp.Height) / ((Me.Height - Me.btnUp.Height - Me.btnDown.Height - Me.btnMiddle.Height))
 
-            If gap = intMin Then
+            If intValue = intMin Then
                 Me.OnScroll(New ScrollEventArgs(ScrollEventType.First, _
                 i, intValue, ScrollOrientation.VerticalScroll))
-            ElseIf gap = intMax Then
+            ElseIf intValue = intMax Then
                 Me.OnScroll(New ScrollEventArgs(ScrollEventType.Last, _
                 i, intValue, ScrollOrientation.VerticalScroll))
             ElseIf (intValue > i) Then
