@@ -68,11 +68,13 @@ Public Class BVScale
         If intMax < Value.Real Then
             intSecondMaxValue = intMax
             intMax = CSng(Value.Real)
+            blnIsCalculated = False
             StorageMax = True
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMax))
         ElseIf intMax < Value.Imaginary Then
             intSecondMaxValue = intMax
             intMax = CSng(Value.Imaginary)
+            blnIsCalculated = False
             StorageMax = True
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMax))
         End If
@@ -80,11 +82,13 @@ Public Class BVScale
         If intMin > Value.Real Then
             intSecondMinValue = intMin
             intMin = CSng(Value.Real)
+            blnIsCalculated = False
             StorageMax = True
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMin))
         ElseIf intMin > Value.Imaginary Then
             intSecondMinValue = intMin
             intMin = CSng(Value.Imaginary)
+            blnIsCalculated = False
             StorageMax = True
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMin))
         End If
@@ -105,12 +109,14 @@ Public Class BVScale
         If intMax < pData Then
             intSecondMaxValue = intMax
             intMax = pData
+            blnIsCalculated = False
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMax))
         End If
 
         If intMin > pData Then
             intSecondMinValue = intMin
             intMin = pData
+            blnIsCalculated = False
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMin))
         End If
 
@@ -123,12 +129,14 @@ Public Class BVScale
         If intMax < Value.Module Then
             intSecondMaxValue = intMax
             intMax = CSng(Value.Module)
+            blnIsCalculated = False
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMax))
         End If
 
         If intMin > Value.Module Then
             intSecondMinValue = intMin
             intMin = CSng(Value.Module)
+            blnIsCalculated = False
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMin))
         End If
 
@@ -141,12 +149,14 @@ Public Class BVScale
         If intMax < Value.Modulo Then
             intSecondMaxValue = intMax
             intMax = CSng(Value.Modulo)
+            blnIsCalculated = False
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMax))
         End If
 
         If intMin > Value.Modulo Then
             intSecondMinValue = intMin
             intMin = CSng(Value.Modulo)
+            blnIsCalculated = False
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMin))
 
         End If
@@ -167,12 +177,14 @@ Public Class BVScale
         If intMax < Value.Angulo Then
             intSecondMaxValue = intMax
             intMax = CSng(Value.Angulo)
+            blnIsCalculated = False
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMax))
         End If
 
         If intMin > Value.Angulo Then
             intSecondMinValue = intMin
             intMin = CSng(Value.Angulo)
+            blnIsCalculated = False
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMin))
         End If
 
@@ -191,12 +203,14 @@ Public Class BVScale
         If intMax < pData Then
             intSecondMaxValue = intMax
             intMax = pData
+            blnIsCalculated = False
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMax))
         End If
 
         If intMin > pData Then
             intSecondMinValue = intMin
             intMin = pData
+            blnIsCalculated = False
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMin))
         End If
 
