@@ -55,6 +55,7 @@ Public Class BVScaleDiscrete
     Public ReadOnly Property GetDiscreteDY() As Single
         Get
             ' Example: Min 0, Max 10 and 11 points give 1.0 per index.
+            If intNumberOfPoints < 2 Then Return 0
             Return (Max - Min) / (intNumberOfPoints - 1)
         End Get
     End Property
