@@ -111,7 +111,7 @@ Partial Public Class FFTSystemCalc
             Return FRange
         End Get
         Set(ByVal value As RangeF)
-            If IRange <> value Then
+            If FRange <> value Then
                 FRange = value
                 ' Exponential output spans both signs, and the other formats start at 0. For
                 ' intSamples = 1024 and dx = 0.01 the range is -10.24 to 10.24, or 0 to 10.24.
@@ -136,7 +136,7 @@ Partial Public Class FFTSystemCalc
             If (IRange <> value) Then
                 IRange = value
                 FRange.Min = 0
-                FRange.Max = FRange.dx / intSamples
+                FRange.Max = IRange.dx / intSamples
             End If
             intAutoRange = True
         End Set
@@ -172,6 +172,7 @@ Partial Public Class FFTSystemCalc
             Exit Function
         End If
         RaiseDataChanged(Me, New EventArgs)
+        Return True
     End Function
 
 #End Region
@@ -189,14 +190,14 @@ Partial Public Class FFTSystemCalc
 #Region "Class Functions"
 
     ''' <summary>
-    ''' Returns the position of the lowest set bit among bits 0 to 16. For a power of two this
+    ''' Returns the position of the lowest set bit among bits 0 to 62. For a power of two this
     ''' is its base-2 logarithm, so 1024 gives 10. When none of those bits is set, the result
     ''' stays 0.
     ''' </summary>
     Public Shared Function NumberOfBitsNeeded(ByVal PowerOfTwo As Long) As Byte
         Dim i As Byte
 
-        For i = 0 To 16
+        For i = 0 To 62
             If (PowerOfTwo And CLng(Math.Pow(2, i))) <> 0 Then
                 NumberOfBitsNeeded = i
                 Exit Function
@@ -259,7 +260,7 @@ Partial Public Class FFTSystemCalc
     'see Numerical Recipes in C, Second Edition, estimating Fourier transforms pg. 514
     Public Shared Sub CalcFrequency(ByVal NumberOfSamples As Long, ByVal FrequencyIndex As Long, _
                         ByVal RealIn() As Double, ByVal ImagIn() As Double, _
-                        ByVal RealOut As Double, ByVal ImagOut As Double)
+                        ByRef RealOut As Double, ByRef ImagOut As Double)
 
         Dim ArgumentStep As Double
         Dim Coefficient As Double
@@ -281,7 +282,7 @@ Partial Public Class FFTSystemCalc
         OldCosForArgumentStep = Math.Cos(-2 * ArgumentStep)
         CosForArgumentStep = Math.Cos(-ArgumentStep)
         Coefficient = 2 * CosForArgumentStep
-        For i = 0 To NumberOfSamples - 2
+        For i = 0 To NumberOfSamples - 1
             NewSinForArgumentStep = Coefficient * SinForArgumentStep - OldSinForArgumentStep
             OldSinForArgumentStep = SinForArgumentStep
             SinForArgumentStep = NewSinForArgumentStep
@@ -607,7 +608,7 @@ Partial Public Class FFTSystemCalc
             Exit Sub
         End If
 
-        ' The bit count is at most 16, so the CByte below cannot overflow.
+        ' The bit count is at most 62, so the CByte below cannot overflow.
         NumBits = NumberOfBitsNeeded(NumSamples)
 
         'do the bit reversal
