@@ -38,6 +38,8 @@ Public Class LinearSingleScanner
 
     Protected intIcon As Drawing.Icon
 
+    Private ReadOnly tmLock As New Object()
+
     Public Sub New()
         ' 100 points over 0..100, so the step starts at 1.
         MyClass.New(100, 0, 100)
@@ -66,7 +68,13 @@ Public Class LinearSingleScanner
                 ' The step is turned into a point count, rounded, and the step is then recomputed
                 ' from it: a dx of 100 with a step of 3 gives 33 points and a real step of about
                 ' 3.03.
-                SetLenght(CType(intRange.dx / value, Int32), "Too many points, must grow the Step", "Step can't be negative or zero")
+                Dim n As Double = CDbl(intRange.dx) / value
+                If n >= Int32.MaxValue Then
+                    RaiseSendMessage(Me, New MessageEventArgs("Too many points, must grow the Step", MessageEventArgs.EMessageType.EError))
+                    RaiseEvent GetStepLimit(Me, New System.EventArgs()) 'limit check
+                Else
+                    SetLenght(CType(n, Int32), "Too many points, must grow the Step", "Step can't be negative or zero")
+                End If
             Else
                 ' Zero or negative steps are rejected with a message, and the count and step stay
                 ' as they were.
@@ -258,8 +266,10 @@ Public Class LinearSingleScanner
     End Sub
 
     Sub StopTimer()
-        tm.Enabled = False
-        intBarrierState = ScannerState.BStopped
+        SyncLock tmLock
+            tm.Enabled = False
+            intBarrierState = ScannerState.BStopped
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -268,9 +278,13 @@ Public Class LinearSingleScanner
     ''' </summary>
     Protected Sub OnTick(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tm.Elapsed
 
-        If Me.intBarrierState = ScannerState.BRunning Then
+        Dim blnRun As Boolean
+        SyncLock tmLock
+            blnRun = (Me.intBarrierState = ScannerState.BRunning)
             ' BPaused marks a step in progress, so an Elapsed call that overlaps it is skipped.
-            intBarrierState = ScannerState.BPaused
+            If blnRun Then intBarrierState = ScannerState.BPaused
+        End SyncLock
+        If blnRun Then
             If tm.Enabled Then tm.Stop()
             If blnGo Then
                 StepForward()
@@ -281,10 +295,12 @@ Public Class LinearSingleScanner
             RaiseEvent Tick(Me, New EventArgs())
             ' The timer restarts only if nothing changed the state during the step or Tick, so a
             ' limit stop or StopTimer ends the run.
-            If intBarrierState = ScannerState.BPaused Then
-                intBarrierState = ScannerState.BRunning
-                tm.Start()
-            End If
+            SyncLock tmLock
+                If intBarrierState = ScannerState.BPaused Then
+                    intBarrierState = ScannerState.BRunning
+                    tm.Start()
+                End If
+            End SyncLock
         Else
             ' This also catches an Elapsed call that was already queued when the timer was
             ' stopped.
@@ -378,7 +394,7 @@ Public Class LinearSingleScanner
 
     ''' <summary>
     ''' Returns False at a limit. Callers pass internalValue itself as v, so each branch reads
-    ''' internalValue before writing v. The stepped value is not clamped to the range.
+    ''' internalValue before writing v. Outside BRunToTheEnd the stepped value is not clamped to the range.
     ''' </summary>
     Protected Overridable Function CalcNextValue(ByRef v As Single) As Boolean
         CalcNextValue = True
@@ -413,6 +429,7 @@ Public Class LinearSingleScanner
                 If intRunType = BarrierRunTypes.BRunToTheEnd Then
                     If (internalValue < intRange.Max) Then
                         v = internalValue + intStep
+                        If v > intRange.Max Then v = intRange.Max
                     Else
                         v = intRange.Max
                         CalcNextValue = False
@@ -455,6 +472,7 @@ Public Class LinearSingleScanner
                 If intRunType = BarrierRunTypes.BRunToTheEnd Then
                     If internalValue > intRange.Min Then
                         v = internalValue - intStep
+                        If v < intRange.Min Then v = intRange.Min
                     Else
                         v = intRange.Min
                         CalcPreviousValue = False
@@ -492,8 +510,9 @@ Public Class LinearSingleScanner
                 RaiseEvent GetStepLimit(Me, New System.EventArgs()) 'limit check
             End If
             ' Every accepted count reallocates the history, clearing the old values, but the
-            ' pointer is left where it was.
+            ' pointer is left where it was unless it falls outside the new buffer.
             ReDim intOldValues(intNOfPoints - 1)
+            If intOldValuesPtr > intOldValues.GetUpperBound(0) Then intOldValuesPtr = intOldValues.GetUpperBound(0)
         End If
     End Sub
 
