@@ -38,7 +38,7 @@ Public Class RGBFunctions
         Call Initialize()
         ColorFile = ColorFileName
 
-        If loadFileColor(ColorFileName) = False Then
+        If loadFileColor(ColorFileName) = False AndAlso BMP Is Nothing Then
             Call CreatedGradient()
         End If
     End Sub
@@ -131,6 +131,7 @@ Public Class RGBFunctions
         End Get
         Set(ByVal Value As String)
             ColorFile = Value
+            If Not BMP Is Nothing Then BMP.Dispose()
             If loadFileColor(ColorFile) = False Then
                 ColorFile = ""
             End If
@@ -209,6 +210,7 @@ Public Class RGBFunctions
         ' of its band.
         For intI = 0 To objedTotos.GetUpperBound(0)
             gh.FillRectangle(objedTotos(intI), New Rectangle(0, CInt(intPosition), intBMPX, intBMPY))
+            objedTotos(intI).Dispose()
             intPosition = intPosition + intBMPY
         Next
         gh.Dispose()
@@ -311,8 +313,8 @@ Public Class RGBFunctions
             sngRGBR = (sngRGBR + Porcentaje) / 2
         End If
 
-        sngRGBG = sngRGBG * 256.0!
-        sngRGBR = sngRGBR * 65536.0!
+        sngRGBG = Int(sngRGBG) * 256.0!
+        sngRGBR = Int(sngRGBR) * 65536.0!
 
         Return CInt(CLng(sngRGBR) Or CLng(sngRGBG) Or CLng(sngRGBB))
 
