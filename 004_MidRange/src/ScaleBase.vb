@@ -85,7 +85,6 @@ Public MustInherit Class ScaleBase
             ' ShiftLimitsOnOverLap, a Min within the difference of Max pushes Max to Min plus the
             ' difference.
             If intMin <> Value Then
-                intMin = Value
                 If Value <= intMax - intMinimalDiference Then
                     ' Value is Valid, Go ahead
                     intMin = Value
