@@ -84,8 +84,8 @@ Public Class ScaleBasic
     End Property
 
     ''' <summary>
-    ''' Setting this changes only the screen limits. Unlike ResetScreen, it neither advances the
-    ''' state nor clears blnIsCalculated.
+    ''' Setting this changes only the screen limits and clears blnIsCalculated. Unlike ResetScreen,
+    ''' it does not advance the state.
     ''' </summary>
     Public Overridable Property OutputRange() As CYSANEX.Math.RangeF
         Get
@@ -94,6 +94,7 @@ Public Class ScaleBasic
         Set(ByVal Value As CYSANEX.Math.RangeF)
             intScreenMax = Value.Max
             intScreenMin = Value.Min
+            blnIsCalculated = False
         End Set
     End Property
 
@@ -235,15 +236,15 @@ Public Class ScaleBasic
     ''' </summary>
     Public Overrides Sub Reset(ByVal A As Single, ByVal B As Single)
         Assign(A, B)
-        intSecondMaxValue = Max
-        intSecondMinValue = Min
-        blnIsCalculated = False
         ' Scale Screen values
         If intEngineState = LocalEngineState.EScreenReady Then
             intEngineState = LocalEngineState.EReady
         ElseIf intEngineState = LocalEngineState.EInitializing Then
             intEngineState = LocalEngineState.ERangeReady
         End If
+        intSecondMaxValue = Max
+        intSecondMinValue = Min
+        blnIsCalculated = False
     End Sub
 
     ''' <summary>
@@ -252,10 +253,10 @@ Public Class ScaleBasic
     Public Overridable Overloads Sub Reset(ByVal A As Single, ByVal B As Single, ByVal ScrMax As Single, ByVal ScrMin As Single) Implements IMidRange.IScale.Reset
         ResetScreen(ScrMax, ScrMin)
         Assign(A, B)
+        intEngineState = LocalEngineState.EReady
         intSecondMaxValue = Max
         intSecondMinValue = Min
         blnIsCalculated = False
-        intEngineState = LocalEngineState.EReady
     End Sub
 
     Public Overridable Overloads Sub ResetScreen(ByVal ScrMax As Integer, ByVal ScrMin As Integer) Implements IMidRange.IScale.ResetScreen
