@@ -62,6 +62,7 @@ Public Class SerialSystemCalc
             Return False
         End If
         RaiseDataChanged(Me, New System.EventArgs())
+        Return True
     End Function
 
 
@@ -121,6 +122,7 @@ Partial Public Class ParallelSystemCalc
             Return False
         End If
         RaiseDataChanged(Me, New System.EventArgs())
+        Return True
     End Function
 
     ''' <summary>
