@@ -180,7 +180,7 @@ Public NotInheritable Class BVMathFunctions
 		End With
 		toSub = [Sub](sub2, sub1)
 
-		Return Division(toSub, New ComplexUndefinied(intDX, intDY))
+		Return ComplexDifferencialArea(New ComplexUndefinied(z1.Real - intDX, z1.Imaginary), New ComplexUndefinied(z1.Real + intDX, z1.Imaginary), calcObj)
 	End Function
 
 	''' <summary>
@@ -408,7 +408,7 @@ Public NotInheritable Class BVMathFunctions
 		If ((Z1.Angulo <= BVMathFunctions.PiSobre2) And (Z1.Angulo >= -BVMathFunctions.PiSobre2)) Then
 			Z2.Modulo = 1
 		Else
-			If ((Z1.Angulo <= System.Math.PI) Or (Z1.Angulo >= -System.Math.PI)) Then
+			If ((Z1.Angulo <= System.Math.PI) And (Z1.Angulo >= -System.Math.PI)) Then
 				Z2.Modulo = 0
 			Else
 				ZR.Angulo = BVMathFunctions.ShrinkAngle(Z1.Angulo, False)
@@ -719,7 +719,7 @@ Public NotInheritable Class BVMathFunctions
 		Else
 			If ((Z2.Imaginary = 0) And (Z2.Real = 0)) Then
 				Z4.Real = 1
-				Z4.Imaginary = 1
+				Z4.Imaginary = 0
 			Else
 				Modulo = 0.5 * System.Math.Log(Z1.Real ^ 2 + Z1.Imaginary ^ 2)
 				Angulo = BVMathFunctions.Angle(Z1, True)
@@ -852,7 +852,7 @@ Public NotInheritable Class BVMathFunctions
 			Z2.Real = -intOverflow
 			BVMathFunctions.PointResult = PointDescriptor.pOverflow
 		End If
-		Z2.Imaginary = BVMathFunctions.Angle(Z1, True)
+		Z2.Imaginary = BVMathFunctions.Angle(Z1, True) / cteLn10
 		Return Z2
 	End Function
 
@@ -864,7 +864,7 @@ Public NotInheritable Class BVMathFunctions
 			Z2.Real = -intOverflow
 			BVMathFunctions.PointResult = PointDescriptor.pOverflow
 		End If
-		Z2.Imaginary = Z1.Angulo
+		Z2.Imaginary = Z1.Angulo / cteLn10
 		Return Z2
 	End Function
 
@@ -873,9 +873,11 @@ Public NotInheritable Class BVMathFunctions
 		Z2.Real = 1 - Z1.Imaginary
 		Z2.Imaginary = Z1.Real
 		Z3.Real = 1 + Z1.Imaginary
-		Z3.Imaginary = Z1.Real
+		Z3.Imaginary = -Z1.Real
 		Z4 = BVMathFunctions.Division(Z2, Z3)
 		Z3 = BVMathFunctions.Ln(Z4)
+		' Ln's angle lies in [0, 2pi); the principal arctan needs it in (-pi, pi].
+		If Z3.Imaginary > System.Math.PI Then Z3.Imaginary -= Pi2
 		Pure.Real = 0
 		Pure.Imaginary = -0.5
 		Return BVMathFunctions.Product(Z3, Pure)
@@ -1212,10 +1214,10 @@ Public NotInheritable Class BVMathFunctions
 			Angulo = DegreeAngle
 		End If
 		If Not BlnBetween360 Then
-			If (DegreeAngle > 180) Then
-				Angulo = DegreeAngle - 180
-			ElseIf DegreeAngle < -180 Then
-				Angulo = DegreeAngle + 180
+			If (Angulo > 180) Then
+				Angulo = Angulo - 360
+			ElseIf Angulo < -180 Then
+				Angulo = Angulo + 360
 			End If
 		End If
 		Return Angulo
@@ -1235,10 +1237,10 @@ Public NotInheritable Class BVMathFunctions
 			Angulo = RadAngle
 		End If
 		If Not BlnBetween360 Then
-			If (RadAngle > System.Math.PI) Then
-				Angulo = RadAngle - System.Math.PI
-			ElseIf RadAngle < -System.Math.PI Then
-				Angulo = RadAngle + System.Math.PI
+			If (Angulo > System.Math.PI) Then
+				Angulo = Angulo - Pi2
+			ElseIf Angulo < -System.Math.PI Then
+				Angulo = Angulo + Pi2
 			End If
 		End If
 		Return Angulo
@@ -1397,8 +1399,8 @@ Public NotInheritable Class BVMathFunctions
 		Dim val1, NewNumber As Double
 		valAbs = System.Math.Abs(Value)
 		val1 = Order(valAbs)
-		valAbs = Int(valAbs / 10 ^ (val1 * NumberDigits))
-		NewNumber = valAbs * 10 ^ (val1 * NumberDigits)
+		valAbs = Int(valAbs / 10 ^ (val1 - NumberDigits + 1))
+		NewNumber = valAbs * 10 ^ (val1 - NumberDigits + 1)
 		If Value < 0 Then
 			NewNumber = -NewNumber
 		End If
@@ -1568,7 +1570,7 @@ Public NotInheritable Class BVMathFunctions
 		Try
 			If Value > 0 Then
 				intValue = System.Math.Floor(System.Math.Log(Value, 2))
-				If intValue < 63 Then
+				If intValue < 62 Then
 					outValue = 2 ^ (intValue + 1)
 				Else
 					outValue = Long.MaxValue
