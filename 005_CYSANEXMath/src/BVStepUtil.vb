@@ -195,7 +195,7 @@ Public Class BVStepUtil
             ElseIf Not (Arriba) Then
                 ' A down-step stops at one increment instead of reaching zero. For example,
                 ' 150 with an increment of 100 returns 100.
-                If System.Math.Abs(Valor - tmpIncremento) < tmpIncremento Then
+                If Valor > tmpIncremento AndAlso System.Math.Abs(Valor - tmpIncremento) < tmpIncremento Then
                     IncSameOrder = tmpIncremento
                 Else
                     Return tmpIncremento * (CLng(Valor) \ CLng(tmpIncremento)) - tmpIncremento
@@ -345,7 +345,7 @@ Public Class BVStepUtil
         If Valor <> 0 Then
             lngLog = CSng(System.Math.Log10(System.Math.Abs(Valor)))
         Else
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
 
             lngLog = 0
         End If
@@ -366,7 +366,7 @@ Public Class BVStepUtil
             ElseIf lngLog >= 1 Then
                 dlbTemp = 2.0! * dlbTemp
             Else
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
             End If
         Else
 
@@ -374,11 +374,11 @@ Public Class BVStepUtil
 
             lngLog = CSng(Int(((Valor * 10.0!) / dlbTemp)) / 10.0!)
 
-            ' Going down gives half the scale, truncated by Int, for a digit of 1 or less. It
+            ' Going down gives half the scale for a digit of 1 or less. It
             ' gives the scale itself up to 2, twice the scale up to 5, and five times the
             ' scale up to 10. For example, 100 becomes 50 and 300 becomes 200.
             If lngLog <= 1.0! Then
-                dlbTemp = CSng(Int(dlbTemp / 2.0!))
+                dlbTemp = CSng(dlbTemp / 2.0!)
             ElseIf lngLog <= 2.0! Then
                 dlbTemp = CSng(dlbTemp)
             ElseIf lngLog <= 5.0! Then
