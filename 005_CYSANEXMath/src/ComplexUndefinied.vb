@@ -82,7 +82,10 @@ Public Structure ComplexUndefinied
             If intETypeOfComplex = CYSANEX.Math.ETypeOfComplex.Binomical Then
                 Me.intX = Value
             Else
-                Me.intX = CYSANEX.Math.BVMathFunctions.ComplexModule(Value, Me.intY)
+                With CYSANEX.Math.BVMathFunctions.BinomicToPolar(Value, Me.Imaginary)
+                    Me.intX = .Modulo
+                    Me.intY = .Angulo
+                End With
             End If
         End Set
     End Property
@@ -95,7 +98,10 @@ Public Structure ComplexUndefinied
             If intETypeOfComplex = CYSANEX.Math.ETypeOfComplex.Binomical Then
                 Me.intY = Value
             Else
-                Me.intY = CYSANEX.Math.BVMathFunctions.ComplexModule(Me.intX, Value)
+                With CYSANEX.Math.BVMathFunctions.BinomicToPolar(Me.Real, Value)
+                    Me.intX = .Modulo
+                    Me.intY = .Angulo
+                End With
             End If
         End Set
     End Property
@@ -222,7 +228,7 @@ Public Structure ComplexUndefinied
             If Me.Angle >= 0 Then
                 Return Me.Module.ToString + " e^(+j*" + Me.Angle.ToString + ")"
             Else
-                Return Me.Module.ToString + " e^(-j*" + Me.Angle.ToString + ")"
+                Return Me.Module.ToString + " e^(-j*" + System.Math.Abs(Me.Angle).ToString + ")"
             End If
         End If
     End Function
@@ -276,7 +282,7 @@ Public Structure ComplexUndefinied
             Dim IPos As Integer
             ' The first pattern found wins, so "+j*" and "-j*" are tried before "j*" to keep the
             ' sign out of the real part. Matching is case-insensitive, so "J" works too.
-            Dim strPosReal() As String = {"+j*", "-j*", "j*", "j", "+j", "-j", "+ j", "- j"}
+            Dim strPosReal() As String = {"+j*", "-j*", "j*", "+j", "-j", "+ j", "- j", "j"}
 
             str = Trim(str)
 
@@ -316,7 +322,7 @@ Public Structure ComplexUndefinied
     ' /// </summary>
     ' /// <returns>ComplexUndefinied</returns>
     Public Function GetConjugated() As ComplexUndefinied
-        Return New ComplexUndefinied(Me.intX, -intY)
+        Return New ComplexUndefinied(Me.Real, -Me.Imaginary)
     End Function
     ' /// <summary>
     ' /// Procedimiento que evalua si un numero complejo es igual a uno pasado por parámetro
