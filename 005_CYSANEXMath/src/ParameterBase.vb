@@ -69,6 +69,7 @@ Public MustInherit Class ParameterBase
 
     Protected Overridable Sub InitializeNameSpace(ByVal [NameSpace] As String, ByVal Name As String)
         intSpaceDec = New SpaceableDescribible(Me, [NameSpace], Name)
+        intVarsNames.Add(Name)
     End Sub
 
     Overridable Property Name() As String Implements garviTor.ISpaceable.Name
@@ -79,7 +80,9 @@ Public MustInherit Class ParameterBase
             ' A rejected name keeps the old one, reports an error message and raises no
             ' NameChange.
             If Me.CheckName(Value) Then Exit Property
+            intVarsNames.Remove(intSpaceDec.Name)
             intSpaceDec.Name = Value
+            intVarsNames.Add(Value)
             RaiseEvent NameChange(Me, New EventArgs)
         End Set
     End Property
@@ -391,6 +394,13 @@ Public Class RangeConverter
         If (TypeOf value Is String) Then
             Try
                 Dim str2 As String = CStr(value)
+                If context IsNot Nothing AndAlso context.PropertyDescriptor IsNot Nothing AndAlso context.PropertyDescriptor.PropertyType Is GetType(Range) Then
+                    Dim rngI As New Range
+                    If rngI.Parse(str2) Then
+                        Return rngI
+                    End If
+                    Return MyBase.ConvertFrom(context, culture, value)
+                End If
                 Dim rng As New RangeF
                 If rng.Parse(str2) Then
                     Return rng
@@ -405,7 +415,10 @@ Public Class RangeConverter
 
     Public Overloads Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object, ByVal destinationType As Type) As Object
         If (destinationType Is GetType(String)) Then
-            ' DirectCast throws if value is not a RangeF.
+            If TypeOf value Is Range Then
+                Return DirectCast(value, Range).Expresion
+            End If
+            ' DirectCast throws if value is not a Range or RangeF.
             Dim rng2 As RangeF = DirectCast(value, RangeF)
             Return rng2.Expresion
         End If
