@@ -81,6 +81,7 @@ Partial Public Class Singularity
             ' Assigning a partner overwrites this instance's value with the partner's
             ' conjugate, copies its order and type, and links the partner back. Assigning
             ' Nothing clears only this side.
+            If Value IsNot Nothing AndAlso intConjugate IsNot Nothing AndAlso intConjugate IsNot Value AndAlso intConjugate.intConjugate Is Me Then intConjugate.intConjugate = Nothing
             intConjugate = Value
 
             If Not (intConjugate Is Nothing) Then
