@@ -99,7 +99,7 @@ Public Class Axis
             Return l
         End Get
         Set(ByVal Value As Single)
-            If l > 0 Then
+            If Value > 0 Then
                 l = Value
             Else
                 Throw New Exception("Lenght must be greater than 0")
