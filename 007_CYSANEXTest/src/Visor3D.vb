@@ -241,10 +241,8 @@ Partial Public Class Visor3D
 
     Private Sub RefreshComplexPlainValue()
         Dim i, j As Integer
-        ' With AutoScale off, this returns before recomputing anything. intPlanoComplejo keeps its
-        ' previous values even if ComplexValueShowed has changed.
-        If Not intAutoScale Then Exit Sub
-        intScale.Reset(False)
+        ' Scale statistics are gathered only while AutoScale is on.
+        If intAutoScale Then intScale.Reset(False)
         For i = 0 To intPlanoComplejoCU.GetUpperBound(0)
             For j = 0 To intPlanoComplejoCU.GetUpperBound(1)
                 If intShow = ComplexTarget.Module Then
@@ -261,7 +259,7 @@ Partial Public Class Visor3D
                     ' NaN for negative input, which can happen with the real or imaginary part.
                     intPlanoComplejo(i, j) = 20 * System.Math.Log10(intPlanoComplejo(i, j))
                 End If
-                intScale.StorageMax(intPlanoComplejo(i, j))
+                If intAutoScale Then intScale.StorageMax(intPlanoComplejo(i, j))
             Next
         Next
     End Sub
@@ -278,8 +276,8 @@ Partial Public Class Visor3D
             ' A non-square input is resized to its larger dimension before writing cell by cell.
             If x < y Then x = y
             NumberOfPoints = x
-            For i = 0 To x
-                For j = 0 To x
+            For i = 0 To values.GetUpperBound(0)
+                For j = 0 To values.GetUpperBound(1)
                     SetComplexPlainValue(values(i, j), i, j)
                 Next
             Next
@@ -336,10 +334,11 @@ Partial Public Class Visor3D
     Private intAutoScale As Boolean
     '** Actualizar visualizador en grupos
     Public Sub BeginUpdate() Implements ID3DManagable.BeginUpdate
-        ' This clears the scale statistics and the positive overflow list before a batch of
+        ' This clears the scale statistics and both overflow lists before a batch of
         ' single-cell writes.
         intScale.Reset(False)
         htblOverflows.Clear()
+        htblNegOverflows.Clear()
     End Sub
     Public Sub EndUpdate() Implements ID3DManagable.EndUpdate
         mustUpdate = True
@@ -368,7 +367,8 @@ Partial Public Class Visor3D
 
         Try
             ' Create an index buffer to use with the mesh
-            ib = New IndexBuffer(GetType(Int16), intNumberIndices, Device, _
+            If Not ib Is Nothing Then ib.Dispose()
+            ib = New IndexBuffer(GetType(Integer), intNumberIndices, Device, _
                 0, Pool.Default)
 
             Dim stream As GraphicsStream = ib.Lock(0, 0, 0)
@@ -376,18 +376,19 @@ Partial Public Class Visor3D
             For i = 1 To intVerticesPerEdge - 1
                 For j = 1 To intVerticesPerEdge - 1
                     ' Corners a = (i-1, j-1), b = (i-1, j), c = (i, j-1) and d = (i, j) form
-                    ' triangles a-c-b and b-c-d. The indices are 16-bit.
-                    stream.Write(CShort((i - 1) * intVerticesPerEdge + (j - 1)))
-                    stream.Write(CShort((i - 0) * intVerticesPerEdge + (j - 1)))
-                    stream.Write(CShort((i - 1) * intVerticesPerEdge + (j - 0)))
-                    stream.Write(CShort((i - 1) * intVerticesPerEdge + (j - 0)))
-                    stream.Write(CShort((i - 0) * intVerticesPerEdge + (j - 1)))
-                    stream.Write(CShort((i - 0) * intVerticesPerEdge + (j - 0)))
+                    ' triangles a-c-b and b-c-d. The indices are 32-bit.
+                    stream.Write(CInt((i - 1) * intVerticesPerEdge + (j - 1)))
+                    stream.Write(CInt((i - 0) * intVerticesPerEdge + (j - 1)))
+                    stream.Write(CInt((i - 1) * intVerticesPerEdge + (j - 0)))
+                    stream.Write(CInt((i - 1) * intVerticesPerEdge + (j - 0)))
+                    stream.Write(CInt((i - 0) * intVerticesPerEdge + (j - 1)))
+                    stream.Write(CInt((i - 0) * intVerticesPerEdge + (j - 0)))
                 Next
             Next
             ib.Unlock()
 
             ' Create an vertex buffer to upload to the device
+            If Not vb Is Nothing Then vb.Dispose()
             vb = New VertexBuffer(GetType(Vertex), intNumberVertices, Device, _
                 0, VertexFormats.None, Pool.Default)
             UpdateVertexBuffer(Device)
