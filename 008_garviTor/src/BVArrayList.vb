@@ -14,7 +14,7 @@ Public Class BVArrayList
       If Count > 0 Then
         Return Item(Count - 1)
       ElseIf Count = 0 Then
-        Return Item(0)
+        Return Nothing
       Else
         Return Nothing
       End If
@@ -23,7 +23,7 @@ Public Class BVArrayList
   '	Return the First Item on the ArrayList
   Public ReadOnly Property First() As Object
     Get
-      If Count >= 0 Then
+      If Count > 0 Then
         Return Item(0)
       Else
         Return Nothing
@@ -81,7 +81,7 @@ Public Class BVArrayList
     If Count < Capacity Then
       Return MyBase.Add(Value)
     Else
-      If DoFixedSize Then
+      If DoFixedSize AndAlso Count > 0 Then
         RemoveAt(0)
         Return MyBase.Add(Value)
       Else
