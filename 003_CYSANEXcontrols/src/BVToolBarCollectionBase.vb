@@ -44,7 +44,7 @@ Imports System.Collections
 
     Public ReadOnly Property SyncRoot() As Object Implements System.Collections.ICollection.SyncRoot
         Get
-            Return Nothing
+            Return Alist.SyncRoot
         End Get
     End Property
 
@@ -74,10 +74,7 @@ Imports System.Collections
     End Property
     Public Function GetEnumerator() As System.Collections.IEnumerator _
       Implements System.Collections.IEnumerable.GetEnumerator
-        ' Each call resets and returns the one shared enumerator, so only one enumeration can be
-        ' in progress at a time.
-        TEnum.Reset()
-        Return TEnum
+        Return New BVToolBarEnumerator(Alist)
     End Function
 
     ''' <summary>

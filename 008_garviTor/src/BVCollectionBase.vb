@@ -34,7 +34,7 @@ Public MustInherit Class BVCollectionBase
 
     Public ReadOnly Property SyncRoot() As Object Implements System.Collections.ICollection.SyncRoot
         Get
-            SyncRoot = Nothing
+            SyncRoot = Alist.SyncRoot
         End Get
     End Property
 
@@ -66,8 +66,9 @@ Public MustInherit Class BVCollectionBase
 
     Public Overridable Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
         ' Se resetea el enumerator para la proxima vez que se quiera usar.
-        Tenum.Reset()
-        GetEnumerator = Tenum
+        Dim NewEnum As New ArrayListEnumerator(Alist)
+        NewEnum.Reset()
+        GetEnumerator = NewEnum
     End Function
 
     ''' <summary>
