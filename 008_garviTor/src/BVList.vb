@@ -21,14 +21,14 @@ Public Class BVList(Of T)
       If Count > 0 Then
         Return Item(Count - 1)
       ElseIf Count = 0 Then
-        Return Item(0)
+        Return Nothing
       Else : Return Nothing
       End If
     End Get
   End Property
   Public ReadOnly Property First() As T
     Get
-      If Count >= 0 Then
+      If Count > 0 Then
         Return Item(0)
       Else : Return Nothing
       End If
@@ -39,7 +39,7 @@ Public Class BVList(Of T)
     If Index < Count Then
       If Index >= 0 Then
         Dim i As T = Item(Index)
-        Remove(i)
+        RemoveAt(Index)
         Insert(0, i)
       Else
         If intLaunchException Then
@@ -58,7 +58,7 @@ Public Class BVList(Of T)
         ' The last item has no next position, so it is left in place.
         If Index < Count - 1 Then
           Dim i As T = Item(Index)
-          Remove(i)
+          RemoveAt(Index)
           Insert(Index + 1, i)
         End If
       Else
@@ -78,7 +78,7 @@ Public Class BVList(Of T)
       ' nothing otherwise.
       If Index > 0 Then
         Dim i As T = Item(Index)
-        Remove(i)
+        RemoveAt(Index)
         Insert(Index - 1, i)
       Else
         If intLaunchException Then
@@ -96,8 +96,8 @@ Public Class BVList(Of T)
       If Index >= 0 Then
         If Index < Count - 1 Then
           Dim i As T = Item(Index)
-          Remove(i)
-          ' Count has already dropped by one after Remove, so inserting at Count appends the item.
+          RemoveAt(Index)
+          ' Count has already dropped by one after RemoveAt, so inserting at Count appends the item.
           Insert(Count, i)
         End If
       Else
