@@ -8,6 +8,7 @@ Public Class Identificable
     Protected Shared IdCounter As Integer   'cuantos identificables haY? 
     Protected Shared htbl As Dictionary(Of String, Counter)
     Protected c As Counter
+    Private intId As Integer
     Sub New(ByVal Type As String)
         'Count - Numeros de Identificables por tipos
         LastId += 1
@@ -18,12 +19,14 @@ Public Class Identificable
             htbl = New Dictionary(Of String, Counter)
         End If
         If (htbl.ContainsKey(Type)) Then
-            htbl(Type).Increment()
+            c = htbl(Type)
+            c.Increment()
         Else
             c = New Counter
             c.Increment()
             htbl.Add(Type, c)
         End If
+        intId = CInt(c.Count)
     End Sub
 #Region "Properties"
     <ComponentModel.Browsable(False)> Public Shared ReadOnly Property Count() As Integer
@@ -58,7 +61,7 @@ Public Class Identificable
     End Property
     <ComponentModel.Browsable(False)> Public ReadOnly Property Id() As Integer
         Get
-            Return CInt(c.Count)
+            Return intId
         End Get
     End Property
 #End Region
