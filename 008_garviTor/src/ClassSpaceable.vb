@@ -47,6 +47,7 @@
         ArrMembers.Clear()
         ArrMembers = Nothing
         intNameSpace = Nothing
+        If ico IsNot Nothing Then ico.Dispose()
     End Sub
 #End Region
 #Region "Properites"
@@ -233,10 +234,10 @@ End Class
             ' the current namespace again does nothing.
             If Not intNSMembers.Name = Value Then
                 If NameSpaceManager.Contains(Value) Then
-                    intNSMembers.Remove(intParent)
                     Dim lNs As NSMemberContainer
                     lNs = NameSpaceManager.Item(Value)
                     If Not lNs.Contains(Name) Then
+                        intNSMembers.Remove(intParent)
                         intNSMembers = lNs
                         intNSMembers.Add(intParent)
                     Else
@@ -317,7 +318,7 @@ Public Class Seleccionable
     Protected Shared intSelectedCount As Integer
 #End Region
 #Region "Constructor"
-    Shared Sub New()
+    Sub New()
         intCount += 1
     End Sub
 #End Region
