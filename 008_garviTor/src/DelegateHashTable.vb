@@ -54,6 +54,7 @@ Public Class DelegateHashTable
           DirectCast(hTbl(Key), DefaultDelegate).Invoke(Key, New EventArgs())
         Catch ex As Exception
           System.Diagnostics.Debugger.Break()
+          Throw
         End Try
       End If
     End If
@@ -68,6 +69,7 @@ Public Class DelegateHashTable
           DirectCast(hTbl(Key), BasicDelegate).Invoke()
         Catch ex As Exception
           System.Diagnostics.Debugger.Break()
+          Throw
         End Try
       End If
     End If
