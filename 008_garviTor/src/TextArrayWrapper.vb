@@ -207,6 +207,8 @@ Public Class TextArrayWrapper
     Public Sub Draw(ByVal Text As String, ByVal G As Graphics, ByVal Font As Font, ByVal BrushFont As Brush)
         Dim ta As TextArrayWrapper
         ta = WrappText(Text, G, Font)
+        ta.Text = Text
+        ta.Bounds = intBounds
         ta.Draw(G, Font, BrushFont)
     End Sub
 
