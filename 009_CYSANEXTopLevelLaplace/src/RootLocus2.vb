@@ -75,9 +75,10 @@ Partial Public Class RootLocus2
 
         ' Three passes narrow the scan. With XRange.dx = 10 the windows are 20/10, then 10/5,
         ' then 5/2.5. Every pass adds to the point lists, but PlanoComplejo keeps only the
-        ' last grid.
+        ' last grid. Each pass skips the inner window that the next, finer pass scans, so the
+        ' last pass, with none after it, scans its whole window.
         For I As Integer = 0 To 2
-            PlanoComplejo = FindLdRinPlain_PhaseChange_Onion(C, DXMax, DXMin, intNumberOfPoints)
+            PlanoComplejo = FindLdRinPlain_PhaseChange_Onion(C, DXMax, If(I = 2, 0.0!, DXMin), intNumberOfPoints)
             DXMax = DXMin
             DXMin = DXMax / 2.0!
         Next
@@ -136,9 +137,9 @@ Partial Public Class RootLocus2
             XX = CX + I * dx
             For J As Integer = 0 To checkK
                 Acx = CY - J * dy
-                ' Once the scan reaches row CY2 while |XX| is under CX2, the rest of this
-                ' column is skipped.
-                If Acx < CY2 And System.Math.Abs(XX) < CX2 Then Exit For
+                ' Once the scan reaches row CY2 while XX lies inside the inner window, the
+                ' rest of this column is skipped.
+                If Acx < CY2 And System.Math.Abs(XX - center.Real) < DXMin / 2.0! Then Exit For
 
                 FaseNueva = CalcPhase(intACalc.Singularities, XX, Acx) + CalcPhase(intBCalc.Singularities, XX, Acx)
                 FaseNueva = Convert(FaseNueva)
@@ -235,7 +236,7 @@ Partial Public Class RootLocus2
         Return (PlainPC)
     End Function
     Public Function GetComplexPlain() As ComplexPolar(,)
-        PlanoComplejo = FindLdRinPlain_PhaseChange_Onion(Nothing, intArea.XRange.dx * 2.0!, 0, intNumberOfPoints, False)
+        PlanoComplejo = FindLdRinPlain_PhaseChange_Onion(New ComplexUndefinied(intArea.XRange.Center, intArea.YRange.Center), intArea.XRange.dx * 2.0!, 0, intNumberOfPoints, False)
         GetComplexPlain = PlanoComplejo
     End Function
     Public Function FillComplexPlain() As ComplexUndefinied(,)
