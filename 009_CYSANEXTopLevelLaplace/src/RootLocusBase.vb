@@ -168,7 +168,7 @@ Public MustInherit Class RootLocusBase
                         RootLocusHelper.intFaseStep *= -0.333
                     End If
                     RootLocusHelper.intFaseEval += RootLocusHelper.intFaseStep
-                    RootLocusHelper.intFaseCos = 1 - System.Math.Cos(RootLocusHelper.intFaseEval)
+                    RootLocusHelper.intFaseCos = System.Math.Cos(RootLocusHelper.intFaseEval)
                     RootLocusHelper.intFaseSin = System.Math.Sin(RootLocusHelper.intFaseEval)
                 ElseIf KB < 0 And (sngPhase < 45 OrElse sngPhase > -45) Then
                     Stop
@@ -312,7 +312,7 @@ Public MustInherit Class RootLocusBase
         If Not sngsA Is Nothing Then getstep = getstep(sngsA)
         If Not sngsB Is Nothing Then
             sngStep = getstep(sngsB)
-            If sngStep < getstep Then getstep = sngStep
+            If sngStep <> 0 AndAlso (getstep = 0 OrElse sngStep < getstep) Then getstep = sngStep
         End If
         getstep /= 10
     End Function
