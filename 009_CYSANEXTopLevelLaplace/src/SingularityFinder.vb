@@ -39,8 +39,8 @@ Public Class SingularityFinder
     End Property
 
     Public Sub DetermiteSingulatities()
-        Dim intI As Integer, intJ As Integer, intMax As Double = Single.MinValue
-        Dim dblMax As Double = Single.MaxValue, dblMin As Double
+        Dim intI As Integer, intJ As Integer, intMax As Double = Single.MaxValue
+        Dim dblMax As Double = Single.MinValue, dblMin As Double
         Dim sngMayoria As Double
         For intI = 0 To intDivisions
             ' Index 0 to Divisions covers both edges. XMin -5 with XRange.dx 10 and 10 divisions
@@ -64,8 +64,8 @@ Public Class SingularityFinder
             Next
         Next
         sngMayoria /= intDivisions ^ 2
-        Dim intCantidad As New Dictionary(Of Integer, Integer)
-        Dim intResta As New Dictionary(Of Integer, Integer)
+        Dim intCantidad As New List(Of KeyValuePair(Of Integer, Integer))
+        Dim intResta As New List(Of KeyValuePair(Of Integer, Integer))
         ' dblMin becomes the 70% point and dblMax the 30% point between the two extremes, so the
         ' names swap roles. Extremes 0 and 10 give 7 and 3.
         dblMin = intMax + 0.7 * (dblMax - intMax)
@@ -73,9 +73,9 @@ Public Class SingularityFinder
         For intI = 0 To intDivisions
             For intJ = 0 To intDivisions
                 If intPlane(intI, intJ).Module >= dblMin Then _
-                    intCantidad.Add(intI, intJ)
+                    intCantidad.Add(New KeyValuePair(Of Integer, Integer)(intI, intJ))
                 If intPlane(intI, intJ).Module <= dblMax Then _
-                intResta.Add(intI, intJ)
+                intResta.Add(New KeyValuePair(Of Integer, Integer)(intI, intJ))
             Next
         Next
 
