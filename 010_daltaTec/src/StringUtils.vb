@@ -178,7 +178,7 @@ Public Class StringUtils
                         ElseIf (value - 500) < 100 And (value - 500) > 0 Then
                             strWord = "quinientos " & NumberToWord(value Mod 100, AddEnding)
                         Else
-                            strWord = NumberToWord(Int(value / 100), False) & " cientos " & NumberToWord(value Mod 100, AddEnding)
+                            strWord = NumberToWord(Int(value / 100), False) & "cientos " & NumberToWord(value Mod 100, AddEnding)
                         End If
                     Case 1000 To 999999
                         If value Mod 1000 = 0 Then
@@ -186,7 +186,7 @@ Public Class StringUtils
                         ElseIf value Mod 100 = 0 Then
                             strWord = NumberToWord(Int(value / 1000), False) & " mil " & NumberToWord(value Mod 1000, AddEnding)
                         ElseIf value Mod 1000 > 99 Then
-                            strWord = NumberToWord(Int(value / 1000), True) & " mil " & NumberToWord(value Mod 1000, AddEnding)
+                            strWord = NumberToWord(Int(value / 1000), False) & " mil " & NumberToWord(value Mod 1000, AddEnding)
                         Else
                             strWord = NumberToWord(Int(value / 1000), False) & " mil " & NumberToWord(value Mod 1000, AddEnding)
                         End If
@@ -327,7 +327,7 @@ Public Class StringUtils
         Do
             fieldLenght = 0
             startpos = original.IndexOf(StartFieldBracket, startpos)
-            If startpos > 0 Then
+            If startpos >= 0 Then
                 ' Every opening bracket needs a closing one after it; otherwise IndexOf returns -1
                 ' and Substring throws.
                 ePosBrackets = original.IndexOf(EndFieldBracket, startpos)
@@ -357,6 +357,7 @@ Public Class StringUtils
             ' The next search starts at the closing bracket just found.
             startpos = ePosBrackets
         Loop While startpos < original.Length - 1
+        ParsedSuccessfully = True
         ParseFieldStrings = ParsedSuccessfully
     End Function
 
@@ -477,7 +478,7 @@ Public Class StringUtils
                 strCurrency = monto.ToString.Replace(",", ".")
                 Dim parts As String() = strCurrency.Split(".")
                 If parts.Length = 2 Then
-                    strCurrency = FillLeft(parts(0) & parts(1), "0", CInt(digitsFormat(0)) + CInt(digitsFormat(1)), False)
+                    strCurrency = FillLeft(parts(0) & FillRight(parts(1), "0", CInt(digitsFormat(1)), False), "0", CInt(digitsFormat(0)) + CInt(digitsFormat(1)), False)
                 Else
                     strCurrency = FillLeft(parts(0) & "00", "0", CInt(digitsFormat(0)) + CInt(digitsFormat(1)), False)
                 End If
@@ -495,7 +496,7 @@ Public Class StringUtils
     ''' </summary>
     Public Shared Function ConvertToCurrency(ByVal strIn As String, ByVal format As String, ByRef monto As Decimal) As Boolean
         Dim integerDigits As Integer
-        Dim decimals As Single
+        Dim decimals As Decimal
         Try
 
             Dim digitsFormat() As String = format.Split("+")
@@ -552,8 +553,8 @@ Public Class StringUtils
             Dim strYear As String = Left(JulDay, 3)
             iYear = 2000 + CInt(Right(strYear, 2))
         End If
-        If Day > 0 And Day < 366 Or (Day = 366 And iYear Mod 4 = 0 And iYear Mod 100 <> 0) Or _
-                       iYear Mod 400 = 0 Then
+        If (Day > 0 And Day < 366) Or (Day = 366 And ((iYear Mod 4 = 0 And iYear Mod 100 <> 0) Or _
+                       iYear Mod 400 = 0)) Then
             ' DateSerial counts from 1 January, so day 45 is 14 February.
             Date_julian = DateSerial(iYear, 1, Day)
         End If
