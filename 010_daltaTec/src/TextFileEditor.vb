@@ -70,7 +70,7 @@ Public Class TextFileEditor
             Dim dir As String = System.IO.Path.GetDirectoryName(NewFileName)
 
             ' Creates missing target folders before the writer opens the file.
-            If Not System.IO.Directory.Exists(dir) Then
+            If Not String.IsNullOrEmpty(dir) AndAlso Not System.IO.Directory.Exists(dir) Then
                 System.IO.Directory.CreateDirectory(dir)
             End If
 
@@ -109,7 +109,7 @@ Public Class TextFileEditor
                     ' A field is the column caption between the delimiters, e.g. "[Name]". Only
                     ' the first row supplies values; with no rows the lookup throws, and the
                     ' method logs and returns False.
-                    newText = newText.Replace(intBeginFielddeLimiter & c.Caption & intClosingFielddeLimiter, t.Rows(0)(c))
+                    newText = newText.Replace(intBeginFielddeLimiter & c.Caption & intClosingFielddeLimiter, If(IsDBNull(t.Rows(0)(c)), "", CStr(t.Rows(0)(c))))
                 Next
 
             ElseIf TypeOf tbl Is System.Data.DataRow Then
@@ -118,7 +118,7 @@ Public Class TextFileEditor
 
                 Dim c As System.Data.DataColumn
                 For Each c In r.Table.Columns
-                    newText = newText.Replace(intBeginFielddeLimiter & c.Caption & intClosingFielddeLimiter, r(c))
+                    newText = newText.Replace(intBeginFielddeLimiter & c.Caption & intClosingFielddeLimiter, If(IsDBNull(r(c)), "", CStr(r(c))))
                 Next
             ElseIf TypeOf tbl Is Generic.Dictionary(Of String, Object) Then
                 Dim dic As Generic.Dictionary(Of String, Object)
