@@ -130,6 +130,7 @@ Public Class OptionsManager
         Me.TreeViewElements = TreeViewOptions
         Me.htbl = New Dictionary(Of TreeNode, Object)
         Me.ImageList1 = New ImageList
+        Me.TreeViewElements.ImageList = Me.ImageList1
     End Sub
 
 #End Region
@@ -476,7 +477,7 @@ Public Class LogUtility
                     ' With the default length of 10, the loop only runs once Count exceeds 10,
                     ' so the buffer settles at the newest 11 messages.
                     For idx = 0 To Me.Buffer.Count - 1 - Me.intBufferLenght
-                        Me.Buffer.RemoveAt(idx)
+                        Me.Buffer.RemoveAt(0)
                     Next
                 End If
                 Me.Buffer.Add(Message)
@@ -504,7 +505,7 @@ Public Class LogUtility
         Dim tString As String
         ' Each line gets its date when flushed, not when it was logged. A failed write stops
         ' the loop and leaves the buffer uncleared.
-        For Each tString In Me.Buffer
+        For Each tString In Me.Buffer.ToArray()
             If Not Me.Log(tString) Then Exit Sub
         Next
         Me.Buffer.Clear()
@@ -516,9 +517,15 @@ Public Class LogUtility
         Me.Buffer.Clear()
         If Me.intLogFileName = "" OrElse Me.intLogFileName = vbNullString Then Return False
         Try
+            If Not Me.Writer Is Nothing Then
+                Try
+                    Me.Writer.Close()
+                Catch
+                End Try
+            End If
             If File.Exists(Me.intLogFileName) Then
                 ' FileShare.Read lets other processes read the log while it is open.
-                Me.Writer = New StreamWriter(File.Open(Me.intLogFileName, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.Read))
+                Me.Writer = New StreamWriter(File.Open(Me.intLogFileName, FileMode.Append, FileAccess.Write, FileShare.Read))
             Else
                 Me.Writer = File.CreateText(Me.intLogFileName)
             End If
@@ -558,6 +565,7 @@ Public Class LogUtility
             ' Writes out buffered Information messages. disposedValue keeps a second Dispose
             ' from writing them again.
             Me.FlushBuffer()
+            If Not Me.Writer Is Nothing Then Me.Writer.Close()
 
         End If
         Me.disposedValue = True
