@@ -149,6 +149,13 @@ Public Class FormEditor
     End If
   End Sub
 
+  Private Sub lstv_Commands_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles lstv_Commands.PreviewKeyDown
+    ' Keep Enter and Escape in the list so its KeyDown handler sees them.
+    If (e.KeyCode = Keys.Enter Or e.KeyCode = Keys.Escape) Then
+      e.IsInputKey = True
+    End If
+  End Sub
+
   Private Sub lstv_Commands_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstv_Commands.Click
     DoInsert = True
     lstv_Commands.Hide()
@@ -175,6 +182,7 @@ Public Class FormEditor
         Else
           FirstPart = qcTextEditor.Text
           lastPart = ""
+          lCountchararter = 1
         End If
         qcTextEditor.Text = FirstPart + lstv_Commands.SelectedItems(0).Text + lastPart
         lCountchararter = lCountchararter + (lastPos + lstv_Commands.SelectedItems(0).Text.Length)
@@ -263,6 +271,10 @@ Public Class FormEditor
     
     'compute the suggestion list-window location
     Dim pos As Point = qcTextEditor.GetPositionFromCharIndex(qcTextEditor.SelectionStart)
+    If (qcTextEditor.SelectionStart > 0 AndAlso qcTextEditor.SelectionStart >= qcTextEditor.TextLength) Then
+      pos = qcTextEditor.GetPositionFromCharIndex(qcTextEditor.SelectionStart - 1)
+      pos.X += TextRenderer.MeasureText(qcTextEditor.Text.Substring(qcTextEditor.SelectionStart - 1, 1), qcTextEditor.Font, New Size(Integer.MaxValue, Integer.MaxValue), TextFormatFlags.NoPadding).Width
+    End If
     pos.Y = CInt(pos.Y + 1.5 * qcTextEditor.Font.Height)
     formHeigth = Me.Size.Height
     formWidth = Me.Size.Width
