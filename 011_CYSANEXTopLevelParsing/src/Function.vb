@@ -69,11 +69,12 @@ Public Class [Function]
             ' The piece is chosen from the parser variable's current value, not from a passed
             ' argument.
             Dim K As IComplexRegion = GetCurrentInterval(Parser.Variable.Value)
-            ' Only the piece covering the current point is reparsed before the change flag is
-            ' cleared.
+            ' Every piece is reparsed before the change flag is cleared.
             If intChanged = Wchanged.Expresion Then
-                intHTblRanges(K).Clear()
-                FunctionManager.Parse(intHTblRanges(K))
+                For Each hdr As FunctionHeader In intHTblRanges.Values
+                    hdr.Clear()
+                    FunctionManager.Parse(hdr)
+                Next
                 intChanged = Wchanged.None
             End If
             Return intHTblRanges(K)
@@ -104,8 +105,10 @@ Public Class [Function]
         Dim K As IComplexRegion = GetCurrentInterval(z)
 
         If intChanged = Wchanged.Expresion Then
-            intHTblRanges(K).Clear()
-            FunctionManager.Parse(intHTblRanges(K))
+            For Each hdr As FunctionHeader In intHTblRanges.Values
+                hdr.Clear()
+                FunctionManager.Parse(hdr)
+            Next
         End If
 
         ' The flag is cleared before the result is stored, so the next call with the same z hits
@@ -125,8 +128,10 @@ Public Class [Function]
         ' reads Parser.Value, which holds (s, 0).
         K = GetCurrentInterval(s)
         If intChanged = Wchanged.Expresion Then
-            intHTblRanges(K).Clear()
-            FunctionManager.Parse(intHTblRanges(K))
+            For Each hdr As FunctionHeader In intHTblRanges.Values
+                hdr.Clear()
+                FunctionManager.Parse(hdr)
+            Next
             intChanged = Wchanged.None
         End If
         intChanged = Wchanged.None
@@ -149,8 +154,7 @@ Public Class [Function]
                 If c.IsInTo(Svalue) Then Return c
             End If
         Next
-        Stop
-        Return Nothing
+        Throw New System.ArgumentOutOfRangeException("Svalue")
     End Function
 
     Protected Function GetCurrentInterval(ByVal xValue As Double) As IComplexRegion
@@ -163,8 +167,7 @@ Public Class [Function]
                 If c.IsInTo(New ComplexUndefinied(xValue, 0)) Then Return c
             End If
         Next
-        Stop
-        Return Nothing
+        Throw New System.ArgumentOutOfRangeException("xValue")
     End Function
 
     Public Overrides Function ToString() As String
