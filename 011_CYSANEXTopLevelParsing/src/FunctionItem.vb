@@ -97,6 +97,7 @@ Public Class FunctionItem
             ' function clears any bound parameter so that the getter returns the function.
             If TypeOf value Is FunctionBase Then
                 If intFunctionPtr IsNot value Then
+                    If intResult IsNot Nothing Then intHeader.RemoveHandler(intResult)
                     intResult = Nothing
                     If intFunctionPtr IsNot Nothing Then
                         intHeader.RemoveHandler(intFunctionPtr)
@@ -204,10 +205,10 @@ Public Class FunctionItem
         End Get
         Set(ByVal value As [Delegate])
             If TypeOf value Is OperDelegateU Then
-                ResizeArrayU()
+                If funcDelegateU Is Nothing Then ResizeArrayU()
                 funcDelegateU(0) = CType(value, OperDelegateU)
             ElseIf TypeOf value Is OperDelegateUU Then
-                ResizeArrayUU()
+                If funcDelegateUU Is Nothing Then ResizeArrayUU()
                 funcDelegateUU(0) = CType(value, OperDelegateUU)
             Else
                 Throw New Exception("An functionDelegate must by passed")
@@ -289,6 +290,10 @@ Public Class FunctionItem
         intDepFunc = Nothing
         funcDelegateU = Nothing
         funcDelegateUU = Nothing
+        If intHeader IsNot Nothing Then
+            If intFunctionPtr IsNot Nothing Then intHeader.RemoveHandler(intFunctionPtr)
+            If intResult IsNot Nothing Then intHeader.RemoveHandler(intResult)
+        End If
         intFunctionPtr = Nothing
         intResult = Nothing
     End Sub
