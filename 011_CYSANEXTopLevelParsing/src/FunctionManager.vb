@@ -115,7 +115,7 @@ Public Class FunctionManager
         ' unnamed. Empty text or only '=' gives no entries and, like two or more '=', returns
         ' Nothing.
         Ecua = Ecuation.Split(Ecua, StringSplitOptions.RemoveEmptyEntries)
-        If Ecua Is Nothing OrElse Ecua.GetUpperBound(0) = 0 Then
+        If Ecua Is Nothing OrElse (Ecua.GetUpperBound(0) = 0 AndAlso Not Ecuation.Contains("=")) Then
             Return Add(Ecuation, "")
         ElseIf Ecua.GetUpperBound(0) = 1 Then
             Return Add(Ecua(1), Ecua(0))
@@ -216,7 +216,7 @@ Public Class FunctionManager
     Public Shared Function Remove(ByVal ItemName As String) As Boolean
         Dim p As Math.Parameter
 
-        Debugger.Break()
+        If Debugger.IsAttached Then Debugger.Break()
         p = intParser.GetParam(ItemName)
 
         ' Returns False when nothing was removed. The event's sender is the type name string.
