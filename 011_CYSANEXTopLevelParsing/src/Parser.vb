@@ -443,7 +443,7 @@ Partial Public NotInheritable Class Parser
     ''' name sets only that part of the main variable.
     ''' </summary>
     Public Shared Sub SetValue(ByVal Varname As String, ByVal NewValue As ComplexUndefinied)
-        Debugger.Break()
+        If Debugger.IsAttached Then Debugger.Break()
         If VarMain.Name = Varname Then
             VarMain.Value = NewValue
             Return
@@ -654,7 +654,7 @@ Partial Public NotInheritable Class Parser
                     'between parenthesis cannot be an term sign
 
                 ElseIf charTmp = ")" Then
-                    Return FoundPos
+                    If Not VerifieParentesis(Ecuation.Remove(FoundPos), False) Then Return FoundPos
                 ElseIf Not VerifieParentesis(Ecuation.Remove(FoundPos), False) Then
                     Return FoundPos
                 End If
@@ -1191,7 +1191,7 @@ Partial Public NotInheritable Class Parser
     End Function
 
     ''' <summary>
-    ''' Parentheses are checked on the raw string, before separators and spaces are normalised.
+    ''' Parentheses are checked after separators and spaces are normalised.
     ''' </summary>
     Private Function DoParse(ByVal Header As FunctionItem) As TypeOfFunction
         If intstr2Parse = "" Then
@@ -1200,9 +1200,9 @@ Partial Public NotInheritable Class Parser
         End If
 
         Dim StrTmp As String = intstr2Parse
-        If VerifieParentesis(StrTmp, True) Then Return TypeOfFunction.fError
         StrTmp = ReplaceComas(StrTmp)
         StrTmp = ExtractSpaces(StrTmp)
+        If VerifieParentesis(StrTmp, True) Then Return TypeOfFunction.fError
 
         Header.Expresion = StrTmp
         ParseCollection.Clear()
