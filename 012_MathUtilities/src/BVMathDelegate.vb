@@ -126,8 +126,8 @@ Public Class BVMathDelegate
             c2 = CType(objCalc, ICalcSC).Calc(CType(s, Double))
             ret = CType(c2.Imaginary, Single)
         ElseIf TypeOf objCalc Is ICalcS Then
-            Debugger.Break()
-            ret = CType(CType(objCalc, ICalcS).Calc(s), Single)
+            ' A real-valued ICalcS has no imaginary part.
+            ret = 0
         Else
         End If
         ' When objCalc is Nothing no branch runs and 0 is returned.
