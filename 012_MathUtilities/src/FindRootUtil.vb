@@ -483,14 +483,14 @@ Partial Public Class FindRootUtil
         ' The end with the smaller Abs(f) becomes the current estimate and the other one the
         ' previous point. Equal magnitudes are refused and return 0. No bracket is required.
         If Abs(F2) < Abs(f1) Then
-            intRootValue = X1
-            Xr = X2
+            intRootValue = X2
+            Xr = X1
             fts = F2
             F2 = f1
             f1 = fts
         ElseIf Abs(F2) > Abs(f1) Then
-            intRootValue = X2
-            Xr = X1
+            intRootValue = X1
+            Xr = X2
         Else
             MessageManager.Send(Me, New MessageEventArgs("Secant was to the infinite" & vbCr & _
                 "Change the limits and try again", MessageEventArgs.EMessageType.etError))
@@ -549,14 +549,14 @@ Partial Public Class FindRootUtil
         f1 = Calc.Invoke(X1)
         F2 = Calc.Invoke(X2)
         If Abs(F2) < Abs(f1) Then
-            intRootValue = X1
-            Xr = X2
+            intRootValue = X2
+            Xr = X1
             fts = F2
             F2 = f1
             f1 = fts
         ElseIf Abs(F2) > Abs(f1) Then
-            intRootValue = X2
-            Xr = X1
+            intRootValue = X1
+            Xr = X2
         Else
             MessageManager.Send(Me, New MessageEventArgs("Secant was to the infinite" & vbCr & _
                     "Change the limits and try again", MessageEventArgs.EMessageType.etError))
@@ -1302,6 +1302,7 @@ Partial Public Class FindRootUtil
         Dim i, Nb As Integer
 
         Nb = 0   ' Acumulador de Ranges encontrados de las raices buscadas
+        ARanges = Nothing
         ' Only Ranges(0) is scanned, so the array must hold at least one element. Example:
         ' Ranges(0).dx = 20 with 50 steps gives samples 0.4 apart.
         Dx = Ranges(0).dx / Steps   ' Delta dx
