@@ -166,6 +166,7 @@ Public Class CursorToolStripBar
                 RemoveHandler intRenderCtl.Paint, AddressOf Me.Redraw
 
                 RemoveHandler intRenderCtl.Resize, AddressOf OnRenderControl_Resize
+                RemoveHandler intRenderCtl.KeyDown, AddressOf OnRenderControl_KeyDown
                 RemoveHandler intVisor2D.ScaleChange, AddressOf OnVisorChange
             End If
             ' CType throws InvalidCastException for any viewer that is not a Visor2DGoV.
@@ -178,6 +179,7 @@ Public Class CursorToolStripBar
             AddHandler intRenderCtl.Paint, AddressOf Me.Redraw
 
             AddHandler intRenderCtl.Resize, AddressOf OnRenderControl_Resize
+            AddHandler intRenderCtl.KeyDown, AddressOf OnRenderControl_KeyDown
             AddHandler intVisor2D.ScaleChange, AddressOf OnVisorChange
         End Set
     End Property
@@ -345,7 +347,11 @@ Public Class CursorToolStripBar
         ' throws.
         For Each cur As CursorBase In New List(Of CursorBase)(hTbl.Keys)
             If TypeOf cur Is Cursor Then
-                If CType(cur, Cursor).GraphOfVisor Is GoV Then hTbl.Remove(cur)
+                If CType(cur, Cursor).GraphOfVisor Is GoV Then
+                    hTbl.Remove(cur)
+                    If cur Is CurL Then CurL = Nothing
+                    If cur Is CurR Then CurR = Nothing
+                End If
             Else
                 System.Diagnostics.Debugger.Break()
             End If
@@ -729,6 +735,7 @@ Public Class CursorToolStripBar
 
             End Select
         End If
+        Return MathDeleg.Calc(x)
 
     End Function
 
