@@ -83,7 +83,7 @@ Partial Public Class FindRootToolStripBar
         TlBarDD.DropDownItems.Add(CType(MnuItmSec, ToolStripItem))
         TlBarDD.DropDownItems.Add(CType(MnuItmRidd, ToolStripItem))
         TlBarDD.DropDownItems.Add(CType(MnuItmNewt, ToolStripItem))
-        TlBarDD.DropDownItems.Add(CType(MnuItmSep1, ToolStripItem))
+        TlBarDD.DropDownItems.Add(New ToolStripSeparator)
         TlBarDD.DropDownItems.Add(CType(MnuItmBIn, ToolStripItem))
         TlBarDD.DropDownItems.Add(CType(MnuItmBOut, ToolStripItem))
         TlBarDD.ToolTipText = "Find Root"
@@ -279,13 +279,13 @@ Partial Public Class FindRootToolStripBar
     ''' </summary>
     Private Sub FindRoot_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuItmFP.Click, MnuItmSec.Click, MnuItmBisec.Click, MnuItmNewt.Click, MnuItmRidd.Click
 
-        MnuItmFP.Checked = False
-        MnuItmSec.Checked = False
-        MnuItmNewt.Checked = False
-        MnuItmBisec.Checked = False
-        MnuItmRidd.Checked = False
-
         If TypeOf sender Is ToolStripMenuItem Then
+            MnuItmFP.Checked = False
+            MnuItmSec.Checked = False
+            MnuItmNewt.Checked = False
+            MnuItmBisec.Checked = False
+            MnuItmRidd.Checked = False
+
             CType(sender, ToolStripMenuItem).Checked = True
         End If
         FindRoot()
