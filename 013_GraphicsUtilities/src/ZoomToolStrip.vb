@@ -168,7 +168,13 @@ Public Class ZoomToolStrip
             TlBarBtnPlus.Checked = False
             TlBarBtnMinus.Checked = False
             TlBarBtnFreePan.Checked = False
-            intRenderCtl.Cursor = Cursors.Cross
+            ' ItemClicked comes before CheckOnClick toggles the button, so Checked still holds
+            ' the state before this click.
+            If Not TlBarBtnArea.Checked Then
+                intRenderCtl.Cursor = Cursors.Cross
+            Else
+                intRenderCtl.Cursor = Cursors.Default
+            End If
             Exit Sub
         End If
         If CType(e.ClickedItem, Object) Is TlBarBtnPlus Then
@@ -190,7 +196,7 @@ Public Class ZoomToolStrip
             TlBarBtnArea.Checked = False
             TlBarBtnMinus.Checked = False
 
-            If TlBarBtnFreePan.Checked Then
+            If Not TlBarBtnFreePan.Checked Then
                 intRenderCtl.Cursor = Cursors.Hand
             Else
                 intRenderCtl.Cursor = Cursors.Default

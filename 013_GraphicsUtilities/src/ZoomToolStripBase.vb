@@ -167,9 +167,9 @@ Public MustInherit Class ZoomToolStripBase
         ElseIf e.ClickedItem Is TlBarBtnFreePan Then
             TlBarBtnPlus.Checked = False
             TlBarBtnMinus.Checked = False
-            ' CheckOnClick has already toggled the button, so the hand cursor follows its new
-            ' state.
-            If TlBarBtnFreePan.Checked Then
+            ' CheckOnClick toggles the button after ItemClicked, so the hand cursor follows the
+            ' state that this click turns on.
+            If Not TlBarBtnFreePan.Checked Then
                 intRenderCtl.Cursor = Cursors.Hand
             Else
                 intRenderCtl.Cursor = Cursors.Default
