@@ -81,7 +81,7 @@ Public MustInherit Class ZoomToolStripBase
 
         CurrentTlBarBtn = Band.Items.Add("", Nothing, AddressOf ZoomPrevious)
 
-        CurrentTlBarBtn.ImageIndex = 3
+        CurrentTlBarBtn.ImageIndex = 2
         CurrentTlBarBtn.ToolTipText = "Zoom to previous area"
         CurrentTlBarBtn.Name = "ZoomPrevious"
 
@@ -91,7 +91,7 @@ Public MustInherit Class ZoomToolStripBase
 
         CurrentTlBarBtn = Band.Items.Add("", Nothing, AddressOf ZoomFull)
 
-        CurrentTlBarBtn.ImageIndex = 5
+        CurrentTlBarBtn.ImageIndex = 3
         CurrentTlBarBtn.ToolTipText = "Zoom to full X and Y axis scale"
         CurrentTlBarBtn.Name = "ZoomFull"
 
@@ -107,7 +107,7 @@ Public MustInherit Class ZoomToolStripBase
         ' 
 
         TlBarBtnFreePan = Band.Items.Add("")
-        TlBarBtnFreePan.ImageIndex = 6
+        TlBarBtnFreePan.ImageIndex = 4
         TlBarBtnFreePan.CheckOnClick = True
         TlBarBtnFreePan.ToolTipText = "Free Pan"
         TlBarBtnFreePan.Name = "FreePan"
