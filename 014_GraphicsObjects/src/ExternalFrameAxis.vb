@@ -308,7 +308,7 @@ Public Class FrameAxisXY
                     If intSubAxisLblIncrement = 0 Then Debugger.Break()
 
                     ' Ticks run from 0 up to MaxTmp. The count is rounded by CInt.
-                    intNumberOfAxis = CInt(MaxTmp / intSubAxisLblIncrement) + 1
+                    intNumberOfAxis = CInt(Math.Floor(MaxTmp / intSubAxisLblIncrement)) + 1
                     intOffsetAxis0 = POriginOrdinate
                     intSubAxisIncrement = intSubAxisLblIncrement * PEscale
                     subAxisOffsetValue = 0
@@ -323,11 +323,11 @@ Public Class FrameAxisXY
                     intSubAxisLblIncrement = GetSubDY(MinTmp, MaxTmp)
                     If intSubAxisLblIncrement = 0 Then Debugger.Break()
 
-                    intNumberOfAxis = 1 + CInt(MaxTmp / intSubAxisLblIncrement) - CInt(MinTmp / intSubAxisLblIncrement)
+                    intNumberOfAxis = CInt(1 + Math.Floor(MaxTmp / intSubAxisLblIncrement) - Math.Ceiling(MinTmp / intSubAxisLblIncrement))
                     intOffsetAxis0 = POriginOrdinate
                     intSubAxisIncrement = intSubAxisLblIncrement * PEscale
-                    subAxisOffsetValue = CInt(MinTmp / intSubAxisLblIncrement) * intSubAxisLblIncrement
-                    subAxisOffset = intOffsetAxis0 + CInt(MinTmp / intSubAxisLblIncrement) * intSubAxisIncrement
+                    subAxisOffsetValue = CSng(Math.Ceiling(MinTmp / intSubAxisLblIncrement) * intSubAxisLblIncrement)
+                    subAxisOffset = CSng(intOffsetAxis0 + Math.Ceiling(MinTmp / intSubAxisLblIncrement) * intSubAxisIncrement)
                 Else
                     CalcLimits(MaxTmp, MinTmp)
                 End If
@@ -362,6 +362,7 @@ Public Class FrameAxisXY
         If intSubAxisLblIncrement = 0 Then Debugger.Break()
 
         If MaxTmp >= 0 And MinTmp <= 0 Then
+            DrawAxis0 = True
             intNumberOfAxis = CInt(1 + Math.Floor(MaxTmp / intSubAxisLblIncrement) - Math.Ceiling(MinTmp / intSubAxisLblIncrement))
             ' With values calculated AXIS0 is always visible (? other way I thinks not)
             intOffsetAxis0 = POriginOrdinate
@@ -369,8 +370,9 @@ Public Class FrameAxisXY
             subAxisOffsetValue = CSng(Math.Ceiling(MinTmp / intSubAxisLblIncrement) * intSubAxisLblIncrement)
             subAxisOffset = CSng(intOffsetAxis0 + Math.Ceiling(MinTmp / intSubAxisLblIncrement) * intSubAxisIncrement)
         Else
-            intNumberOfAxis = CInt(Math.Floor((MaxTmp - MinTmp) / intSubAxisLblIncrement))
+            intNumberOfAxis = CInt(1 + Math.Floor(MaxTmp / intSubAxisLblIncrement) - Math.Ceiling(MinTmp / intSubAxisLblIncrement))
             intOffsetAxis0 = -1
+            DrawAxis0 = False
             intSubAxisIncrement = intSubAxisLblIncrement * PEscale
             Dim intX As Single = CSng(Math.Ceiling(MinTmp / intSubAxisLblIncrement))
             subAxisOffsetValue = intX * intSubAxisLblIncrement
@@ -528,7 +530,7 @@ Public Class FrameAxisXY
                 ' Left alignment ends the text at the left edge of the data area.
                 x = intBorders.DataRectangle.Left - hs.Width
             ElseIf HAlignment = EHAlignment.alCenter Then
-                x = intBorders.DataRectangle.Left + (intBorders.XLabelsWidth - hs.Width) * 0.5
+                x = intBorders.DataRectangle.Left - intBorders.XLabelsWidth + (intBorders.XLabelsWidth - hs.Width) * 0.5
             ElseIf HAlignment = EHAlignment.alRight Then
                 x = intBorders.ScreenRectangle.Left + 1
             End If
