@@ -300,12 +300,12 @@ Public Class ScaleBasic
 
     ''' <summary>
     ''' Example: range 10..20 and screen 0..100 give slope 10 and origin -100, so 15 maps to 50.
-    ''' Equal limits use slope 1 and origin Max.
+    ''' Equal limits use slope 1 and put their value mid-screen.
     ''' </summary>
     Protected Overridable Sub CalcInternalValues()
         If Me.Max = Me.Min Then
             PEscale = 1
-            POriginOrdinate = Me.Max
+            POriginOrdinate = 0.5F * (intScreenMin + intScreenMax) - Me.Max
         Else
             PEscale = (intScreenMax - intScreenMin) / (Me.Max - Me.Min)
             POriginOrdinate = (Me.Max * intScreenMin - Me.Min * intScreenMax) / (Me.Max - Me.Min)

@@ -171,6 +171,7 @@ Public MustInherit Class FrameAxisBase
             PenAxis.Color = BVArrayColor.SisColor(BV2DColors.AxisColor)
             PenSubAxis.Color = BVArrayColor.SisColor(BV2DColors.SubAxisColor)
             intAxisLabel.ForeColor = BVArrayColor.SisColor(BV2DColors.LabelColor)
+            intAxisLabelUnit.ForeColor = BVArrayColor.SisColor(BV2DColors.LabelColor)
             ' drawBrush is typed as Brush. Only a SolidBrush is recoloured; any other brush keeps
             ' its colour.
             If TypeOf drawBrush Is SolidBrush Then CType(drawBrush, SolidBrush).Color = BVArrayColor.SisColor(BV2DColors.AxisColor)
@@ -200,10 +201,10 @@ Public MustInherit Class FrameAxisBase
         ' Screen = PEscale * value + POriginOrdinate, so MinTmp lands on intScreenMin, MaxTmp
         ' lands on intScreenMax, and POriginOrdinate is the screen position of value 0. Example:
         ' limits 0..10 over screen 50..550 give PEscale 50 and origin 50, so 4 maps to 250. Equal
-        ' limits would divide by zero, so a unit scale is used instead.
+        ' limits would divide by zero, so a unit scale is used instead, with the value mid-screen.
         If MaxTmp = MinTmp Then
             PEscale = 1
-            POriginOrdinate = MaxTmp
+            POriginOrdinate = 0.5F * (intScreenMin + intScreenMax) - MaxTmp
         Else
             PEscale = (intScreenMax - intScreenMin) / (MaxTmp - MinTmp)
             POriginOrdinate = (MaxTmp * intScreenMin - MinTmp * intScreenMax) / (MaxTmp - MinTmp)
