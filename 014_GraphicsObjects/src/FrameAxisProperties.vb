@@ -130,9 +130,12 @@ Public Class FrameAxisProperties
         End Get
         Set(ByVal Value As CYSANEX.Math.EAngleType)
             If TypeOf intFrame Is FrameAxisXYFull Then
-                ' Unlike the other setters, this one neither compares with the old value nor asks
+                ' Like the other setters, this one compares with the old value and asks
                 ' the viewer to repaint.
-                CType(intFrame, FrameAxisXYFull).AngleType = Value
+                If CType(intFrame, FrameAxisXYFull).AngleType <> Value Then
+                    CType(intFrame, FrameAxisXYFull).AngleType = Value
+                    intVisor.Refresh()
+                End If
             End If
         End Set
     End Property
