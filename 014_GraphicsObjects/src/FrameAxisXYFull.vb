@@ -120,7 +120,7 @@ Public Class FrameAxisXYFull
                 Return CStr(1.0E+30)
             End If
         ElseIf intAxisType = EAxisType.Logarithmic Then
-            b = PEscale > 0
+            b = PEscale <> 0
             If b Then
                 Return CStr(10 ^ ((Value - POriginOrdinate) / PEscale))
             Else
@@ -144,7 +144,7 @@ Public Class FrameAxisXYFull
                 End If
             End If
         Else
-            System.Diagnostics.Debugger.Break()
+            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
             Return ""
         End If
     End Function
@@ -191,7 +191,7 @@ Public Class FrameAxisXYFull
         ' An infinite value stops in an attached debugger and then leaves the function without
         ' a Return, so the caller receives 0.
         If Single.IsInfinity(Value) Then
-            System.Diagnostics.Debugger.Break()
+            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
         Else
             If intAxisType = EAxisType.Linear Then
                 Return MyBase.Calc(Value)
@@ -406,7 +406,7 @@ Public Class FrameAxisXYFull
                     Do
                         k1 = 10 ^ i * k
                         j1 = PEscale * System.Math.Log10(k1) + POriginOrdinate
-                        If j1 <= intBorders.ScreenRectangle.Top Then Exit For
+                        If j1 <= intBorders.DataRectangle.Top Then Exit For
 
                         If k = 1 Then
                             p.Graphics.DrawLine(PenAxis, intBorders.DataRectangle.Right, j1, intBorders.DataRectangle.Left, j1)
@@ -589,7 +589,6 @@ Public Class FrameAxisXYFull
                 p.Graphics.DrawLine(PenSubAxis, L1, intBorders.DataRectangle.Bottom, L1, _
                                     intBorders.DataRectangle.Top)
 
-                intAxisLabelUnit.Location = New Point(intAxisLabel.Location.X, intAxisLabel.Location.Y + 100)
                 ' yp first holds the label value and is then overwritten by GetLabelsPosition
                 ' with a screen position. The label text must be built before that call.
                 yp = intSubAxisLblIncrement * i + subAxisOffsetValue
@@ -670,6 +669,7 @@ Public Class FrameAxisXYFull
 
         intAxisLabel.Redraw(Me, p)
         intAxisLabelUnit.Redraw(Me, p)
+        selectionFont.Dispose()
     End Sub
 #End Region
 
