@@ -133,12 +133,15 @@ Public Partial Class BVButton
         MyBase.New(ParentCtl)
         intIcon = bmp
         intPushedIcon = PushedBmp
+        intLocation = Location
         intSize = intIcon.Size
     End Sub
 
     Public Sub New(ByVal ParentCtl As Control, ByVal Location As Point, ByVal IconName As String, ByVal PuchedIconName As String)
 
         MyBase.New(ParentCtl)
+
+        intLocation = Location
 
         ' Dir returns only the file name as stored on disk. IconName therefore has to be a bare
         ' name of a file in the current directory; any other form falls back to the embedded
