@@ -137,7 +137,7 @@ Public MustInherit Class GraphOfVisorBase
         Set(ByVal value As CYSANEX.Math.VariableMain)
             If TypeOf ptrObject Is MidRange.IVariableIsReal Then
                 CType(ptrObject, MidRange.IVariableIsReal).VariableIsReal = value
-            Else : garviTor.MessageManager.Send(Me, New garviTor.MessageEventArgs("No se le puede setear el tipo de variable independiente al objeto " + ptrObject.ToString, garviTor.MessageEventArgs.EMessageType.Error))
+            Else : garviTor.MessageManager.Send(Me, New garviTor.MessageEventArgs("No se le puede setear el tipo de variable independiente al objeto " + Convert.ToString(ptrObject), garviTor.MessageEventArgs.EMessageType.Error))
             End If
         End Set
     End Property
