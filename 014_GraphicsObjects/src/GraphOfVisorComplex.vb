@@ -104,7 +104,7 @@ Imports System.Drawing.Drawing2D, IMidRange, CYSANEX.Tools.Graphic
                 ' Drawing is clipped to the data rectangle so that segments outside it do not
                 ' cover the axes. The caller's clip is put back afterwards.
                 Dim rg As Region = .Graphics.Clip
-                .Graphics.Clip = New Region(intParentVisor.DataRectangle)
+                .Graphics.SetClip(intParentVisor.DataRectangle)
                 If intShow = EGraphShowMany.Real OrElse intShow = EGraphShowMany.Both Then
                     For k As Integer = 0 To intArrayLinesR.Count - 1
                         If TypeOf intArrayLinesR(k) Is PointF Then
@@ -182,7 +182,8 @@ Imports System.Drawing.Drawing2D, IMidRange, CYSANEX.Tools.Graphic
 
         If Not o.Data Is Nothing Then
             ArrayData.Add(o.Data)
-            UpdatePoints(CType(ArrayData, Object))
+            Scan(o.Data)
+            UpdatePoints()
             RaiseDataChanged(Me, New EventArgs)
         End If
 
@@ -258,6 +259,7 @@ Imports System.Drawing.Drawing2D, IMidRange, CYSANEX.Tools.Graphic
         Dim Heights As PointF()
         Dim RealPrevIndex As Integer
         Dim ImgPrevIndex As Integer
+        Dim HasImg As Boolean
         Dim pR As PointF()
         Dim pI As PointF()
         ReDim pR(A.GetUpperBound(0)), pI(A.GetUpperBound(0))
@@ -266,8 +268,10 @@ Imports System.Drawing.Drawing2D, IMidRange, CYSANEX.Tools.Graphic
                 UpdatePoints(CType(A(i), PointF()), pR)
             ElseIf TypeOf A(i) Is PointC() Then
                 UpdatePoints(CType(A(i), PointC()), pR, pI)
+                HasImg = True
             ElseIf TypeOf A(i) Is PointC Then
                 UpdatePoints(CType(A(i), PointC), pR(i), pI(i))
+                HasImg = True
             ElseIf TypeOf A(i) Is PointF Then
                 UpdatePoints(CType(A(i), PointF), pR(i))
             ElseIf TypeOf A(i) Is PointC Then
@@ -349,7 +353,8 @@ Imports System.Drawing.Drawing2D, IMidRange, CYSANEX.Tools.Graphic
                     intArrayLinesR.Add(Heights)
                 End If
             End If
-            If ImgPrevIndex = 0 Then
+            If Not HasImg Then
+            ElseIf ImgPrevIndex = 0 Then
                 If i > A.GetUpperBound(0) Then
                     intArrayLinesI.Add(pI)
                 Else

@@ -106,7 +106,7 @@ Partial Public Class GraphOfVisorComplexS
         ' DataChanged.
         If Not o.Data Is Nothing Then
             ArrayData.Add(o.Data)
-            UpdatePoints(ArrayData)
+            UpdatePoints(o.Data)
             RaiseDataChanged(Me, New System.EventArgs())
         End If
         AddHandler CType(o, garviTor.IDataChangeEvent).DataChanged, AddressOf Me.MannageDataChanged
