@@ -53,7 +53,9 @@ Partial Public Class GraphOfVisorComplexS
         ' The caller's clip is kept in ru and put back at the end, so the clip is limited to
         ' DataRectangle only while this graph draws.
         Dim ru As System.Drawing.Region = p.Graphics.Clip
-        p.Graphics.Clip = New System.Drawing.Region(intParentVisor.DataRectangle)
+        Using clipRegion As New System.Drawing.Region(intParentVisor.DataRectangle)
+            p.Graphics.Clip = clipRegion
+        End Using
         For i = 0 To intArrayLinesR.Count - 1
             If TypeOf (intArrayLinesR(i)) Is PointF Then
                 DrawValues(CType(intArrayLinesR(i), System.Drawing.PointF), p.Graphics)
@@ -115,12 +117,12 @@ Partial Public Class GraphOfVisorComplexS
     Public Overloads Sub Add(ByVal p() As Drawing.PointF, ByVal ShowOption As EGraphShowOne)
         ' Scan runs before intShow is replaced, so it uses the previous display mode.
         Scan(p)
-        intShow = ShowOption
+        If ShowOption <> EGraphShowOne.UseCurrent Then intShow = ShowOption
         intArrayLinesR.Add(p)
     End Sub
     Public Overloads Sub Add(ByVal p As Drawing.PointF, ByVal ShowOption As EGraphShowOne)
         Scan(p)
-        intShow = ShowOption
+        If ShowOption <> EGraphShowOne.UseCurrent Then intShow = ShowOption
         intArrayLinesR.Add(p)
     End Sub
     Public Overloads Sub Add(ByVal p As System.Drawing.PointF)
