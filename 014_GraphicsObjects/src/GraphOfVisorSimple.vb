@@ -156,7 +156,8 @@ Partial Public Class GraphOfVisorSimple
             ' Drawing is clipped to the data rectangle, and the saved clip is put back before
             ' it is disposed.
             Dim oldClip As Region = p.Graphics.Clip
-            p.Graphics.Clip = New Region(intParentVisor.DataRectangle)
+            Dim newClip As New Region(intParentVisor.DataRectangle)
+            p.Graphics.Clip = newClip
             For i As Int32 = 0 To intArrayLinesR.Count - 1
                 If TypeOf intArrayLinesR(i) Is PointF Then
                     DrawValues(CType(intArrayLinesR(i), PointF), p.Graphics)
@@ -177,6 +178,7 @@ Partial Public Class GraphOfVisorSimple
             Next
             p.Graphics.Clip = oldClip
             oldClip.Dispose()
+            newClip.Dispose()
         End If
     End Sub
 
@@ -210,6 +212,8 @@ Partial Public Class GraphOfVisorSimple
         If ptrObject IsNot Nothing Then RemoveHandler CType(ptrObject, IDataChangeEvent).DataChanged, AddressOf MannageDataChanged
         ptrObject = o
         ArrayData.Clear()
+        intArrayLinesR.Clear()
+        wasScanned = False
         ' With no Data the graph stays empty but is still subscribed, and it fills once the
         ' output raises DataChanged.
         If (Not o.Data Is Nothing) Then
@@ -460,8 +464,12 @@ Partial Public Class GraphOfVisorSimple
         If wasScanned Then Exit Sub
 
         For i = 0 To ArrayData.Count - 1
-            ' Each ArrayData entry must be an array; anything else fails the cast.
-            Scan(CType(ArrayData(i), Array))
+            ' Array entries are scanned element by element; other entries go by their type.
+            If TypeOf ArrayData(i) Is Array Then
+                Scan(CType(ArrayData(i), Array))
+            Else
+                Scan(ArrayData(i))
+            End If
         Next
         wasScanned = True
     End Sub

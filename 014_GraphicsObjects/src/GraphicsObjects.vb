@@ -498,7 +498,7 @@ Partial Public Class GraphOfVisorComplexPlain
         ' The caller's clip is saved, drawing is limited to the data rectangle, and the clip is
         ' restored before the saved region is disposed.
         Dim rg As Region = e.Graphics.Clip
-        e.Graphics.Clip = New Region(intParentVisor.DataRectangle)
+        e.Graphics.SetClip(intParentVisor.DataRectangle)
         If Not intLap Is Nothing Then
             If Not intCeros Is Nothing Then
                 Dim m As PointF
