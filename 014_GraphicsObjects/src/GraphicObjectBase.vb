@@ -9,6 +9,7 @@ Public MustInherit Class GraphicObjectBase
     Protected intGraphics As GraphicsObjectsContainer
     Protected WithEvents RenderControl As Control
     Protected MouseOldPos As Point
+    Private SourceObject As GraphicObjectBase
 
     Protected intSizeable As Boolean 'Can be resized.
     Protected IsMoving As Boolean 'Is actually moving under mouse.
@@ -49,6 +50,7 @@ Public MustInherit Class GraphicObjectBase
         MyBase.New()
 
         RenderControl = Gobj.RenderControl
+        SourceObject = Gobj
         intGraphics = New GraphicsObjectsContainer
         Initialize()
         AddHandler Gobj.MouseMove, AddressOf Me.On_MouseMove
@@ -83,11 +85,20 @@ Public MustInherit Class GraphicObjectBase
     ''' hold a reference to this object or route input to it.
     ''' </summary>
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
-        RemoveHandler RenderControl.KeyDown, AddressOf Me.On_KeyDown
-        RemoveHandler RenderControl.MouseMove, AddressOf Me.On_MouseMove
-        RemoveHandler RenderControl.MouseDown, AddressOf Me.On_MouseDown
-        RemoveHandler RenderControl.MouseUp, AddressOf Me.On_MouseUp
-        RemoveHandler RenderControl.Paint, AddressOf Me.Redraw
+        If RenderControl IsNot Nothing Then
+            RemoveHandler RenderControl.KeyDown, AddressOf Me.On_KeyDown
+            RemoveHandler RenderControl.MouseMove, AddressOf Me.On_MouseMove
+            RemoveHandler RenderControl.MouseDown, AddressOf Me.On_MouseDown
+            RemoveHandler RenderControl.MouseUp, AddressOf Me.On_MouseUp
+            RemoveHandler RenderControl.Paint, AddressOf Me.Redraw
+        End If
+        If SourceObject IsNot Nothing Then
+            RemoveHandler SourceObject.MouseMove, AddressOf Me.On_MouseMove
+            RemoveHandler SourceObject.MouseDown, AddressOf Me.On_MouseDown
+            RemoveHandler SourceObject.MouseUp, AddressOf Me.On_MouseUp
+            RemoveHandler SourceObject.KeyDown, AddressOf Me.On_KeyDown
+            SourceObject = Nothing
+        End If
     End Sub
 
     Public Overridable Property IsSelected() As Boolean Implements ISelecteable.IsSelected
