@@ -72,10 +72,13 @@ Partial Public Class GraphicUtilities
         ' A 24bpp bitmap has no alpha, so the background is filled first. The source is
         ' stretched to 48×48 whatever its aspect ratio.
         Dim tmpImage As New GDI.Bitmap(48, 48, GDI.Imaging.PixelFormat.Format24bppRgb)
-        Dim myGraph As GDI.Graphics = GDI.Graphics.FromImage(tmpImage)
-        myGraph.FillRectangle(New GDI.SolidBrush(BackColor), 0, 0, 48, 48)
-        myGraph.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
-        myGraph.DrawImage(masterImage, 0, 0, 48, 48)
+        Using myGraph As GDI.Graphics = GDI.Graphics.FromImage(tmpImage)
+            Using bgBrush As New GDI.SolidBrush(BackColor)
+                myGraph.FillRectangle(bgBrush, 0, 0, 48, 48)
+            End Using
+            myGraph.InterpolationMode = Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
+            myGraph.DrawImage(masterImage, 0, 0, 48, 48)
+        End Using
         Return tmpImage
     End Function
 
