@@ -10,7 +10,7 @@ Public Class Line
     ''' Preview points, drawn from the last stored point toward the cursor; EndAdd sets this to
     ''' Nothing, which turns the preview off.
     ''' </summary>
-    Private intposiblePoints(1) As Point
+    Private intposiblePoints() As Point
 
     Public Sub New()
     End Sub
@@ -153,7 +153,7 @@ Public Class Line
     ''' </summary>
     Public Sub DrawLine(ByVal newCorner As Point)
 
-        ReDim intposiblePoints(1)
+        ReDim intposiblePoints(0)
         intposiblePoints(0) = newCorner
 
     End Sub
