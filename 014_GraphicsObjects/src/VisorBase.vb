@@ -150,6 +150,8 @@ Partial Public MustInherit Class VisorBase
         ' The shared event holds a delegate to this instance, so without this removal a
         ' disposed viewer stays reachable and keeps receiving selection broadcasts.
         RemoveHandler Seleccionable.Selected, AddressOf Me.OnSomeSelected
+        If intGraph IsNot Nothing Then intGraph.Dispose()
+        If intBmp IsNot Nothing Then intBmp.Dispose()
         MyBase.Dispose()
     End Sub
 
