@@ -270,6 +270,7 @@ Public Class VisorXYAdvanced
             If Creation = GovCreation.[New] Then
                 Me.CreateGraph()
             End If
+            RemoveHandler intCurrentGoV.DataChanged, AddressOf OnDataChanged
             AddHandler intCurrentGoV.DataChanged, AddressOf OnDataChanged
             intCurrentGoV.Add(O)
         End If

@@ -436,8 +436,9 @@ Partial Public Class VisorXY
             CreateGraph()
         End If
         intCurrentGoV.Add(O)
-        ' The handler is attached on every Add. Two outputs added to the same graph attach it
-        ' twice, and OnDataChanged then runs twice per change.
+        ' Any earlier attachment is removed first, so the handler is attached once per graph and
+        ' OnDataChanged runs once per change.
+        RemoveHandler intCurrentGoV.DataChanged, AddressOf OnDataChanged
         AddHandler intCurrentGoV.DataChanged, AddressOf OnDataChanged
     End Sub
 
@@ -788,6 +789,8 @@ Partial Public Class VisorXY
 
     Public Function Remove(ByVal GoV As GraphOfVisorBase) As Boolean
         If intArrGoV.Contains(GoV) Then
+            Dim SimpleGoV As GraphOfVisorSimple = TryCast(GoV, GraphOfVisorSimple)
+            If Not SimpleGoV Is Nothing Then RemoveHandler SimpleGoV.DataChanged, AddressOf OnDataChanged
             intArrGoV.Remove(GoV)
             Refresh()
             Return True
@@ -992,12 +995,12 @@ Partial Public Class VisorXY
 
     Protected Overridable Sub OnDataChanged(ByVal sender As Object, ByVal e As EventArgs)
         ' Rescaling and repainting happen only when auto refresh is on and the render control
-        ' manages the size. With auto refresh but no AutoScale, DataChanged is not raised.
+        ' manages the size. DataChanged is raised in every configuration.
         If intAutoRefresh = True And intResizeManaged = EResizeManaged.Control Then
             If AutoScale Then
                 Zoom(EZoomType.ToFit)
-                RaiseDataChanged(sender, e)
             End If
+            RaiseDataChanged(sender, e)
             intRenderCtl.Refresh()
         Else
             RaiseDataChanged(sender, e)
