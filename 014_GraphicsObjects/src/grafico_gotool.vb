@@ -86,9 +86,9 @@ Public Class GraphicMathCls : Implements IGraphicsShared
             End If
         Else
             If Not visuRext.Contains(p1) Then
-                CorrectOverloads(p2, p1)
-            ElseIf Not visuRext.Contains(p2) Then
                 CorrectOverloads(p1, p2)
+            ElseIf Not visuRext.Contains(p2) Then
+                CorrectOverloads(p2, p1)
             End If
             ' DrawPoint leaves the shared pen at width 2, so the width is reset here. The
             ' colour stays whatever was set last.
