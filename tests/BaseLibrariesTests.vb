@@ -99,6 +99,8 @@ Public Class BaseLibrariesTests
         Dim r As ComplexUndefinied = BVMathFunctions.Sqr(New ComplexUndefinied(-4, 0))
         Assert.Equal(0.0, r.Real, 9)
         Assert.Equal(2.0, r.Imaginary, 9)
+        Assert.Equal(System.Math.PI / System.Math.Log(10), BVMathFunctions.Log(New ComplexUndefinied(-10, 0)).Imaginary, 4)
+        Assert.Equal(New ComplexUndefinied(1, 0), BVMathFunctions.Power(New ComplexUndefinied(1, 1), New ComplexUndefinied(0, 0)))
         Dim z As New ComplexUndefinied(3, 4)
         z.AngleType = EAngleType.Degree
         z.Angle = 180

@@ -120,6 +120,12 @@ Public Class CYSANEXTopLevelLaplaceTests
             Next
         Next
         Assert.True(n > 10)
+        Dim Kp As ComplexUndefinied() = brs(0).Values(ConstantSign.Plus).Concat(brs(1).Values(ConstantSign.Plus)).ToArray()
+        For i As Integer = 0 To Kp.Length - 1
+            For j As Integer = i + 1 To Kp.Length - 1
+                Assert.True((Kp(i) - Kp(j)).Module >= 1, Kp(i).ToString)
+            Next
+        Next
         Dim s As New ComplexUndefinied(-50, 300)
         Near(RL.Calc(s), RL.LaplaceGlobalFeedBackedObject.Calc(s))
         A.Real = 1000

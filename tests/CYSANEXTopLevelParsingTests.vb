@@ -46,6 +46,10 @@ Public Class CYSANEXTopLevelParsingTests
     <InlineData("0.5*x", 2.0, 1.0)>
     <InlineData("-z^2", 3.0, -9.0)>
     <InlineData("der(z^2)", 3.0, 6.0)>
+    <InlineData("2*(sin(z)+1)-1", 0.0, 1.0)>
+    <InlineData("(1+z) *2", 1.0, 4.0)>
+    <InlineData("arctan(z)", 1.0, 0.7854)>
+    <InlineData("arctan(z)", -1.0, -0.7854)>
     Public Sub ExpressionsParseAndEvaluate(ByVal Ecuation As String, ByVal At As Double, ByVal Expected As Double)
         Assert.Equal(Expected, Value(Ecuation, At).Real, 3)
     End Sub
@@ -116,6 +120,10 @@ Public Class CYSANEXTopLevelParsingTests
             Click(Ed, "ButtonCancel")
             Assert.Equal("x^2", Ed.Value)
             Assert.True(Ed.IsCanceled)
+            Ed.Show()
+            Dim List As Control = Ed.Controls.Find("lstv_Commands", True)(0)
+            List.PreProcessControlMessage(Message.Create(List.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero))
+            Assert.True(Ed.Visible)
         End Using
     End Sub
 

@@ -39,6 +39,14 @@ Public Class CYSANEXcontrolsTests
             Assert.Equal(ScrollEventType.Last, e.Type)
             Assert.Equal(95, e.OldValue)
             Assert.Equal(100, e.NewValue)
+            AddHandler bar.Scroll, Sub(s, a) e = a
+            Raise(bar.Controls("btnMiddle"), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+            Raise(bar.Controls("btnMiddle"), "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 500, 500, 0))
+            Assert.Equal(100.0F, bar.Value)
+            Assert.Equal(ScrollEventType.Last, e.Type)
+            Raise(bar.Controls("btnMiddle"), "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, -500, -500, 0))
+            Assert.Equal(0.0F, bar.Value)
+            Assert.Equal(ScrollEventType.First, e.Type)
         Next
     End Sub
 

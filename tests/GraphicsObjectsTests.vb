@@ -137,6 +137,7 @@ Public Class GraphicsObjectsTests
         Visor.XRange = New RangeF(-20, 20)
         Visor.YRange = New RangeF(-20, 20)
         Visor.Add(Lap(10, New Singularity(New ComplexUndefinied(-10, 5)), New Singularity(New ComplexUndefinied(5, -5), 1, False)))
+        Visor.CurrentGoV.VariableIsReal = VariableMain.Real
         Dim Bmp As Bitmap = CType(Visor.GetPreviewImage(), Bitmap)
         Dim Pole As PointF = Visor.Coordinate(-10, 5), Zero As PointF = Visor.Coordinate(5, -5)
         Dim Ink As Integer = Visor.CurrentGoV.Pen.Color.ToArgb

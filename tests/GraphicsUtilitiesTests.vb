@@ -131,6 +131,21 @@ Public Class GraphicsUtilitiesTests
         Pnl.Down(Px(0, 0))
         Pnl.Move(Px(5, 0))
         InRange(-15, 5, Visor.XRange)
+
+        Click(Item("Zoom selected Area"))
+        Assert.Equal(Cursors.Cross, Pnl.Cursor)
+        Click(Item("Zoom selected Area"))
+        Assert.Equal(Cursors.Default, Pnl.Cursor)
+    End Sub
+
+    ' A mouse click on a band item: move, press and release at its centre.
+    Private Shared Sub Click(ByVal I As ToolStripItem)
+        I.Owner.PerformLayout()
+        Dim c As New Point(I.Bounds.X + I.Bounds.Width \ 2, I.Bounds.Y + I.Bounds.Height \ 2)
+        For Each m As String In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+            GetType(ToolStrip).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                .Invoke(I.Owner, New Object() {New MouseEventArgs(MouseButtons.Left, 1, c.X, c.Y, 0)})
+        Next
     End Sub
 
     ' F4: "min;max" + Enter in the X or Y box sets the range; zooms write the range back.
@@ -234,6 +249,11 @@ Public Class GraphicsUtilitiesTests
             Near(1.5, Bar.RootFinderObject.RootValue, 0.005)
             Assert.Contains("Root Found at x = " & CStr(Bar.RootFinderObject.RootValue), Msg)
         Next
+        Bar = RootBar("2*x-3")
+        Item("Find Root").PerformClick()
+        Assert.True(CType(Item("False Position"), ToolStripMenuItem).Checked)
+        Assert.True(Bar.RootFinderObject.RootFounded)
+        Near(1.5, Bar.RootFinderObject.RootValue, 0.005)
     End Sub
 
     ' H1: x^2+1 has no real root.

@@ -364,12 +364,17 @@ Public Class MainWindowEditTests
         WithMainWindow(Sub(w)
                            Dim fn As [Function] = Plot(w, "x")
                            Dim visor As VisorXYAdvanced = Field(Of VisorXYAdvanced)(w, "intVisorM")
+                           Dim calc As AutoSystemCalc = CType(Field(Of Dictionary(Of FunctionBase, MidRange.BasicSystemCalc))(w, "htblfnSysC")(fn), AutoSystemCalc)
                            w.onSelectItm(visor, EventArgs.Empty)
                            w.ListViewSubItems.Items(0).Selected = True
                            Dim t As Timer = AnswerYes()
                            w.ToolStripMenuItem5.PerformClick()
                            t.Stop()
                            Assert.Equal(0, visor.GraphCount)
+                           Dim changes As Integer = 0
+                           AddHandler visor.DataChanged, Sub() changes += 1
+                           calc.Storage()
+                           Assert.Equal(0, changes)
                            Dim path As String = System.IO.Path.GetTempFileName()
                            Run(w, "saveXml", path)
                            Assert.Equal("", System.IO.File.ReadAllText(path))

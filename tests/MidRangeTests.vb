@@ -109,6 +109,18 @@ Public Class MidRangeTests
         lg.Value = 10
         lg.StepBackward()
         Assert.Equal(1.0F, lg.StepBackward())
+
+        Dim sc As New LinearSingleScanner(4, 0.1, 20)
+        For i As Integer = 1 To 21
+            sc.StepForward()
+        Next
+        Assert.True(sc.Value <= 4, CStr(sc.Value))
+        sc = New LinearSingleScanner(100, 0, 100)
+        For i As Integer = 1 To 60
+            sc.StepForward()
+        Next
+        sc.NumberOfPoints = 20
+        sc.StepBackward()
     End Sub
 
     ' P7 (error path): a bad range or count is refused and the scan keeps its own.
