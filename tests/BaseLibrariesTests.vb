@@ -29,7 +29,7 @@ Public Class BaseLibrariesTests
         Return New Singularity(Re, Im, 1, IsPole)
     End Function
 
-    ' P1: as the main window uses it (New, Reset, Log); Information waits in the buffer until a Warning.
+    ' As the main window uses it (New, Reset, Log); Information waits in the buffer until a Warning.
     <Fact>
     Public Sub LogUtilityWritesBufferedInformationBeforeWarningInColumns()
         Dim path As String = IO.Path.GetTempFileName()
@@ -50,7 +50,6 @@ Public Class BaseLibrariesTests
         Next
     End Sub
 
-    ' P2
     <Fact>
     Public Sub TextFileEditorReplacesFieldsSavesAsAndReloads()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString)
@@ -68,7 +67,6 @@ Public Class BaseLibrariesTests
         Assert.Equal("Hola [Nombre]", File.ReadAllText(dst))
     End Sub
 
-    ' P3
     <Fact>
     Public Sub NumberToWordSpellsFractionAndHundred()
         InCultures(Sub()
@@ -77,7 +75,7 @@ Public Class BaseLibrariesTests
                    End Sub, "en-US", "es-AR")
     End Sub
 
-    ' P6: unit prefixes read in any culture and written as axis labels, power of two, derivative.
+    ' Unit prefixes read in any culture and written as axis labels, power of two, derivative.
     <Fact>
     Public Sub ComplexMathsDecodesPrefixesAndDerives()
         InCultures(Sub()
@@ -93,7 +91,7 @@ Public Class BaseLibrariesTests
         Assert.Equal(0.0, d.Imaginary, 6)
     End Sub
 
-    ' M4: sqr() of a negative real is imaginary; setting the angle turns the whole vector.
+    ' sqr() of a negative real is imaginary; setting the angle turns the whole vector.
     <Fact>
     Public Sub SquareRootOfNegativeRealIsImaginary()
         Dim r As ComplexUndefinied = BVMathFunctions.Sqr(New ComplexUndefinied(-4, 0))
@@ -108,8 +106,8 @@ Public Class BaseLibrariesTests
         Assert.Equal(0.0, z.Imaginary, 9)
     End Sub
 
-    ' P6 / F4: typed zoom ranges, and the zoom combo's write-back read again in any culture.
-    ' L3: a single limit, else one range, else an area, told apart by DecodeMultiplos' Error.
+    ' Typed zoom ranges, and the zoom combo's write-back read again in any culture.
+    ' A single limit, else one range, else an area, told apart by DecodeMultiplos' Error.
     <Fact>
     Public Sub RangeAndAreaParseTypedText()
         Dim r As RangeF
@@ -135,7 +133,7 @@ Public Class BaseLibrariesTests
         Assert.Equal(New RangeF(-2, 2), a.YRange)
     End Sub
 
-    ' P6: axis steps on the 1-2-5 grid, through zero, and by 45 degrees.
+    ' Axis steps on the 1-2-5 grid, through zero, and by 45 degrees.
     <Fact>
     Public Sub StepUtilStepsLogGridThroughZeroAnd45Degrees()
         Assert.Equal(500.0!, BVStepUtil.IncExp(200, True))
@@ -147,7 +145,7 @@ Public Class BaseLibrariesTests
         Assert.Equal(-135.0!, BVStepUtil.UpDown45Degrees(-100, False))
     End Sub
 
-    ' P6: the grid of the root locus toolbar (range / 100) snaps to its decimal place; finer grid, more decimals.
+    ' The grid of the root locus toolbar (range / 100) snaps to its decimal place; finer grid, more decimals.
     <Fact>
     Public Sub GridBaseSnapsToSpacingPlace()
         Dim g As New GridBase(20, 20, 100)
@@ -160,7 +158,6 @@ Public Class BaseLibrariesTests
         Assert.Equal(3.0!, g.ConvertX(3.74!))
     End Sub
 
-    ' D7
     <Fact>
     Public Sub LaplaceToolsClassifiesSingularities()
         Dim t As New LaplaceTools
@@ -169,7 +166,7 @@ Public Class BaseLibrariesTests
         Assert.True(t.IsEqual(Sing(-3, 0, True), Sing(-3, 0, True)))
     End Sub
 
-    ' D7 branches: linked pairs, a pair with one side linked, a pole against a zero.
+    ' Branches: linked pairs, a pair with one side linked, a pole against a zero.
     <Fact>
     Public Sub LaplaceToolsLinkedAndMixedPairs()
         Dim t As New LaplaceTools
@@ -225,7 +222,7 @@ Public Class BaseLibrariesTests
         Assert.False(ed.ReplaceFields(New Dictionary(Of String, Object)))
     End Sub
 
-    ' A6, L4: About and the full-screen window hide on a user close and can be shown again.
+    ' About and the full-screen window hide on a user close and can be shown again.
     <Fact>
     Public Sub SecondaryFormsHideOnUserClose()
         Dim about As New SecundaryForms.FrmAbout

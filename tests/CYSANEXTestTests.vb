@@ -137,7 +137,7 @@ Public Class CYSANEXTestTests
                        End Sub)
     End Sub
 
-    ' L4: the close box, or Esc while the 3D control has the keys, puts the control back.
+    ' The close box, or Esc while the 3D control has the keys, puts the control back.
     <Fact>
     Public Sub FullScreenMovesThe3DControlOutAndBack()
         WithMainWindow(Sub(w)

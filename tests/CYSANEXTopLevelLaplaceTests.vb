@@ -20,7 +20,7 @@ Public Class CYSANEXTopLevelLaplaceTests
         Assert.True((Expected - Actual).Module <= 0.000001 * Expected.Module, Expected.ToString & " <> " & Actual.ToString)
     End Sub
 
-    ' D1: the Bode calculation of the Laplace amplifier equals that of its parseable twin.
+    ' The Bode calculation of the Laplace amplifier equals that of its parseable twin.
     <Fact>
     Public Sub LaplaceAmplifierInBodeModeEqualsParseableTwin()
         Dim A As New AutoSystemCalc(Lap("A", 100000, -1000, -100000))
@@ -33,7 +33,7 @@ Public Class CYSANEXTopLevelLaplaceTests
         Assert.Equal(100000.0 / System.Math.Sqrt(2 * 1.0001), A.Calc(1000).Module, 0)
     End Sub
 
-    ' D3, D6: adding, moving and removing a singularity change F and raise DataChange;
+    ' Adding, moving and removing a singularity change F and raise DataChange;
     ' Singularities is a copy, so the list can be cleared while looping over it.
     <Fact>
     Public Sub SingularityChangesRaiseDataChangeAndChangeValue()
@@ -62,7 +62,7 @@ Public Class CYSANEXTopLevelLaplaceTests
         Assert.True(fn.IsConstant)
     End Sub
 
-    ' D2, D3: a conjugated pair gives F both factors and counts twice; removing either takes both.
+    ' A conjugated pair gives F both factors and counts twice; removing either takes both.
     <Fact>
     Public Sub ConjugatedPairIsHeldWhole()
         Dim fn As LaplaceFunction = Lap("A", 1)
@@ -92,7 +92,7 @@ Public Class CYSANEXTopLevelLaplaceTests
         Assert.Equal(1, fn.ZeroCount)
     End Sub
 
-    ' K1: poles -100, -4000 with unit feedback: two branches from the poles meet at -2050 and
+    ' Poles -100, -4000 with unit feedback: two branches from the poles meet at -2050 and
     ' leave vertically for K > 0; a recalculation does not pile branches; Af is A/(1+A*B).
     <Fact>
     Public Sub RootLocusOfTwoPoles()

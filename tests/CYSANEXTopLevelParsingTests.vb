@@ -27,7 +27,7 @@ Public Class CYSANEXTopLevelParsingTests
         Return Fn.Calc(At)
     End Function
 
-    ' B3: named function, evaluation, lookup by name.
+    ' Named function, evaluation, lookup by name.
     <Fact>
     Public Sub NamedFunctionEvaluatesAndIsKnownByName()
         Dim y As [Function] = FunctionManager.Add("y=2*x+1")
@@ -36,7 +36,7 @@ Public Class CYSANEXTopLevelParsingTests
         Assert.False(FunctionManager.Contains("NoSuchFunction"))
     End Sub
 
-    ' B3: ")" followed by an operator, wrapped factors, constants, both decimal separators, der().
+    ' ")" followed by an operator, wrapped factors, constants, both decimal separators, der().
     <Theory>
     <InlineData("(1+z)*(2+z)", 1.0, 6.0)>
     <InlineData("(1+z)+2", 1.0, 4.0)>
@@ -54,7 +54,7 @@ Public Class CYSANEXTopLevelParsingTests
         Assert.Equal(Expected, Value(Ecuation, At).Real, 3)
     End Sub
 
-    ' B3: unbalanced parentheses and unknown names are refused with an error message.
+    ' Unbalanced parentheses and unknown names are refused with an error message.
     <Theory>
     <InlineData("(1+z", TypeOfParseError.EToMuchParenthesis)>
     <InlineData("1+z)", TypeOfParseError.EOperatorNeededAfterParenthesis)>
@@ -67,7 +67,7 @@ Public Class CYSANEXTopLevelParsingTests
         Assert.NotEmpty(Errors)
     End Sub
 
-    ' B1: the default new function sin(x).
+    ' The default new function sin(x).
     <Fact>
     Public Sub NewFunctionSinX()
         Dim Fn As [Function] = FunctionManager.Add("sin(x)")
@@ -75,7 +75,7 @@ Public Class CYSANEXTopLevelParsingTests
         Assert.Equal(1, Fn.Calc(System.Math.PI / 2).Real, 6)
     End Sub
 
-    ' C1, B3: parameters and other functions are found by name and read live.
+    ' Parameters and other functions are found by name and read live.
     <Fact>
     Public Sub ParametersAndFunctionsByName()
         Dim P As New Parameter("PrmT11")
@@ -88,7 +88,7 @@ Public Class CYSANEXTopLevelParsingTests
         Assert.Equal(14, Fn.Calc(1.0).Real, 6)
     End Sub
 
-    ' P8: samples 0, 10, 20, 30 over 0..3, on a sample and between two.
+    ' Samples 0, 10, 20, 30 over 0..3, on a sample and between two.
     <Fact>
     Public Sub RealArrayFunctionInterpolatesSamples()
         Dim Fn As New RealArrayFunction(3)
@@ -105,7 +105,7 @@ Public Class CYSANEXTopLevelParsingTests
         DirectCast(Owner.Controls.Find(Name, True)(0), Button).PerformClick()
     End Sub
 
-    ' O4: the pop-up text editor (its form resources load); OK writes the text, Cancel keeps it.
+    ' The pop-up text editor (its form resources load); OK writes the text, Cancel keeps it.
     <Fact>
     Public Sub FormEditorOkWritesCancelKeeps()
         Using Ed As New FormEditor
@@ -127,7 +127,7 @@ Public Class CYSANEXTopLevelParsingTests
         End Using
     End Sub
 
-    ' O3: the slider editor, -10..10; 5 + Accept gives 5, Cancel keeps it.
+    ' The slider editor, -10..10; 5 + Accept gives 5, Cancel keeps it.
     <Fact>
     Public Sub SliderAcceptWritesCancelKeeps()
         Using Host As New Form, Sl As New SlidePropertyEditor

@@ -2,8 +2,8 @@ Imports System.Reflection
 Imports Xunit
 Imports C = CYSANEX.Controls
 
-' O5: the library controls of CYSANEX.Controls that only the example hosts (Pad, scroll bars,
-' toolbar and pop-up form are in CYSANEXcontrolsTests; O6 in GraphicsObjectsTests).
+' The library controls of CYSANEX.Controls that only the example hosts (Pad, scroll bars,
+' toolbar and pop-up form are in CYSANEXcontrolsTests; the drawing objects in GraphicsObjectsTests).
 Public Class ExamplesTests
 
     Private Shared Sub LeftDown(ByVal ctl As Control, ByVal x As Integer, ByVal y As Integer)

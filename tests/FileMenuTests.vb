@@ -7,7 +7,7 @@ Imports CYSANEX.TopLevel.Laplace
 Imports CYSANEX.TopLevel.Parsing
 Imports Xunit
 
-' N1-N3, B6: File menu and Clear Functions, through the methods their menu handlers call.
+' File menu and Clear Functions, through the methods their menu handlers call.
 Public Class FileMenuTests
     Private Shared Function Run(ByVal w As FormBodeViewer, ByVal name As String, ParamArray args() As Object) As Object
         Dim types As Type() = args.Select(Function(a) a.GetType()).ToArray()

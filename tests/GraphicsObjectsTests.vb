@@ -77,7 +77,7 @@ Public Class GraphicsObjectsTests
         Assert.Equal(New Single() {X0, X1, Y0, Y1}, New Single() {Visor.XRange.Min, Visor.XRange.Max, Visor.YRange.Min, Visor.YRange.Max}, New Near2)
     End Sub
 
-    ' E1: the amplifier in Bode mode on a log x, dB y visor: every point sits where the axes
+    ' The amplifier in Bode mode on a log x, dB y visor: every point sits where the axes
     ' place |A(j·x)| (100 dB flat, 97 dB at 1 kHz, then -20 dB/decade), from the left edge on.
     <Fact>
     Public Sub ModuleVisorMapsAFunctionWhereItsScaleSays()
@@ -97,7 +97,7 @@ Public Class GraphicsObjectsTests
         Next
     End Sub
 
-    ' E9: the module axis switched from dB to Linear in its properties: the amplifier at DC
+    ' The module axis switched from dB to Linear in its properties: the amplifier at DC
     ' still reads 100000, its point moved to the linear place.
     <Fact>
     Public Sub ModuleAxisFromDecibelToLinear()
@@ -112,7 +112,7 @@ Public Class GraphicsObjectsTests
         Assert.Equal(100000, Visor.SInvCalcY(Pts(Pts.Length \ 2).Y), 0)
     End Sub
 
-    ' E9: a dB or log axis needs a positive range; over -12..12 the change is refused with an error.
+    ' A dB or log axis needs a positive range; over -12..12 the change is refused with an error.
     <Fact>
     Public Sub DecibelAxisRefusedOverNonPositiveRange()
         Dim Visor As New VisorXYAdvanced(New MousePanel)
@@ -130,7 +130,7 @@ Public Class GraphicsObjectsTests
         Assert.Equal(garviTor.EAxisType.Linear, Visor.YAxisProperties.AxisType)
     End Sub
 
-    ' E3: poles are drawn as crosses and zeros as circles where the plane's axes place them.
+    ' Poles are drawn as crosses and zeros as circles where the plane's axes place them.
     <Fact>
     Public Sub ComplexPlaneShowsPolesAndZeros()
         Dim Visor As New VisorComplexPlain(New MousePanel)
@@ -146,7 +146,7 @@ Public Class GraphicsObjectsTests
         Assert.True(At(Zero, 3) And At(Zero, -3) And Not At(Zero, 0))
     End Sub
 
-    ' E3, D6: a conjugated pair is marked twice; a zero turned into a pole leaves no circle.
+    ' A conjugated pair is marked twice; a zero turned into a pole leaves no circle.
     <Fact>
     Public Sub ComplexPlaneMarksFollowTheFunction()
         Dim Visor As New VisorComplexPlain(New MousePanel)
@@ -164,7 +164,7 @@ Public Class GraphicsObjectsTests
         Assert.True(At(Visor.Coordinate(-8, 0), 0) And Not At(Visor.Coordinate(-8, 0), 3))
     End Sub
 
-    ' F2, F3: zoom by a factor at a point, pan, zoom to two corners, to a rectangle; Back undoes
+    ' Zoom by a factor at a point, pan, zoom to two corners, to a rectangle; Back undoes
     ' the last of these; Full and Full Y fit the plotted graph, and do nothing without one.
     <Fact>
     Public Sub ZoomsChangeRangesAndBackRestores()
@@ -193,7 +193,7 @@ Public Class GraphicsObjectsTests
         Assert.Equal(-10, Visor.XRange.Min, 2)
     End Sub
 
-    ' O6: click (10,10), move to (60,40): the preview runs along X, then Y; a click fixes both
+    ' Click (10,10), move to (60,40): the preview runs along X, then Y; a click fixes both
     ' legs, a right click ends the wire and raises LineCreated. Unarmed, clicks do nothing.
     <Fact>
     Public Sub LineCreatorBuildsAnOrthogonalWire()
@@ -221,7 +221,7 @@ Public Class GraphicsObjectsTests
         Assert.Equal(New Point() {New Point(10, 10), New Point(60, 10), New Point(60, 40)}, Wire.Points)
     End Sub
 
-    ' O6: Line, Rectangle and Ellipse are selected by a click and follow a left drag by its
+    ' Line, Rectangle and Ellipse are selected by a click and follow a left drag by its
     ' step; a locked one is selected but stays.
     <Theory>
     <InlineData(0, False)> <InlineData(1, False)> <InlineData(2, False)>

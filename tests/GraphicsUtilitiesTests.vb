@@ -76,7 +76,7 @@ Public Class GraphicsUtilitiesTests
         Assert.InRange(Actual, Expected - Tol, Expected + Tol)
     End Sub
 
-    ' F2: Full Y fits y, Full fits x and y to the graph, Previous undoes the last zoom or fit;
+    ' Full Y fits y, Full fits x and y to the graph, Previous undoes the last zoom or fit;
     ' with no earlier view kept it leaves the view.
     <Fact>
     Public Sub FullYFullAndPreviousFitTheGraph()
@@ -105,7 +105,7 @@ Public Class GraphicsUtilitiesTests
         InRange(-2, 2, Visor.YRange)
     End Sub
 
-    ' F3: zoom in / out at a click, area drag and free pan change the visor's ranges.
+    ' Zoom in / out at a click, area drag and free pan change the visor's ranges.
     <Fact>
     Public Sub ZoomModesFollowTheMouse()
         Dim Bar As New ZoomToolStrip(Visor, Bars)
@@ -148,7 +148,7 @@ Public Class GraphicsUtilitiesTests
         Next
     End Sub
 
-    ' F4: "min;max" + Enter in the X or Y box sets the range; zooms write the range back.
+    ' "min;max" + Enter in the X or Y box sets the range; zooms write the range back.
     <Fact>
     Public Sub TypedRangesSetTheVisor()
         Dim Bar As New ZoomToolStrip(Visor, Bars)
@@ -163,7 +163,7 @@ Public Class GraphicsUtilitiesTests
         Assert.Equal(Visor.XRange.ToString(True), X.Text)
     End Sub
 
-    ' F4: text that is no range is ignored; the history keeps the last six entries.
+    ' Text that is no range is ignored; the history keeps the last six entries.
     <Fact>
     Public Sub BadRangeIgnoredAndSixKept()
         Dim Bar As New ZoomToolStrip(Visor, Bars)
@@ -185,7 +185,7 @@ Public Class GraphicsUtilitiesTests
             .Invoke(Box.ComboBox, New Object() {New KeyEventArgs(Keys.Enter)})
     End Sub
 
-    ' G1: two cursors on sin(x); a click at 1.571 reads 1.000 from the curve; after a zoom the
+    ' Two cursors on sin(x); a click at 1.571 reads 1.000 from the curve; after a zoom the
     ' mark stands at its values on the curve.
     <Fact>
     Public Sub CursorsReadThePlottedFunction()
@@ -207,7 +207,7 @@ Public Class GraphicsUtilitiesTests
         Near(OnCurve.Y, Mark.Y, 1)
     End Sub
 
-    ' G2: the derivative cursor on x^2 at x = 2 draws a line of slope 4 through (2, 4), also after
+    ' The derivative cursor on x^2 at x = 2 draws a line of slope 4 through (2, 4), also after
     ' a zoom.
     <Fact>
     Public Sub DerivativeLineHasTheSlope()
@@ -239,7 +239,7 @@ Public Class GraphicsUtilitiesTests
         Return Bar
     End Function
 
-    ' H1: 2*x-3 on -10..10: each method finds 1.5 and tells so.
+    ' 2*x-3 on -10..10: each method finds 1.5 and tells so.
     <Fact>
     Public Sub EachMethodFindsTheRoot()
         Dim Bar As FindRootToolStripBar = RootBar("2*x-3")
@@ -256,7 +256,7 @@ Public Class GraphicsUtilitiesTests
         Near(1.5, Bar.RootFinderObject.RootValue, 0.005)
     End Sub
 
-    ' H1: x^2+1 has no real root.
+    ' x^2+1 has no real root.
     <Fact>
     Public Sub NoRootIsNotFound()
         Dim Bar As FindRootToolStripBar = RootBar("x^2+1")
@@ -264,7 +264,7 @@ Public Class GraphicsUtilitiesTests
         Assert.False(Bar.RootFinderObject.RootFounded)
     End Sub
 
-    ' H2: hidden, the region takes no drag; shown, dragging moves and resizes the search range;
+    ' Hidden, the region takes no drag; shown, dragging moves and resizes the search range;
     ' Adjust takes the visor's.
     <Fact>
     Public Sub RegionDragSetsTheRange()
@@ -288,7 +288,7 @@ Public Class GraphicsUtilitiesTests
         InRange(-3, 7, Bar.RootFinderObject.Range)
     End Sub
 
-    ' H3: step by step, one iteration per push of the Run button.
+    ' Step by step, one iteration per push of the Run button.
     <Fact>
     Public Sub StepByStepWaitsForEachPush()
         Dim Bar As FindRootToolStripBar = RootBar("2*x-3")
@@ -307,7 +307,7 @@ Public Class GraphicsUtilitiesTests
         Assert.InRange(Bar.RootFinderObject.Iterations + 1, 2, Pushes)
     End Sub
 
-    ' H4: Bracket In on x^2-3 finds both sign changes; Bracket Out widens to hold the root of x-30.
+    ' Bracket In on x^2-3 finds both sign changes; Bracket Out widens to hold the root of x-30.
     <Fact>
     Public Sub BracketsInAndOut()
         Dim Bar As FindRootToolStripBar = RootBar("x^2-3")
@@ -330,7 +330,7 @@ Public Class GraphicsUtilitiesTests
         Return Bar
     End Function
 
-    ' I1, I2: the module spectrum of sin(2*pi*x) on -10..10 peaks at harmonic 20; unchecking
+    ' The module spectrum of sin(2*pi*x) on -10..10 peaks at harmonic 20; unchecking
     ' Module hides its curve; Remove drops the function and its curve; Analize then only tells.
     <Fact>
     Public Sub SpectrumOfAPlottedSine()
@@ -353,7 +353,7 @@ Public Class GraphicsUtilitiesTests
         Assert.Equal(MessageEventArgs.EMessageType.Information, Msg.Single().MessageType)
     End Sub
 
-    ' I3, I4: Analize plots the series in time over the time visor's x range; with 5 harmonics
+    ' Analize plots the series in time over the time visor's x range; with 5 harmonics
     ' the next Analize rewrites it with 4 sine terms.
     <Fact>
     Public Sub AnalizeRebuildsTheSeriesInTime()
@@ -372,7 +372,7 @@ Public Class GraphicsUtilitiesTests
         Assert.Equal(2, Visor.GraphCount)
     End Sub
 
-    ' J2: the selected parameter comes into and leaves the parametrics scanner.
+    ' The selected parameter comes into and leaves the parametrics scanner.
     <Fact>
     Public Sub ParameterAddedAndRemoved()
         Dim Bar As New ParametricsToolStripBar(Bars)
@@ -384,7 +384,7 @@ Public Class GraphicsUtilitiesTests
         Assert.False(Bar.Scanner.Contains(P))
     End Sub
 
-    ' J3, J5: p runs 0..100 in steps of a twentieth; the function that uses p follows.
+    ' p runs 0..100 in steps of a twentieth; the function that uses p follows.
     <Fact>
     Public Sub SweepMovesTheParameterAndTheFunction()
         Dim Bar As New ParametricsToolStripBar(Bars)
@@ -415,7 +415,7 @@ Public Class GraphicsUtilitiesTests
         Assert.NotEqual(ScannerState.Scanning, Bar.Scanner.ScannerProperties.State)
     End Sub
 
-    ' K1: each new root locus is a new object and becomes the active one.
+    ' Each new root locus is a new object and becomes the active one.
     <Fact>
     Public Sub EachRootLocusIsNew()
         Dim Bar As New RLStripToolBar(New VisorComplexPlain(New Panel With {.Size = New Size(400, 300)}), Bars)

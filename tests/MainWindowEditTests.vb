@@ -8,7 +8,7 @@ Imports GraphicsObjects
 Imports Xunit
 Imports Tests.CYSANEXTestTests
 
-' A4-A7, B, C, D, E of the main window, through its menus, its selection and the methods they call.
+' The main window, through its menus, its selection and the methods they call.
 Public Class MainWindowEditTests
     ' A private method of the window, called as its menu handler calls it.
     Private Shared Function Run(ByVal w As FormBodeViewer, ByVal name As String, ParamArray args() As Object) As Object
@@ -146,7 +146,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' B2: the editor button writes the expression and redraws; Cancel keeps it; a new name reaches
+    ' The editor button writes the expression and redraws; Cancel keeps it; a new name reaches
     ' the editor's "User Functions" rows; the window is usable after the dialog.
     <Fact>
     Public Sub EditorWritesTheExpressionAndListsNewNames()
@@ -179,7 +179,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' B5: a function on both visors loses both graphs; one without a graph still goes to the bin.
+    ' A function on both visors loses both graphs; one without a graph still goes to the bin.
     <Fact>
     Public Sub RemoveFunctionTakesItsGraphsAndMovesItsNode()
         WithMainWindow(Sub(w)
@@ -225,7 +225,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' D2: the four items act on the function picked in the tree, with whole random values; a
+    ' The four items act on the function picked in the tree, with whole random values; a
     ' conjugated pair gives F both singularities and one node; the list shows pole 6, zero 7,
     ' conjugated pole 8, conjugated zero 9 (the list-view image keys).
     <Fact>
@@ -249,7 +249,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' D3: the function, then its singularity, picked in the tree; a conjugated zero's node is its own.
+    ' The function, then its singularity, picked in the tree; a conjugated zero's node is its own.
     <Fact>
     Public Sub RemoveAndClearSingularitiesOfThePickedFunction()
         WithMainWindow(Sub(w)
@@ -283,7 +283,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' D5: its graphs leave the module visor and the complex plane; another function's plane graph stays.
+    ' Its graphs leave the module visor and the complex plane; another function's plane graph stays.
     <Fact>
     Public Sub RemoveLaplaceFunctionMovesThePickedOneToTheBin()
         WithMainWindow(Sub(w)
@@ -303,7 +303,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' D6: a pole moved from -10 to -100 moves the Bode corner (|A| at 100 Hz from about 10 to 71).
+    ' A pole moved from -10 to -100 moves the Bode corner (|A| at 100 Hz from about 10 to 71).
     <Fact>
     Public Sub EditingASingularityRecomputesThePlot()
         WithMainWindow(Sub(w)
@@ -329,7 +329,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' E2: A = 100000/((1+z/1000)(1+z/100000)) in Bode: -45 degrees at 1 kHz, -90 at 10 kHz.
+    ' A = 100000/((1+z/1000)(1+z/100000)) in Bode: -45 degrees at 1 kHz, -90 at 10 kHz.
     <Fact>
     Public Sub PhaseGraphOfThePickedFunction()
         WithMainWindow(Sub(w)
@@ -357,7 +357,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' E4: the module visor clicked, its graph picked in the list, Graphs > Remove Graph, Yes;
+    ' The module visor clicked, its graph picked in the list, Graphs > Remove Graph, Yes;
     ' Save then writes no function, and the function can be plotted again.
     <Fact>
     Public Sub RemoveGraphTakesThePickedCurve()
@@ -398,7 +398,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' E6: after a Run the curves share the scan; Adjust must still rescan each over the range the
+    ' After a Run the curves share the scan; Adjust must still rescan each over the range the
     ' visor showed.
     <Fact>
     Public Sub AdjustAnalysisRecomputesOverTheVisorRange()
@@ -415,7 +415,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' E7: Others > Scan > Main Scanner in the grid; range and points reach visors and curves.
+    ' Others > Scan > Main Scanner in the grid; range and points reach visors and curves.
     <Fact>
     Public Sub MainScannerRangeAndPointsReachVisorsAndCurves()
         WithMainWindow(Sub(w)
@@ -430,7 +430,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' E8: a visor lists its graphs; a graph picked in the list goes to the grid and enables Remove.
+    ' A visor lists its graphs; a graph picked in the list goes to the grid and enables Remove.
     <Fact>
     Public Sub SelectingAVisorListsItsGraphs()
         WithMainWindow(Sub(w)
@@ -446,7 +446,7 @@ Public Class MainWindowEditTests
                        End Sub)
     End Sub
 
-    ' E9: in Bode the module axis is dB; set Linear, A reads 100000 at DC on the axis.
+    ' In Bode the module axis is dB; set Linear, A reads 100000 at DC on the axis.
     <Fact>
     Public Sub AxisTypeLinearShowsTheGainItself()
         WithMainWindow(Sub(w)

@@ -47,7 +47,7 @@ Public Class MainWindowToolsTests
         w.BodeSettings()
     End Sub
 
-    ' F1: View > Zoom Toolbar shows and hides the band; a click in the phase visor makes it the
+    ' View > Zoom Toolbar shows and hides the band; a click in the phase visor makes it the
     ' zoom target, one in the complex plane does not.
     <Fact>
     Public Sub ZoomBandShowsAndTargetsTheSelectedVisor()
@@ -67,7 +67,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' F1 with A3: in split view the zoom band listens to the control the visor now draws on.
+    ' In split view the zoom band listens to the control the visor now draws on.
     <Fact>
     Public Sub ZoomBandFollowsTheVisorIntoSplitView()
         CYSANEXTestTests.WithMainWindow(
@@ -80,7 +80,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' G1: the selected function's graph takes the cursors; each new cursor gets a node.
+    ' The selected function's graph takes the cursors; each new cursor gets a node.
     <Fact>
     Public Sub CursorsGoOnTheSelectedGraphWithANodeEach()
         CYSANEXTestTests.WithMainWindow(
@@ -96,7 +96,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' H1: the selected function goes to the root finder; its result reaches status and log.
+    ' The selected function goes to the root finder; its result reaches status and log.
     <Fact>
     Public Sub RootOfTheSelectedFunctionIsReported()
         CYSANEXTestTests.WithMainWindow(
@@ -112,7 +112,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' I1: the selected plotted function's module spectrum lands on the lower (phase) visor.
+    ' The selected plotted function's module spectrum lands on the lower (phase) visor.
     <Fact>
     Public Sub SpectrumOfTheSelectedFunctionGoesBelow()
         CYSANEXTestTests.WithMainWindow(
@@ -125,7 +125,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' I3: Analize shows the series and gives the function it builds a node and a curve on the
+    ' Analize shows the series and gives the function it builds a node and a curve on the
     ' module visor; a second Analize rewrites it, no second node.
     <Fact>
     Public Sub AnalizedSeriesGetsANodeAndACurve()
@@ -144,7 +144,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' J1: hidden at start; View > Parametric Toolbar shows it, again hides it.
+    ' Hidden at start; View > Parametric Toolbar shows it, again hides it.
     <Fact>
     Public Sub ParametricBandShowsAndHides()
         CYSANEXTestTests.WithMainWindow(
@@ -158,7 +158,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' J2, J5: the selected parameter's node comes under Controlled and goes; its controller is
+    ' The selected parameter's node comes under Controlled and goes; its controller is
     ' listed under the Parametrics Scanner, whose Points set the step.
     <Fact>
     Public Sub ControlledParameterNodeAndScanner()
@@ -181,7 +181,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' K1, K3, M2: the root locus demos in a row; each computes its own locus from its own poles,
+    ' The root locus demos in a row; each computes its own locus from its own poles,
     ' plots Af and gets a node that lists A, B, Af.
     <Fact>
     Public Sub RootLocusDemosEachShowTheirOwnLocus()
@@ -217,7 +217,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' L1: the Show 3D button shows the selected function, not the first one shown; a parameter
+    ' The Show 3D button shows the selected function, not the first one shown; a parameter
     ' selected keeps the shown one, which still re-samples when it changes.
     <Fact>
     Public Sub Show3DTakesTheSelectedFunction()
@@ -242,7 +242,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' M1: each Bode demo from a fresh start: |F| at 1 Hz, then at 1 MHz or, for Af, its peak.
+    ' Each Bode demo from a fresh start: |F| at 1 Hz, then at 1 MHz or, for Af, its peak.
     <Fact>
     Public Sub BodeDemosDrawTheirCurves()
         ' Item, field holding the result, |F(1 Hz)|, |F(1 MHz)| or the peak (frequency, |Af|).
@@ -270,7 +270,7 @@ Public Class MainWindowToolsTests
         Next
     End Sub
 
-    ' M3: the 2D - 3D single function demos in a row (Linear), their marks.
+    ' The 2D - 3D single function demos in a row (Linear), their marks.
     <Fact>
     Public Sub SingleFunctionDemosDrawTheirCurves()
         CYSANEXTestTests.WithMainWindow(
@@ -291,7 +291,7 @@ Public Class MainWindowToolsTests
             End Sub)
     End Sub
 
-    ' M4, J3: the parametric demos in a row: parabolic swept by p; the pulse p = 2, 1 on 0..2,
+    ' The parametric demos in a row: parabolic swept by p; the pulse p = 2, 1 on 0..2,
     ' split, its spectrum below; RLC's Vt from 0 settling at 1 over 0..2 ms, R = 100 swept
     ' 0.1..1000, RLCinPlain in 3D; then the 3D Sinc takes the 3D view.
     <Fact>

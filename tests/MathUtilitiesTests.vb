@@ -22,7 +22,7 @@ Public Class MathUtilitiesTests
         Return got
     End Function
 
-    ' H5: each method finds 1.5 for 2x-3 on -10..10 and raises RootFound.
+    ' Each method finds 1.5 for 2x-3 on -10..10 and raises RootFound.
     <Fact>
     Public Sub EachMethodFindsLinearRootAndRaisesRootFound()
         For i As Integer = 0 To Methods.Length - 1
@@ -35,7 +35,7 @@ Public Class MathUtilitiesTests
         Next
     End Sub
 
-    ' H5: no real root: every method returns 0 with RootFounded False.
+    ' No real root: every method returns 0 with RootFounded False.
     <Fact>
     Public Sub EachMethodFailsWithoutRoot()
         For i As Integer = 0 To Methods.Length - 1
@@ -45,7 +45,7 @@ Public Class MathUtilitiesTests
         Next
     End Sub
 
-    ' H5: BrackedIn, x^2-3 on -10..10 in 50 steps.
+    ' BrackedIn, x^2-3 on -10..10 in 50 steps.
     <Fact>
     Public Sub BrackedInFindsBothSignChanges()
         Dim fr As New FindRootUtil()
@@ -57,7 +57,7 @@ Public Class MathUtilitiesTests
         Assert.Equal(2.0F, fr.KnownRanges(1).Max, 3)
     End Sub
 
-    ' H5: BrackedOut widens the range until it holds the root of x-30, raising RangeChange.
+    ' BrackedOut widens the range until it holds the root of x-30, raising RangeChange.
     <Fact>
     Public Sub BrackedOutWidensRangeToHoldRoot()
         Dim fr As New FindRootUtil()
@@ -79,7 +79,7 @@ Public Class MathUtilitiesTests
         Assert.Equal(-10.0F, fr.Range.Min)
     End Sub
 
-    ' H6: safe Newton-Raphson finds 2+0j for z^2-4 on x 0..5, y 0 (a root off the midpoint, with
+    ' Safe Newton-Raphson finds 2+0j for z^2-4 on x 0..5, y 0 (a root off the midpoint, with
     ' a negative value at one end), and raises RootFound.
     <Fact>
     Public Sub ComplexNewtonRaphsonSafeFindsRoot()
@@ -94,7 +94,7 @@ Public Class MathUtilitiesTests
         Assert.Equal(0.0, r.Imaginary, 3)
     End Sub
 
-    ' H6: BrackedOut moves the end with the smaller modulus out by 1.6 spans until the values
+    ' BrackedOut moves the end with the smaller modulus out by 1.6 spans until the values
     ' change sign: 1 -> 2.6 -> 6.76 for z-5.
     <Fact>
     Public Sub ComplexBrackedOutWidensIntoKnownAreas()

@@ -21,7 +21,7 @@ Public Class MidRangeTests
         Return best
     End Function
 
-    ' I5: spectrum of cos(2*pi*4n/128), cut of 100 samples to 64, frequency of an index.
+    ' Spectrum of cos(2*pi*4n/128), cut of 100 samples to 64, frequency of an index.
     <Fact>
     Public Sub FFTModulePeaksAtHarmonic()
         Dim calc As New FFTSystemCalc(Nothing)
@@ -36,7 +36,7 @@ Public Class MidRangeTests
         Assert.Equal(-0.25, FFTSystemCalc.FrequencyOfIndex(8, 6))
     End Sub
 
-    ' I1/I3 as FFTGraphContainer joins it: one Widall pass, then each format orders its result.
+    ' As FFTGraphContainer joins it: one Widall pass, then each format orders its result.
     <Fact>
     Public Sub FFTWidallFeedsSineCosineAndExponential()
         Dim patron As New FFTSystemCalc(Nothing)
@@ -75,7 +75,7 @@ Public Class MidRangeTests
         Assert.Null(par.Data)
     End Sub
 
-    ' P7: a full run of 200 points over -10..10.
+    ' A full run of 200 points over -10..10.
     <Fact>
     Public Sub AdvancedScannerRunFillsRange()
         Dim sc As New AdvancedSingleScanner(10, -10, 200)
@@ -88,7 +88,7 @@ Public Class MidRangeTests
         Next
     End Sub
 
-    ' P7: linear and logarithmic steps hold at the limits.
+    ' Linear and logarithmic steps hold at the limits.
     <Fact>
     Public Sub ScannerStepsStopAtLimits()
         Dim lin As New AdvancedSingleScanner(2, 0, 2)
@@ -123,7 +123,7 @@ Public Class MidRangeTests
         sc.StepBackward()
     End Sub
 
-    ' P7 (error path): a bad range or count is refused and the scan keeps its own.
+    ' Error path: a bad range or count is refused and the scan keeps its own.
     <Fact>
     Public Sub ScannerRefusesBadRangeAndCount()
         Dim sc As New AdvancedSingleScanner(10, -10, 200)
@@ -135,7 +135,7 @@ Public Class MidRangeTests
         Assert.Equal(200, sc.NumberOfPoints)
     End Sub
 
-    ' P7: ParallelSystemCalc.In stores the samples and raises DataChanged.
+    ' ParallelSystemCalc.In stores the samples and raises DataChanged.
     <Fact>
     Public Sub ParallelInRaisesDataChanged()
         Dim par As New ParallelSystemCalc(Nothing)

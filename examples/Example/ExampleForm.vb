@@ -18,7 +18,7 @@ Public Class ExampleForm
     End Sub
 
     Private Shared Sub PrintResults()
-        ' B3: parse and evaluate through FunctionManager.
+        ' Parse and evaluate through FunctionManager.
         Dim errors As Integer = 0
         AddHandler MessageManager.SendMessage, Sub(s, e) If e.MessageType = MessageEventArgs.EMessageType.Error Then errors += 1
         Print("B3", "y=2*x+1 at 3", FunctionManager.Add("y=2*x+1").Calc(3.0).Real)
@@ -29,7 +29,7 @@ Public Class ExampleForm
         Next
         Print("B3", "error messages", errors)
 
-        ' H5: real roots of 2x-3 on -10..10 by each method, none for x^2+1, brackets.
+        ' Real roots of 2x-3 on -10..10 by each method, none for x^2+1, brackets.
         Dim fr As New FindRootUtil()
         Dim found As Boolean
         AddHandler fr.RootFound, Sub(s, e) found = True
@@ -54,7 +54,7 @@ Public Class ExampleForm
         fr.BrackedOut(fr.Range, Function(v) v - 30)
         Print("H5", "x-30 BrackedOut range", fr.Range.Min.ToString(Inv) & ".." & fr.Range.Max.ToString(Inv))
 
-        ' I5: FFT of cos(2*pi*4n/128).
+        ' FFT of cos(2*pi*4n/128).
         Dim fft As New FFTSystemCalc(Nothing)
         fft.FFTOutputFormat = FFTSystemCalc.EFFTOutputFormat.Module
         fft.In(Enumerable.Range(0, 128).Select(Function(n) CSng(Math.Cos(2 * Math.PI * 4 * n / 128))).ToArray())
@@ -64,7 +64,7 @@ Public Class ExampleForm
         Print("I5", "100 samples cut to", fft.Samples)
         Print("I5", "FrequencyOfIndex(8, 6)", FFTSystemCalc.FrequencyOfIndex(8, 6))
 
-        ' P1: LogUtility writes three Information lines, then a Warning.
+        ' LogUtility writes three Information lines, then a Warning.
         Dim logPath As String = IO.Path.Combine(IO.Path.GetTempPath(), "example.log")
         Dim lg As New LogUtility(logPath)
         lg.Reset()
@@ -76,7 +76,7 @@ Public Class ExampleForm
             Print("P1", logPath, vbLf & r.ReadToEnd().TrimEnd())
         End Using
 
-        ' P2: TextFileEditor fills a field, saves as, undoes.
+        ' TextFileEditor fills a field, saves as, undoes.
         Dim src As String = IO.Path.Combine(IO.Path.GetTempPath(), "example.txt")
         Dim dst As String = IO.Path.Combine(IO.Path.GetTempPath(), "example-out.txt")
         IO.File.WriteAllText(src, "Hola [Nombre]")
@@ -89,7 +89,7 @@ Public Class ExampleForm
         ed.SaveAs(dst)
         Print("P2", "ReloadOriginalText", IO.File.ReadAllText(dst))
 
-        ' P3
+        ' StringUtils.NumberToWord.
         Print("P3", "NumberToWord(12.25)", StringUtils.NumberToWord(12.25))
         Print("P3", "NumberToWord(100)", StringUtils.NumberToWord(100))
     End Sub
