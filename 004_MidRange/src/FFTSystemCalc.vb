@@ -701,7 +701,7 @@ Partial Public Class FFTSystemCalc
     Public Function FFT(ByVal s() As Single) As Array
 
         Dim Imag() As Single
-        Dim Mag() As Single
+        Dim NewI() As Single
         Dim NewS() As Single
         Dim ntot As Integer = s.GetUpperBound(0)
 
@@ -721,9 +721,8 @@ Partial Public Class FFTSystemCalc
             IRange.Max = intSamples
         End If
 
-        ' Imag is all zeros from ReDim, so the input is purely real. Mag receives the
-        ' imaginary part of the result, not a magnitude.
-        ReDim NewS(ntot), Imag(ntot), Mag(ntot)
+        ' Imag is all zeros from ReDim, so the input is purely real.
+        ReDim NewS(ntot), Imag(ntot), NewI(ntot)
         If intFFTOutputFormat = EFFTOutputFormat.Exponential Then       'Single side
             ' ReDim allocates a fresh pcdata on each call, so an array returned earlier is not
             ' overwritten. Exponential gets ntot elements, which is N - 1.
@@ -734,12 +733,12 @@ Partial Public Class FFTSystemCalc
             ReDim pcdata(CInt(ntot / 2 - 1))            'Midrange side
         End If
 
-        FourierTransform(intSamples, s, Imag, NewS, Mag, intInverseFFT)
+        FourierTransform(intSamples, s, Imag, NewS, NewI, intInverseFFT)
 
         If intFFTOutputFormat = EFFTOutputFormat.NoReOrder Then
-            Return New Object() {NewS, Mag}
+            Return New Object() {NewS, NewI}
         Else
-            Me.OrderToCustom(pcdata, NewS, Mag, intFFTOutputFormat)
+            Me.OrderToCustom(pcdata, NewS, NewI, intFFTOutputFormat)
             Return pcdata
         End If
 

@@ -170,12 +170,12 @@ Public Class RGBFunctions
         Const intBMPX As Integer = 100
         Const intBMPY As Integer = 100
         ' Five brushes (indices 0 to 4), one per colour band.
-        Dim objedTotos(4) As System.Drawing.Drawing2D.LinearGradientBrush
+        Dim bandBrushes(4) As System.Drawing.Drawing2D.LinearGradientBrush
         Dim intContador As Integer
 
         intPositionY = 0
         intPosition = intPositionY
-        intContador = objedTotos.GetUpperBound(0) + 1
+        intContador = bandBrushes.GetUpperBound(0) + 1
 
         ' Five 100-pixel bands stacked vertically give a 100 x 500 bitmap. Its output range is
         ' then rows 25 to 475.
@@ -184,23 +184,23 @@ Public Class RGBFunctions
         Dim gh As Graphics = Graphics.FromImage(BMP)
 
         If intColorGradient = EColorGradient.Emerald Then
-            objedTotos(0) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Red, System.Drawing.Color.Orange, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(1) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Orange, System.Drawing.Color.Yellow, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(2) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Yellow, System.Drawing.Color.YellowGreen, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(3) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.YellowGreen, System.Drawing.Color.Green, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(4) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Green, System.Drawing.Color.DarkGreen, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(0) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Red, System.Drawing.Color.Orange, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(1) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Orange, System.Drawing.Color.Yellow, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(2) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Yellow, System.Drawing.Color.YellowGreen, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(3) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.YellowGreen, System.Drawing.Color.Green, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(4) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Green, System.Drawing.Color.DarkGreen, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         ElseIf intColorGradient = EColorGradient.Fire Then
-            objedTotos(0) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.White, System.Drawing.Color.Yellow, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(1) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Yellow, System.Drawing.Color.Orange, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(2) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Orange, System.Drawing.Color.Red, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(3) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Red, System.Drawing.Color.Brown, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(4) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Brown, System.Drawing.Color.Black, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(0) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.White, System.Drawing.Color.Yellow, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(1) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Yellow, System.Drawing.Color.Orange, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(2) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Orange, System.Drawing.Color.Red, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(3) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Red, System.Drawing.Color.Brown, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(4) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Brown, System.Drawing.Color.Black, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         Else
-            objedTotos(0) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Blue, System.Drawing.Color.DeepSkyBlue, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(1) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.DeepSkyBlue, System.Drawing.Color.SkyBlue, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(2) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.SkyBlue, System.Drawing.Color.Turquoise, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(3) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Turquoise, System.Drawing.Color.PaleGreen, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
-            objedTotos(4) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.PaleGreen, System.Drawing.Color.Green, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(0) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Blue, System.Drawing.Color.DeepSkyBlue, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(1) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.DeepSkyBlue, System.Drawing.Color.SkyBlue, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(2) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.SkyBlue, System.Drawing.Color.Turquoise, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(3) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.Turquoise, System.Drawing.Color.PaleGreen, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+            bandBrushes(4) = New System.Drawing.Drawing2D.LinearGradientBrush(New Rectangle(0, 0, intBMPX, intBMPY), System.Drawing.Color.PaleGreen, System.Drawing.Color.Green, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         End If
 
         gh.Clear(System.Drawing.Color.White)
@@ -208,9 +208,9 @@ Public Class RGBFunctions
         Dim intI As Integer
         ' Band i covers rows i * 100 to i * 100 + 99, so each brush's first colour sits at the top
         ' of its band.
-        For intI = 0 To objedTotos.GetUpperBound(0)
-            gh.FillRectangle(objedTotos(intI), New Rectangle(0, CInt(intPosition), intBMPX, intBMPY))
-            objedTotos(intI).Dispose()
+        For intI = 0 To bandBrushes.GetUpperBound(0)
+            gh.FillRectangle(bandBrushes(intI), New Rectangle(0, CInt(intPosition), intBMPX, intBMPY))
+            bandBrushes(intI).Dispose()
             intPosition = intPosition + intBMPY
         Next
         gh.Dispose()

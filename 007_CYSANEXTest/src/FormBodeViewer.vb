@@ -25,7 +25,6 @@ Imports BVGO.GraphicObjectsAbstract
 Imports BVGO.GraphicObjects
 Imports MidRange.ggUtil
 Imports Visor3D
-Imports Mathematics.Algebra
 Imports CYSANEX.TopLevel.Forms
 Imports GraphicsObjects.Visuals
 Imports garviTor
@@ -398,7 +397,7 @@ Partial Public Class FormBodeViewer
         FormPropertyEditorUI.Editor.AddKeys(chrThams)
 
     End Sub
-    Private Sub Form3_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FormBodeViewer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' The 3D frame work is disposed when the form closes.
         If frameWork IsNot Nothing Then frameWork.Dispose()
     End Sub

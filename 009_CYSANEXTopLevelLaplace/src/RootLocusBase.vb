@@ -124,7 +124,7 @@ Public MustInherit Class RootLocusBase
                                                            ByVal Pivot As ComplexUndefinied, _
                                                            ByRef Vector As ComplexUndefinied) As Boolean
         Dim intIndex As Integer
-        Dim sngPhase As Single, sngKval As Single, tmpPhase As Single, sngLastPhase As Single
+        Dim sngPhase As Single, sngSigma As Single, sngTrialK As Single, sngLastPhase As Single
         Dim sngVectorModule As Single, tmpKVal As ComplexUndefinied
         sngVectorModule = CSng(Vector.Module)
         RootLocusHelper.intFaseEval = Vector.Angle
@@ -132,25 +132,24 @@ Public MustInherit Class RootLocusBase
         RootLocusHelper.intFaseSin = System.Math.Sin(Vector.Angle)
         RootLocusHelper.intFaseStep = 0.08267349088394192
         While intIndex < 200
-            sngKval = CSng(Pivot.Real + sngVectorModule * RootLocusHelper.intFaseCos)
+            sngSigma = CSng(Pivot.Real + sngVectorModule * RootLocusHelper.intFaseCos)
             ' Phase contributions of both singularity sets at the trial point, in radians; Convert
             ' then wraps the sum to degrees.
-            sngPhase = CSng(CalcPhase(sngsA, sngKval, _
+            sngPhase = CSng(CalcPhase(sngsA, sngSigma, _
                                             CSng(Pivot.Imaginary + sngVectorModule * RootLocusHelper.intFaseSin)) _
-                        + CalcPhase(sngsB, sngKval, _
+                        + CalcPhase(sngsB, sngSigma, _
                                                           CSng(Pivot.Imaginary + sngVectorModule * RootLocusHelper.intFaseSin)))
             ' El radian se convierte a sexagesimal
             sngPhase = CSng(Convert(sngPhase))
             If CheckPhase(sngPhase, KB) Then
-                ' tmpPhase holds the real part of K at the trial point here, not a phase.
-                tmpKVal = CalcK(KA, sngsA, sngsB, sngKval, CSng(Pivot.Imaginary + sngVectorModule * RootLocusHelper.intFaseSin))
-                tmpPhase = CSng(tmpKVal.Real)
+                tmpKVal = CalcK(KA, sngsA, sngsB, sngSigma, CSng(Pivot.Imaginary + sngVectorModule * RootLocusHelper.intFaseSin))
+                sngTrialK = CSng(tmpKVal.Real)
                 tmpKVal = CalcK(KA, sngsA, sngsB, CSng(Pivot.Real), CSng(Pivot.Imaginary))
                 RootLocusHelper.KAnterior = CSng(tmpKVal.Real)
                 ' A match is accepted only if K moves with the sign of KB: it grows along the step
                 ' for KB > 0 and shrinks for KB < 0.
-                If KB > 0 And tmpPhase > RootLocusHelper.KAnterior OrElse KB < 0 And tmpPhase < RootLocusHelper.KAnterior Then
-                    Vector = GetDirection(sngVectorModule, sngKval, CSng(Pivot.Imaginary + sngVectorModule * RootLocusHelper.intFaseSin), Pivot)
+                If KB > 0 And sngTrialK > RootLocusHelper.KAnterior OrElse KB < 0 And sngTrialK < RootLocusHelper.KAnterior Then
+                    Vector = GetDirection(sngVectorModule, sngSigma, CSng(Pivot.Imaginary + sngVectorModule * RootLocusHelper.intFaseSin), Pivot)
                     Return True
                 Else
                     Stop

@@ -14,7 +14,7 @@ Partial Public Class WindowRange
     Protected intMoveable As Boolean
     Protected intSizeable As Boolean
     Protected WithEvents objVisor2D As VisorXYAdvanced
-    Protected WithEvents intPichBtn As BVButton
+    Protected WithEvents intPinchBtn As BVButton
     Protected intSelected As Boolean
     Private intMousePos As Point
     Private intMouseCath As EmouseCatch
@@ -65,11 +65,11 @@ Partial Public Class WindowRange
         intBrshBack.Color = Color.FromArgb(100, Color.Gray)
         ' The starting location is only a default. UpdateBtnLocation moves the button next to
         ' whichever area was last grabbed.
-        intPichBtn = New BVButton(intControl, New Point(1, 10), _
+        intPinchBtn = New BVButton(intControl, New Point(1, 10), _
                     New Icon(Me.GetType(), "PinchH.ico").ToBitmap, _
                     New Icon(Me.GetType(), "PinchV.ico").ToBitmap)
-        intPichBtn.ButtonStyle = EButtonStyle.ButtonToggle
-        intPichBtn.Size = New Size(25, 25)
+        intPinchBtn.ButtonStyle = EButtonStyle.ButtonToggle
+        intPinchBtn.Size = New Size(25, 25)
 
         intShowPinch = EShowOptions.WhenSelected
         intIsLocationVisible = EShowOptions.WhenSelected
@@ -265,7 +265,7 @@ Partial Public Class WindowRange
 
         If intShowPinch = EShowOptions.Always OrElse (intShowPinch = EShowOptions.WhenSelected AndAlso intSelected) Then
             ' The pinch button is drawn last so it stays on top of the bracket and the text.
-            intPichBtn.Redraw(sender, p)
+            intPinchBtn.Redraw(sender, p)
         End If
 
 
@@ -302,23 +302,23 @@ Partial Public Class WindowRange
             intMouseCath = EmouseCatch.Left
             ' While the pinch button is pushed, the pinned side stays whatever it was when the
             ' button was pushed.
-            If Not intPichBtn.Pushed Then intPinchBtnLocation = ECursorFixed.Left
+            If Not intPinchBtn.Pushed Then intPinchBtnLocation = ECursorFixed.Left
             intMousePos = e.Location
             intSelected = True
         ElseIf intRects(2).Contains(e.X, e.Y) Then
             intMouseCath = EmouseCatch.rigth
-            If Not intPichBtn.Pushed Then intPinchBtnLocation = ECursorFixed.rigth
+            If Not intPinchBtn.Pushed Then intPinchBtnLocation = ECursorFixed.rigth
 
             intMousePos = e.Location
             intSelected = True
         ElseIf intRects(1).Contains(e.X, e.Y) Then
             intMouseCath = EmouseCatch.center
-            If Not intPichBtn.Pushed Then intPinchBtnLocation = ECursorFixed.center
+            If Not intPinchBtn.Pushed Then intPinchBtnLocation = ECursorFixed.center
             intMousePos = e.Location
             intSelected = True
         Else
             intMouseCath = EmouseCatch.none
-            If Not intPichBtn.Pushed Then intPinchBtnLocation = ECursorFixed.none
+            If Not intPinchBtn.Pushed Then intPinchBtnLocation = ECursorFixed.none
             intSelected = False
         End If
         UpdateBtnLocation()
@@ -335,7 +335,7 @@ Partial Public Class WindowRange
             ' With the pinch released, dragging either handle resizes symmetrically about the
             ' center. For example, 2..8 with the left handle dragged 1 unit right gives dx = 1
             ' and a new range of 3..7.
-            If Not intPichBtn.Pushed Then
+            If Not intPinchBtn.Pushed Then
                 dx = CalcScaledDX(e.X, intMousePos.X)
                 If intMouseCath = EmouseCatch.Left Then
                     Me.Min = Min + dx
@@ -371,7 +371,7 @@ Partial Public Class WindowRange
         If intMoveable Then
             ' Reached when a handle is dragged with the pinch pushed but neither the opposite
             ' side nor that handle is pinned. The resize is then symmetric, as above.
-            If intPichBtn.Pushed Then
+            If intPinchBtn.Pushed Then
                 dx = CalcScaledDX(e.X, intMousePos.X)
                 If intMouseCath = EmouseCatch.Left Then
                     Me.Min = Min + dx
@@ -396,18 +396,18 @@ Partial Public Class WindowRange
 
     Private Sub UpdateBtnLocation()
         ' A pushed pinch button stays where it was placed.
-        If intPichBtn.Pushed Then Exit Sub
+        If intPinchBtn.Pushed Then Exit Sub
         If intMouseCath = EmouseCatch.Left Then
-            intPichBtn.Location = intRects(0).Location
+            intPinchBtn.Location = intRects(0).Location
             ' The button is lifted above the grabbed area: 22 px for a handle and 55 px for
             ' the body, which also clears the text drawn above the center.
-            intPichBtn.Y -= 22
+            intPinchBtn.Y -= 22
         ElseIf intMouseCath = EmouseCatch.rigth Then
-            intPichBtn.Location = intRects(2).Location
-            intPichBtn.Y -= 22
+            intPinchBtn.Location = intRects(2).Location
+            intPinchBtn.Y -= 22
         ElseIf intMouseCath = EmouseCatch.center Then
-            intPichBtn.Location = intRects(1).Location
-            intPichBtn.Y -= 55
+            intPinchBtn.Location = intRects(1).Location
+            intPinchBtn.Y -= 55
         End If
     End Sub
 
