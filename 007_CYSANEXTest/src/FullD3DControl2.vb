@@ -235,9 +235,9 @@ Partial Public Class FullD3DControl2
             Dim btn2 As Samples.Button
             Dim y As Integer = 10
 
-            btn1 = hud.AddButton(CInt(2), "Toggle full screen", 35, y, 125, 22)
+            btn1 = hud.AddButton(2, "Toggle full screen", 35, y, 125, 22)
             y += 24
-            btn2 = hud.AddButton(CInt(3), "Toggle reference (F3)", 35, y, 125, 22)
+            btn2 = hud.AddButton(3, "Toggle reference (F3)", 35, y, 125, 22)
 
             AddHandler btn1.Click, AddressOf OnFullscreenClicked
             AddHandler btn2.Click, AddressOf OnRefClicked

@@ -11,8 +11,8 @@ Public Class TextFileEditor
     Public Const DefaultBeginFielddeLimiter As String = "["
     Public Const DefaultClosingFielddeLimiter As String = "]"
 
-    Private Shared intBeginFielddeLimiter As String = "["
-    Private Shared intClosingFielddeLimiter As String = "]"
+    Private Shared intBeginFielddeLimiter As String = DefaultBeginFielddeLimiter
+    Private Shared intClosingFielddeLimiter As String = DefaultClosingFielddeLimiter
 
     Private intText As String = ""
     Private newText As String = ""

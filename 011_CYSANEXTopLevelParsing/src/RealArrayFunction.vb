@@ -18,7 +18,7 @@ Public Class RealArrayFunction
     Public Sub New()
         MyBase.New()
         ' ReDim takes the upper bound, so this holds 65 samples, indices 0 to 64.
-        ReDim values(2 ^ 6)
+        ReDim values(DefaultLenght)
     End Sub
 
     Public Sub New(ByVal Lenght As Integer)
@@ -87,7 +87,7 @@ Public Class RealArrayFunction
     ''' </summary>
     Public Property Lenght() As Integer
         Get
-            If values Is Nothing Then ReDim values(2 ^ 6)
+            If values Is Nothing Then ReDim values(DefaultLenght)
             Return values.Length
         End Get
         Set(ByVal Value As Integer)

@@ -635,7 +635,7 @@ Public Class FrameAxisXYFull
                 If intAngleType = EAngleType.Degree And intAxisType = EAxisType.Degree Then
                     label = CYSANEX.Math.BVStrMath.Multiplos(yp, J)
                 ElseIf intAngleType = EAngleType.Radians And intAxisType = EAxisType.Radians Then
-                    label = CYSANEX.Math.BVStrMath.DegreeToRadianString(CSng(yp))
+                    label = CYSANEX.Math.BVStrMath.DegreeToRadianString(yp)
                     ' Numeric radian text is reformatted with the same J as the other labels.
                     If IsNumeric(label) Then
                         label = CYSANEX.Math.BVStrMath.Multiplos(CDbl(label), J)

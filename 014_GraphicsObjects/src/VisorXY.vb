@@ -487,7 +487,7 @@ Partial Public Class VisorXY
             Gov2D = CType(intArrGoV.Item(i), GraphOfVisorSimple)
             ' Compares by reference and returns the first matching graph, or -1 when none holds
             ' the output.
-            If CType(o, MidRange.IOutput) Is Gov2D.BindedObject Then
+            If o Is Gov2D.BindedObject Then
                 Return i
             End If
         Next
