@@ -735,9 +735,7 @@ Partial Public Class FindRootUtil
 
         Dim FinalRange As Single
         Dim Xtmp As Single
-        ' Here f holds the value returned by Derivade and Df the value returned by Calc; every
-        ' formula below relies on that pairing.
-        Dim Dxold, Dx, f, fh, fl, Df As Single
+        Dim Dxold, Dx, Df, fh, fl, f As Single
         Dim Xh, Xl As Single
         intIterations = 0
         intRootFound = False
@@ -772,15 +770,15 @@ Partial Public Class FindRootUtil
             intRootValue = 0.5 * (X1 + X2)
             Dxold = Abs(X2 - X1)
             Dx = Dxold
-            f = Derivade.Invoke(intRootValue, intAccuracy)
-            Df = Calc.Invoke(intRootValue)
+            Df = Derivade.Invoke(intRootValue, intAccuracy)
+            f = Calc.Invoke(intRootValue)
             For intIterations = 1 To NroIterations
                 ' Bisect instead of taking the Newton step when the Newton target intRootValue
-                ' - Df/f would land outside [Xl, Xh] (both bracket products then share a
+                ' - f/Df would land outside [Xl, Xh] (both bracket products then share a
                 ' sign). Also bisect when that step would be more than half the step before
-                ' last, that is Abs(2*Df) > Abs(Dxold*f).
-                If (((intRootValue - Xh) * f - Df) * ((intRootValue - Xl) * f - Df) > 0 _
-                    Or (Abs(2 * Df) > Abs(Dxold * f))) Then 'Bisect if Newton out of range,
+                ' last, that is Abs(2*f) > Abs(Dxold*Df).
+                If (((intRootValue - Xh) * Df - f) * ((intRootValue - Xl) * Df - f) > 0 _
+                    Or (Abs(2 * f) > Abs(Dxold * Df))) Then 'Bisect if Newton out of range,
                     Dxold = Dx                              '
                     Dx = 0.5 * (Xh - Xl)
                     intRootValue = Xl + Dx
@@ -794,7 +792,7 @@ Partial Public Class FindRootUtil
                     End If
                 Else
                     'Newton step acceptable. Take it
-                    If f = 0 Then
+                    If Df = 0 Then
                         MessageManager.Send(Me, New MessageEventArgs("A point have 0 as derivade" & vbCr & _
                     "The tangent line go to infinite" & vbCr & "Change the limits and try again", _
                     MessageEventArgs.EMessageType.etInformation))
@@ -804,7 +802,7 @@ Partial Public Class FindRootUtil
                         Exit Function
                     End If
                     Dxold = Dx
-                    Dx = Df / f
+                    Dx = f / Df
                     Xtmp = intRootValue
                     intRootValue = intRootValue - Dx
                     ' The Newton step was too small to change the Single value.
@@ -822,11 +820,11 @@ Partial Public Class FindRootUtil
                     Return FinalRange
                 End If
                 ' Fresh values at the new estimate are needed here because the bracket update
-                ' uses Df.
-                f = Derivade.Invoke(intRootValue, intAccuracy)
-                Df = Calc.Invoke(intRootValue)
-                ' Df = 0 moves Xh, which still keeps Calc(Xl) < 0.
-                If Df < 0 Then
+                ' uses f.
+                Df = Derivade.Invoke(intRootValue, intAccuracy)
+                f = Calc.Invoke(intRootValue)
+                ' f = 0 moves Xh, which still keeps Calc(Xl) < 0.
+                If f < 0 Then
                     Xl = intRootValue
                 Else
                     Xh = intRootValue
@@ -858,8 +856,7 @@ Partial Public Class FindRootUtil
         'few times for calculate it 
 
         Dim FinalRange As Single
-        ' As in the plain overload, f holds the Derivade value and Df the Calc value.
-        Dim Dxold, Dx, Xtmp, f, Yh, Yl, Df As Single
+        Dim Dxold, Dx, Xtmp, Df, Yh, Yl, f As Single
         Dim Xh, Xl As Single
         intIterations = 0
         intRootFound = False
@@ -891,17 +888,17 @@ Partial Public Class FindRootUtil
             intRootValue = 0.5 * (X1 + X2)
             Dxold = Abs(X2 - X1)
             Dx = Dxold
-            f = Derivade.Invoke(intRootValue, intAccuracy)
-            Df = Calc.Invoke(intRootValue)
+            Df = Derivade.Invoke(intRootValue, intAccuracy)
+            f = Calc.Invoke(intRootValue)
             For intIterations = 1 To NroIterations
                 WaitStepping()
                 If intEnableAnimation Then
-                    DrawPointMethod(g, intRootValue, Df, intIterations, Color.Green)
-                    DrawTangentMethod(g, intRootValue, Df, f, False)
+                    DrawPointMethod(g, intRootValue, f, intIterations, Color.Green)
+                    DrawTangentMethod(g, intRootValue, f, Df, False)
                 End If
 
-                If (((intRootValue - Xh) * f - Df) * ((intRootValue - Xl) * f - Df) > 0 _
-                    Or (Abs(2 * Df) > Abs(Dxold * f))) Then 'Bisect if Newton out of range,
+                If (((intRootValue - Xh) * Df - f) * ((intRootValue - Xl) * Df - f) > 0 _
+                    Or (Abs(2 * f) > Abs(Dxold * Df))) Then 'Bisect if Newton out of range,
                     Dxold = Dx                              ' or not decreasing fast enough
                     Dx = 0.5 * (Xh - Xl)
                     intRootValue = Xl + Dx
@@ -916,7 +913,7 @@ Partial Public Class FindRootUtil
                     End If
                 Else
                     'Newton step acceptable. Take it
-                    If f = 0 Then
+                    If Df = 0 Then
                         MessageManager.Send(Me, New MessageEventArgs("A point have 0 as derivade" & vbCr & _
                     "The tangent line go to infinite" & vbCr & "Change the limits and try again", _
                          MessageEventArgs.EMessageType.etInformation))
@@ -924,7 +921,7 @@ Partial Public Class FindRootUtil
                         Exit Function
                     End If
                     Dxold = Dx
-                    Dx = Df / f
+                    Dx = f / Df
                     Xtmp = intRootValue
                     intRootValue = intRootValue - Dx
                     If Xtmp = intRootValue Then
@@ -943,9 +940,9 @@ Partial Public Class FindRootUtil
                     RaiseEvent RootFound(Me, New EventArgs)
                     Return FinalRange
                 End If
-                f = Derivade.Invoke(intRootValue, intAccuracy)
-                Df = Calc.Invoke(intRootValue)
-                If Df < 0 Then
+                Df = Derivade.Invoke(intRootValue, intAccuracy)
+                f = Calc.Invoke(intRootValue)
+                If f < 0 Then
                     Xl = intRootValue
                 Else
                     Xh = intRootValue
