@@ -106,13 +106,13 @@ Partial Public NotInheritable Class Parser
         ' These are parallel arrays: e and pi are real, while j and i both stand for 0+1i. Values
         ' are stored as Single.
         Dim ListCtes() As String = {"e", "pi", "j", "i"}
-        Dim Les() As Single = {CSng(E), CSng(PI), 0.0F, 0.0F}
-        Dim Maginariosonde() As Single = {0.0F, 0.0F, 1.0F, 1.0F}
+        Dim RealParts() As Single = {CSng(E), CSng(PI), 0.0F, 0.0F}
+        Dim ImaginaryParts() As Single = {0.0F, 0.0F, 1.0F, 1.0F}
 
         For r As Integer = 0 To ListCtes.GetUpperBound(0)
             Dim P As New Parameter(ListCtes(r))
-            P.Real = Les(r)
-            P.Imaginary = Maginariosonde(r)
+            P.Real = RealParts(r)
+            P.Imaginary = ImaginaryParts(r)
             ArrConst.Add(P.Name, P)
             P.NameSpace = NSContainer.Name
             NSContainer.Add(P)

@@ -259,8 +259,8 @@ Partial Public Class FindRootToolStripBar
         ElseIf MnuItmRidd.Checked Then
             FRoots.FRRidders(G, AddressOf CalcDelegate)
         ElseIf MnuItmNewt.Checked Then
-            ' Newton uses OperBinDelegate as the derivative.
-            FRoots.FRNewtonRaphsonSafe(G, AddressOf CalcDelegate, AddressOf OperBinDelegate)
+            ' Newton uses DerivadeCalc as the derivative.
+            FRoots.FRNewtonRaphsonSafe(G, AddressOf CalcDelegate, AddressOf DerivadeCalc)
         End If
 
         ' In step-by-step mode the root is usually not found yet, so no message is sent here.
@@ -326,7 +326,7 @@ Partial Public Class FindRootToolStripBar
     ''' Central difference (f(x+ds) - f(x-ds)) / (2*ds). For f = x², x = 3, ds = 0.5: (12.25 -
     ''' 6.25) / 1 = 6. A ds of zero gives Infinity or NaN in Single.
     ''' </summary>
-    Friend Function OperBinDelegate(ByVal s1 As Single, ByVal ds As Single) As Single
+    Friend Function DerivadeCalc(ByVal s1 As Single, ByVal ds As Single) As Single
         Dim y1 As Single
         Dim y2 As Single
         y1 = CSng(intCalc.Calc(CDbl(s1 - ds)).Real)
