@@ -549,19 +549,19 @@ Partial Public Class FormBodeViewer
 
     Public Sub InitilalizeTreeView()
         tnFunctions = AddRootNode("Functions", 1)
-        tnParams = AddRootNode("Parameters", 3)
+        tnParams = AddRootNode("Parameters", ImageIndexes.Parameter)
         tnOthers = AddRootNode("Others", 15)
 
         tnVisors = AddSubNode(tnOthers, "Visors", 0)
-        tnRL = AddSubNode(tnOthers, "Root Locus", 13)
+        tnRL = AddSubNode(tnOthers, "Root Locus", ImageIndexes.RootLocusConfiguration)
         tnScan = AddSubNode(tnOthers, "Scan", 4)
         tnCursors = AddSubNode(tnOthers, "Cursors", CursorToolBar, 5)
         If FRToolBar IsNot Nothing Then tnRootFinding = AddSubNode(tnOthers, "Rootfinding", FRToolBar.RootFinderObject, 14)
         tnFFTObj = AddSubNode(tnOthers, "FFT", 6)
         tn3D = AddSubNode(tnOthers, "3D Graph", FullD3DControl1, 17)
         tnRecycleBin = AddSubNode(tnOthers, "Recycle Bin", 7)
-        tnParseableFn = AddSubNode(tnFunctions, "Parseable Functions", 1)
-        tnLaplaceFn = AddSubNode(tnFunctions, "Bode Functions", 2)
+        tnParseableFn = AddSubNode(tnFunctions, "Parseable Functions", ImageIndexes.ParseableFunction)
+        tnLaplaceFn = AddSubNode(tnFunctions, "Bode Functions", ImageIndexes.LaplaceFunction)
         tnSings = AddSubNode(tnParams, "Singularities", 12)
         AddSubNode(tnVisors, intVisorM, intVisorM.Name, 0)
         AddSubNode(tnVisors, intVisorP, intVisorP.Name, 0)
@@ -571,7 +571,7 @@ Partial Public Class FormBodeViewer
         AddSubNode(tnScan, MainScanner, "Main Scanner", 4)
         tnFFTSpectrum = AddSubNode(tnFFTObj, FFTToolBar.FFTSpectrum, "FFT Spectrum", 6)
         If intD3DManager IsNot Nothing Then AddSubNode(tn3D, intD3DManager, "3D Enviroment", 4)
-        tnParamsControlled = AddSubNode(tnParams, "Controlled", 3)
+        tnParamsControlled = AddSubNode(tnParams, "Controlled", ImageIndexes.Parameter)
 
         tnFunctions.Expand()
     End Sub
