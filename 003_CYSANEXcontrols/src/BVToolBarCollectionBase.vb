@@ -6,7 +6,6 @@ Imports System.Collections
 
     Protected tlbar As BVToolBar
     Protected Alist As System.Collections.ArrayList
-    Private TEnum As BVToolBarEnumerator
 
     ''' <summary>
     ''' Raised after list changes, and forwarded from buttons' VisibilityChange with the button as
@@ -17,9 +16,6 @@ Imports System.Collections
         MyBase.New()
         tlbar = owner
         Me.Alist = New System.Collections.ArrayList()
-        ' The enumerator is bound to this ArrayList instance, so Alist must not be replaced
-        ' afterwards.
-        TEnum = New BVToolBarEnumerator(Alist)
     End Sub
     Public Property Parent() As BVToolBar
         Get

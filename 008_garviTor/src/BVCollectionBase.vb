@@ -15,7 +15,6 @@ Public MustInherit Class BVCollectionBase
 
     ' This member holds the collection elements.
     Private Alist As New ArrayList
-    Private Tenum As New ArrayListEnumerator(Alist)
 
     Public Sub New()
     End Sub
@@ -65,10 +64,8 @@ Public MustInherit Class BVCollectionBase
     End Property
 
     Public Overridable Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        ' Se resetea el enumerator para la proxima vez que se quiera usar.
-        Dim NewEnum As New ArrayListEnumerator(Alist)
-        NewEnum.Reset()
-        GetEnumerator = NewEnum
+        ' A new enumerator per call, so loops over the collection can nest.
+        GetEnumerator = New ArrayListEnumerator(Alist)
     End Function
 
     ''' <summary>

@@ -37,7 +37,6 @@ Partial Public Class FindRootToolStripBar
     Protected WithEvents MnuItmRidd As ToolStripMenuItem
     Protected WithEvents MnuItmBIn As ToolStripMenuItem
     Protected WithEvents MnuItmBOut As ToolStripMenuItem
-    Protected WithEvents MnuItmSep1 As ToolStripMenuItem
 
     Private RangeIsChanging As Boolean
 
@@ -137,7 +136,6 @@ Partial Public Class FindRootToolStripBar
         MnuItmRidd = New ToolStripMenuItem
         MnuItmBIn = New ToolStripMenuItem
         MnuItmBOut = New ToolStripMenuItem
-        MnuItmSep1 = New ToolStripMenuItem
 
         ' False position is the default method, matching the drop-down icon.
         MnuItmFP.Checked = True
@@ -147,7 +145,6 @@ Partial Public Class FindRootToolStripBar
         MnuItmBisec.Text = "Bisection"
         MnuItmNewt.Text = "Newton Raphson"
         MnuItmRidd.Text = "Ridders Method"
-        MnuItmSep1.Text = "-"
         MnuItmBIn.Text = "Bracket In"
         MnuItmBOut.Text = "Bracket Out"
     End Sub
