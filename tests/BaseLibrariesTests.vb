@@ -89,6 +89,12 @@ Public Class BaseLibrariesTests
         Dim d As ComplexUndefinied = BVMathFunctions.ComplexDerivade(New ComplexUndefinied(3, 0), Function(z) z * z)
         Assert.Equal(6.0, d.Real, 6)
         Assert.Equal(0.0, d.Imaginary, 6)
+        Dim m As New BVMathFunctions
+        Assert.Equal(System.Math.Log(24), m.GammaLn(5), 6)
+        Assert.Equal(10.0, m.Combinatory(5, 2))
+        Dim a As Object = 1, b As Object = 2
+        BVMathFunctions.SWAP(a, b)
+        Assert.Equal({2, 1}, {a, b})
     End Sub
 
     ' sqr() of a negative real is imaginary; setting the angle turns the whole vector.

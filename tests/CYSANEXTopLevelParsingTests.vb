@@ -99,6 +99,9 @@ Public Class CYSANEXTopLevelParsingTests
         Assert.Equal(10, Fn.Calc(1.0).Real, 6)
         Assert.Equal(15, Fn.Calc(1.5).Real, 6)
         Assert.Equal(30, Fn.Calc(3.0).Real, 6)
+        Assert.Equal(0, Fn.Calc(5.0).Module, 6)
+        Fn.IsPeriodic = True
+        Assert.Equal(10, Fn.Calc(5.0).Real, 6)
     End Sub
 
     Private Shared Sub Click(ByVal Owner As Control, ByVal Name As String)
@@ -166,5 +169,8 @@ Public Class CYSANEXTopLevelParsingTests
         For Each p As PointC In DirectCast(Calc.Data, PointC())
             Assert.Equal(1 - p.Abscissa ^ 2, p.Real, 3)
         Next
+        Dim Outer As New AutoSystemCalc(New AutoSystemCalc(Calc.Function))
+        Outer.VariableIsReal = VariableMain.Real
+        Assert.Equal(-3, Outer.Calc(2).Real, 6)
     End Sub
 End Class

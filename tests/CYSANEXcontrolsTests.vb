@@ -90,6 +90,20 @@ Public Class CYSANEXcontrolsTests
         Assert.Same(b1, ClickAt(bar, b1))
     End Sub
 
+    ' Clear tells once, and the cleared buttons neither tell nor run by name.
+    <Fact>
+    Public Sub ToolBarClearedButtonsAreGone()
+        Dim buttons As New C.BVToolBarButtonCollection(New C.BVToolBar())
+        Dim b As New C.BVToolBarButton("one")
+        Dim ran As Integer, changes As Integer
+        buttons.Add(b, New garviTor.BasicDelegate(Sub() ran += 1))
+        AddHandler buttons.Change, Sub(s, e) changes += 1
+        buttons.Clear()
+        b.Visible = Not b.Visible
+        buttons.Execute("one")
+        Assert.Equal({0, 1, 0}, {buttons.Count, changes, ran})
+    End Sub
+
     <Fact>
     Public Sub ToolBarDisabledButtonIsDeadAndToggleFlips()
         Dim b1 As C.BVToolBarButton = Nothing, b2 As C.BVToolBarButton = Nothing

@@ -95,6 +95,12 @@ Public Class GraphicsObjectsTests
             Dim Expected As Double = A.Calc(New ComplexUndefinied(0, Visor.SInvCalcX(p.X))).Module
             Assert.Equal(1, Visor.SInvCalcY(p.Y) / Expected, 3)
         Next
+        ' After the graph is removed, joining the current graph makes a new one.
+        Visor.Remove(0)
+        Visor.Add(New AutoSystemCalc(A), Visor2DGoV.GovCreation.Replace)
+        Assert.Equal(1, Visor.GraphCount)
+        ' Without a control of its own, the visor draws on a panel of its own.
+        Assert.NotNull(New VisorXYAdvanced().RenderControl)
     End Sub
 
     ' The module axis switched from dB to Linear in its properties: the amplifier at DC
@@ -164,6 +170,22 @@ Public Class GraphicsObjectsTests
         Assert.True(At(Visor.Coordinate(-8, 0), 0) And Not At(Visor.Coordinate(-8, 0), 3))
     End Sub
 
+    ' A serial graph keeps each sample that comes in.
+    <Fact>
+    Public Sub SerialGraphKeepsEachSample()
+        Dim Visor As New VisorXYAdvanced(New MousePanel)
+        Visor.XRange = New RangeF(0, 4)
+        Visor.YRange = New RangeF(0, 3)
+        Dim G As New GraphOfVisorSerial(Visor, New Pen(Color.Red), IMidRange.SubGraphType.Module)
+        Dim S As New MidRange.SerialSystemCalc(Nothing)
+        G.Add(S)
+        For Each v As Single In {0.5!, 1.5!, 2.5!}
+            S.In(v)
+        Next
+        Dim Xs = CType(G.Lines.Last(), PointF()).Select(Function(p) p.X).Distinct()
+        Assert.Equal(3, Xs.Count())
+    End Sub
+
     ' Zoom by a factor at a point, pan, zoom to two corners, to a rectangle; Back undoes
     ' the last of these; Full and Full Y fit the plotted graph, and do nothing without one.
     <Fact>
@@ -191,6 +213,19 @@ Public Class GraphicsObjectsTests
         Ranges(Visor, 2, 4, 0, 100)
         Visor.Zoom(IMidRange.EZoomType.Full)
         Assert.Equal(-10, Visor.XRange.Min, 2)
+        ' A diagonal pan moves Y as the plain pan of its vertical part does.
+        For Each Pair As garviTor.EDirection() In {New garviTor.EDirection() {garviTor.EDirection.Down, garviTor.EDirection.DownLeft},
+                                                   New garviTor.EDirection() {garviTor.EDirection.Up, garviTor.EDirection.UpRight}}
+            Dim Y(1) As Single
+            For i As Integer = 0 To 1
+                Visor.XRange = New RangeF(-10, 10)
+                Visor.YRange = New RangeF(10, 110)
+                Visor.Pan(Pair(i))
+                Y(i) = Visor.YRange.Center
+            Next
+            Assert.NotEqual(60, Y(0), 2)
+            Assert.Equal(Y(0), Y(1), 2)
+        Next
     End Sub
 
     ' Click (10,10), move to (60,40): the preview runs along X, then Y; a click fixes both

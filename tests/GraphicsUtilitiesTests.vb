@@ -21,6 +21,9 @@ Public Class GraphicsUtilitiesTests
         Public Sub Up(ByVal p As Point, Optional ByVal b As MouseButtons = MouseButtons.Left)
             OnMouseUp(New MouseEventArgs(b, 1, p.X, p.Y, 0))
         End Sub
+        Public Sub Key(ByVal k As Keys)
+            OnKeyDown(New KeyEventArgs(k))
+        End Sub
     End Class
 
     Private ReadOnly Pnl As New MousePanel With {.Size = New Size(400, 300)}
@@ -201,6 +204,11 @@ Public Class GraphicsUtilitiesTests
         Near(1, P.Y1, 0.005)
         Near(1, P.Y2, 0.005)
         Near(-Math.PI, P.DeltaX, 0.1)
+        ' With the small step checked, the arrow key moves cursor 1 by one pixel.
+        Dim Before As Integer = Bar.SelectedLeftCursor.Location.X
+        Item("Select Cursor Step").PerformClick()
+        Pnl.Key(Keys.Right)
+        Assert.Equal(Before + 1, Bar.SelectedLeftCursor.Location.X)
         Visor.Zoom(New RectangleF(0, -2, 4, 4))
         Dim Mark As Point = Bar.SelectedLeftCursor.Location, OnCurve As PointF = Visor.Coordinate(P.X1, P.Y1)
         Near(OnCurve.X, Mark.X, 1)
@@ -370,6 +378,11 @@ Public Class GraphicsUtilitiesTests
         Analize.PerformClick()
         Assert.Equal(4, Created.Expresions(0).Split(New String() {"*sin("}, StringSplitOptions.None).Length - 1)
         Assert.Equal(2, Visor.GraphCount)
+        ' Cosine parts of exactly 0 are joined with "+" as the others: 0*x rebuilds as 0.
+        Dim Flat As FFTToolStripBar = FFTBar(Plot("0*x"), New VisorXYAdvanced(New Panel With {.Size = New Size(400, 300)}))
+        Dim Series As String = CType(Flat.AnalizeSpectrum(), [Function]).Expresions(0)
+        Assert.Contains("+0*cos(", Series)
+        Assert.DoesNotContain(")0*cos(", Series)
     End Sub
 
     ' The selected parameter comes into and leaves the parametrics scanner.

@@ -207,6 +207,13 @@ Public Class MainWindowToolsTests
                     Assert.True(plane.Contains(rl))
                     Assert.True(F(Of Dictionary(Of FunctionBase, GraphOfVisorSimple))(w, "htblfnGoV").ContainsKey(rl.LaplaceGlobalFeedBackedObject))
                 Next
+                ' A change of A wakes the plane once through the locus's own graph.
+                Dim last As RootLocusBase = seen(seen.Count - 1)
+                Dim rlGraph As Object = plane.ArrGraphs.OfType(Of GraphOfVisorSimple).First(Function(g) g.BindedObject Is last)
+                Dim woke As Integer
+                AddHandler plane.DataChanged, Sub(s, e) If s Is rlGraph Then woke += 1
+                CType(last.LaplaceDirectObject, LaplaceFunction).Real *= 2
+                Assert.Equal(1, woke)
                 Dim nodes As TreeNodeCollection = F(Of TreeNode)(w, "tnRL").Nodes
                 Assert.Equal(demos.Count, nodes.Count)
                 w.TreeViewItems.SelectedNode = nodes(1)

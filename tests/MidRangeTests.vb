@@ -28,6 +28,7 @@ Public Class MidRangeTests
         calc.FFTOutputFormat = FFTSystemCalc.EFFTOutputFormat.Module
         calc.In(Wave(128, 4, False))
         Dim pc() As PointC = calc.Data
+        Assert.Equal(64, pc.Length)
         Assert.Equal(4, PeakIndex(pc))
         Assert.Equal(4.0, pc(4).Abscissa)
         Assert.Equal(1.0, pc(4).Real, 3)
@@ -165,6 +166,11 @@ Public Class MidRangeTests
         bv.StorageMax(New ComplexUndefinied(5, 1))
         Assert.Equal(0.0F, bv.Calc(5), 3)
         Assert.Equal(200.0F, bv.Calc(-5), 3)
+        Dim c As New BVScale
+        c.StorageMax(New ComplexUndefinied(5, 10))
+        c.StorageMax(New ComplexUndefinied(-5, -10))
+        Assert.Equal(10.0F, c.Max)
+        Assert.Equal(-10.0F, c.Min)
     End Sub
 
     ' Scale (error path): an unset scale reads 0..1; an inverted screen is refused unless allowed.

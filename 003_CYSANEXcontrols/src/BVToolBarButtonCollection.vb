@@ -71,6 +71,17 @@
         Me.intDelHtbl.Remove(Btn)
     End Sub
 
+    ''' <summary>
+    ''' As Remove does for one button: handlers and delegate entries go with the buttons.
+    ''' </summary>
+    Public Overrides Sub Clear()
+        For Each Btn As bvToolBarButton In Alist
+            RemoveHandler Btn.VisibilityChange, AddressOf OnChange
+            Me.intDelHtbl.Remove(Btn)
+        Next
+        MyBase.Clear()
+    End Sub
+
     Public Overloads Sub AddRange(ByVal buttons As bvToolBarButton())
 
         MyBase.AddRange(buttons)

@@ -83,6 +83,7 @@ Imports System.Collections
 
     Public Overridable Sub Clear() Implements System.Collections.IList.Clear
         Me.Alist.Clear()
+        RaiseEvent Change(Me, New System.EventArgs())
     End Sub
 
     Public Overridable Sub CopyTo(ByVal array As System.Array, ByVal index As Integer) Implements System.Collections.ICollection.CopyTo

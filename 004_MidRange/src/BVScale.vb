@@ -56,8 +56,8 @@ Public Class BVScale
     End Sub
 
     ''' <summary>
-    ''' The imaginary part is compared against a bound only when the real part did not already
-    ''' move that bound. Returns True if either bound changed.
+    ''' The real part and then the imaginary part are compared against each bound, so 5+10j
+    ''' raises the maximum to 10. Returns True if either bound changed.
     ''' </summary>
     Public Function StorageMax(ByVal Value As ComplexUndefinied) As Boolean Implements IScaleStorage.StorageMax
 
@@ -71,7 +71,8 @@ Public Class BVScale
             blnIsCalculated = False
             StorageMax = True
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMax))
-        ElseIf intMax < Value.Imaginary Then
+        End If
+        If intMax < Value.Imaginary Then
             intSecondMaxValue = intMax
             intMax = CSng(Value.Imaginary)
             blnIsCalculated = False
@@ -85,7 +86,8 @@ Public Class BVScale
             blnIsCalculated = False
             StorageMax = True
             RaiseEvent DataChanged(Me, New ScaleEventArgs(ScaleEnum.EMin))
-        ElseIf intMin > Value.Imaginary Then
+        End If
+        If intMin > Value.Imaginary Then
             intSecondMinValue = intMin
             intMin = CSng(Value.Imaginary)
             blnIsCalculated = False

@@ -728,9 +728,8 @@ Partial Public Class FFTSystemCalc
             ' overwritten. Exponential gets ntot elements, which is N - 1.
             ReDim pcdata(ntot - 1)
         Else
-            ' ntot is odd, so ntot / 2 - 1 ends in .5 and CInt rounds to even. For 8 samples,
-            ' CInt(2.5) = 2, giving 3 elements.
-            ReDim pcdata(CInt(ntot / 2 - 1))            'Midrange side
+            ' Half the samples, as GetPointCArray gives: 4 elements for 8 samples.
+            ReDim pcdata(CInt(intSamples / 2 - 1))            'Midrange side
         End If
 
         FourierTransform(intSamples, s, Imag, NewS, NewI, intInverseFFT)
@@ -777,7 +776,7 @@ Partial Public Class FFTSystemCalc
         If intFFTOutputFormat = EFFTOutputFormat.Exponential Then       'Single side
             ReDim pcdata(ntot - 1)
         Else    'Midrange side
-            ReDim pcdata(CInt(ntot / 2 - 1))
+            ReDim pcdata(CInt(intSamples / 2 - 1))
         End If
 
         FourierTransform(intSamples, Real, Imag, NewS, NewI, intInverseFFT)
@@ -826,7 +825,7 @@ Partial Public Class FFTSystemCalc
         If intFFTOutputFormat = EFFTOutputFormat.Exponential Then       'Single side
             ReDim pcdata(ntot - 1)
         Else    'Midrange side
-            ReDim pcdata(CInt(ntot / 2 - 1))
+            ReDim pcdata(CInt(intSamples / 2 - 1))
         End If
 
         FourierTransform(intSamples, Real, Imag, NewS, NewI, intInverseFFT)

@@ -313,7 +313,7 @@ Public NotInheritable Class BVMathFunctions
 		cof(1) = -86.50532032941680000000
 		cof(2) = 24.01409824083090000000
 		cof(3) = -1.23173957245015000000
-		cof(4) = -1.23173957245015000000
+		cof(4) = 0.00120865097386618000
 		cof(5) = -0.00000539523938495300
 
 		res = n
@@ -1552,7 +1552,7 @@ Public NotInheritable Class BVMathFunctions
 		Next l
 	End Sub
 
-	Public Shared Sub SWAP(ByVal a As Object, ByVal b As Object)
+	Public Shared Sub SWAP(ByRef a As Object, ByRef b As Object)
 		Dim temp As Object
 		temp = a
 		a = b

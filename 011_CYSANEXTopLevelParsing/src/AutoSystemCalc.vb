@@ -88,7 +88,7 @@ Public Class AutoSystemCalc
 	''' otherwise at (2, 0).
 	''' </summary>
 	Public Overrides Function Calc(ByVal s As Double) As CYSANEX.Math.ComplexUndefinied
-		If Me.intRealIsScanVariable <> VariableMain.Real Then
+		If Me.VariableIsReal <> VariableMain.Real Then
 			Return Me.intFunction.Calc(New ComplexUndefinied(s, 0))
 		Else
 			Return Me.intFunction.Calc(New ComplexUndefinied(0, s))

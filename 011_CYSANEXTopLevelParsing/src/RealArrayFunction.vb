@@ -128,8 +128,9 @@ Public Class RealArrayFunction
             Dim fIndex As Double = intIndependentScale.Calc(s)
             Dim iIndex1 As Integer = CInt(System.Math.Ceiling(fIndex))
             Dim iIndex2 As Integer = CInt(System.Math.Floor(fIndex))
-            ' A whole-number index lands exactly on a sample, so no interpolation is needed.
-            If iIndex1 = iIndex2 Then
+            ' A whole-number index inside the array lands exactly on a sample, so no interpolation
+            ' is needed. One outside it is wrapped or refused below, as a fractional one is.
+            If iIndex1 = iIndex2 AndAlso iIndex1 >= 0 AndAlso iIndex1 < values.Length Then
                 Return New Math.ComplexUndefinied(values(iIndex1))
             Else
                 If intIsPeriodic Then

@@ -473,7 +473,7 @@ Public Class CursorToolStripBar
 
         ElseIf sender Is TlBarBtnSmallStep Then
             If TlBarBtnSmallStep.Checked Then
-                intStep = 0
+                intStep = 1
             Else
                 intStep = 5
             End If

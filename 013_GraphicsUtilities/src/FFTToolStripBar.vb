@@ -283,7 +283,7 @@ Public Class FFTToolStripBar
                 eStringAux &= str
 
                 'Separo por Seno y coseno
-                If SingleCos > 0 Then eStringAux &= "+"
+                If SingleCos >= 0 Then eStringAux &= "+"
                 str = SingleCos.ToString & "*cos(" & i & "*" & dx.ToString & "*z)"
             End If
 

@@ -114,15 +114,15 @@ Public Class VisorXYAdvanced
         If Direction = EDirection.Up Then
             P = New PointF(intFrameCalcX.Offset, (intFrameCalcY.Offset * (1 - (Percentage / 100))))
         ElseIf Direction = EDirection.DownLeft Then
-            P = New PointF(intFrameCalcX.Offset * (1 - (Percentage / 100)), (intFrameCalcY.Offset * (1 - (Percentage / 100))))
+            P = New PointF(intFrameCalcX.Offset * (1 - (Percentage / 100)), (intFrameCalcY.Offset * (1 + (Percentage / 100))))
         ElseIf Direction = EDirection.DownRight Then
-            P = New PointF((intFrameCalcX.Offset * (1 + (Percentage / 100))), (intFrameCalcY.Offset * (1 - (Percentage / 100))))
+            P = New PointF((intFrameCalcX.Offset * (1 + (Percentage / 100))), (intFrameCalcY.Offset * (1 + (Percentage / 100))))
         ElseIf Direction = EDirection.Down Then
             P = New PointF(intFrameCalcX.Offset, (intFrameCalcY.Offset * (1 + (Percentage / 100))))
         ElseIf Direction = EDirection.UpLeft Then
-            P = New PointF(intFrameCalcX.Offset * (1 - (Percentage / 100)), (intFrameCalcY.Offset * (1 + (Percentage / 100))))
+            P = New PointF(intFrameCalcX.Offset * (1 - (Percentage / 100)), (intFrameCalcY.Offset * (1 - (Percentage / 100))))
         ElseIf Direction = EDirection.UpRight Then
-            P = New PointF(intFrameCalcX.Offset * (1 + (Percentage / 100)), (intFrameCalcY.Offset * (1 + (Percentage / 100))))
+            P = New PointF(intFrameCalcX.Offset * (1 + (Percentage / 100)), (intFrameCalcY.Offset * (1 - (Percentage / 100))))
         ElseIf Direction = EDirection.Left Then
             P = New PointF(intFrameCalcX.Offset * (1 - (Percentage / 100)), intFrameCalcY.Offset)
         ElseIf Direction = EDirection.Right Then
@@ -265,9 +265,9 @@ Public Class VisorXYAdvanced
         End If
 
         If Not Contains(O) Then
-            ' With Creation set to New, a fresh graph is created and becomes current first.
-            ' Otherwise the output joins the graph that is current now.
-            If Creation = GovCreation.[New] Then
+            ' With Creation set to New, or with no current graph, a fresh graph is created and
+            ' becomes current first. Otherwise the output joins the graph that is current now.
+            If Creation = GovCreation.[New] OrElse intCurrentGoV Is Nothing Then
                 Me.CreateGraph()
             End If
             RemoveHandler intCurrentGoV.DataChanged, AddressOf OnDataChanged

@@ -117,10 +117,10 @@ Public Class GraphOfVisorSerial
 
     Protected Overrides Sub MannageDataChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        If TypeOf (ptrObject) Is IOutput Then
-            MyBase.MannageDataChanged(sender, e)
-        ElseIf TypeOf (ptrObject) Is IOutput Then
+        If TypeOf (ptrObject) Is SerialSystemCalc Then
             MannageSerialData()
+        ElseIf TypeOf (ptrObject) Is IOutput Then
+            MyBase.MannageDataChanged(sender, e)
 
         Else
             ' Sources other than IOutput stop under a debugger and are reported as errors.

@@ -63,6 +63,7 @@ Public Class VisorComplexPlain
         If Not Contains(RL) Then
             CreateGraph()
             CType(intCurrentGoV, GraphOfVisorComplexPlain).Add(RL)
+            AddHandler intCurrentGoV.DataChanged, AddressOf OnDataChanged
 
             ' intDisableRefresh stays True across the nested Add calls, which each call Refresh.
             ' It is cleared before the single Refresh below.
@@ -75,8 +76,6 @@ Public Class VisorComplexPlain
             Add(CType(RL.LaplaceGlobalFeedBackedObject, LaplaceFunction))
             intDisableRefresh = False
             Refresh()
-
-            AddHandler intCurrentGoV.DataChanged, AddressOf OnDataChanged
         End If
     End Sub
 

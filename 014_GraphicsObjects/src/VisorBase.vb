@@ -113,6 +113,9 @@ Partial Public MustInherit Class VisorBase
 
     Public Sub New()
         MyBase.New()
+        ' A panel of its default size stands in until another RenderControl is assigned, since
+        ' Initialize reads the control's Width, Height and Size.
+        Me.RenderControl = New Panel
         Initialize()
         ' Every viewer listens to the shared Seleccionable.Selected event; OnSomeSelected then
         ' keeps at most one viewer selected at a time.

@@ -431,8 +431,8 @@ Partial Public Class VisorXY
 
     Public Overloads Overrides Sub Add(ByVal O As IOutput, ByVal Creation As Visor2DGoV.GovCreation)
         ' With any other creation mode the output joins whatever graph is current. After a Remove,
-        ' or before the first graph exists, that is Nothing.
-        If Creation = Visor2DGoV.GovCreation.New Then
+        ' or before the first graph exists, there is none, and a new one is created.
+        If Creation = Visor2DGoV.GovCreation.New OrElse intCurrentGoV Is Nothing Then
             CreateGraph()
         End If
         intCurrentGoV.Add(O)
