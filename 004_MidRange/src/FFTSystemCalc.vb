@@ -728,8 +728,8 @@ Partial Public Class FFTSystemCalc
             ' overwritten. Exponential gets ntot elements, which is N - 1.
             ReDim pcdata(ntot - 1)
         Else
-            ' Half the samples, as GetPointCArray gives: 4 elements for 8 samples.
-            ReDim pcdata(CInt(intSamples / 2 - 1))            'Midrange side
+            ' Half the samples: 4 elements for 8 samples.
+            pcdata = GetPointCArray(CInt(intSamples))            'Midrange side
         End If
 
         FourierTransform(intSamples, s, Imag, NewS, NewI, intInverseFFT)
@@ -776,7 +776,7 @@ Partial Public Class FFTSystemCalc
         If intFFTOutputFormat = EFFTOutputFormat.Exponential Then       'Single side
             ReDim pcdata(ntot - 1)
         Else    'Midrange side
-            ReDim pcdata(CInt(intSamples / 2 - 1))
+            pcdata = GetPointCArray(CInt(intSamples))
         End If
 
         FourierTransform(intSamples, Real, Imag, NewS, NewI, intInverseFFT)
@@ -825,7 +825,7 @@ Partial Public Class FFTSystemCalc
         If intFFTOutputFormat = EFFTOutputFormat.Exponential Then       'Single side
             ReDim pcdata(ntot - 1)
         Else    'Midrange side
-            ReDim pcdata(CInt(intSamples / 2 - 1))
+            pcdata = GetPointCArray(CInt(intSamples))
         End If
 
         FourierTransform(intSamples, Real, Imag, NewS, NewI, intInverseFFT)
